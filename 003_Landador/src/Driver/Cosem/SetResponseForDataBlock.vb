@@ -1,0 +1,69 @@
+Namespace Driver.Cosem
+
+    ''' <summary>
+    ''' Invoke id and priority followed by the block number, with no result field.
+    ''' </summary>
+    Friend Class SetResponseForDataBlock
+        Inherits SubPDU
+
+        Private mInvokeIdAndPriority As InvokeIdAndPriority
+        Public Property InvokeIdAndPriority() As InvokeIdAndPriority
+            Get
+                Return mInvokeIdAndPriority
+            End Get
+            Set(value As InvokeIdAndPriority)
+                mInvokeIdAndPriority = value
+            End Set
+        End Property
+
+        Private mBlockNumber As TypeUnsigned32
+        Public Property BlockNumber() As TypeUnsigned32
+            Get
+                Return mBlockNumber
+            End Get
+            Set(value As TypeUnsigned32)
+                mBlockNumber = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' Both members are Nothing here and must be set before Bytes is read.
+        ''' </summary>
+        Public Sub New()
+            MyBase.New(SubPduType.SetResponseForDataBlock)
+        End Sub
+
+        ''' <summary>
+        ''' Reads in the order Bytes writes, consuming from the front of the shared list.
+        ''' </summary>
+        Public Sub New(bytes As List(Of Byte))
+            Me.New()
+            mInvokeIdAndPriority = New InvokeIdAndPriority(bytes)
+            mBlockNumber = New TypeUnsigned32(bytes)
+        End Sub
+
+        Public Overrides ReadOnly Property Bytes As List(Of Byte)
+            Get
+                Dim ret As New List(Of Byte)
+                With ret
+                    .AddRange(mInvokeIdAndPriority.Bytes)
+                    .AddRange(mBlockNumber.Bytes)
+                End With
+                Return ret
+            End Get
+        End Property
+
+        Public Overrides Function ToString() As String
+            Dim sb As New Text.StringBuilder
+            sb.AppendLine(Misc.MemberToString(Risorse.TestiApp.InvokeIdAndPriority, mInvokeIdAndPriority))
+            sb.AppendLine(Misc.MemberToString(Risorse.TestiApp.BlockNumber, mBlockNumber))
+            Return sb.ToString
+        End Function
+
+        Public Overrides Function GetValue() As Object
+            Return Nothing
+        End Function
+
+    End Class
+
+End Namespace

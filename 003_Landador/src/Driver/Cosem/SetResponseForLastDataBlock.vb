@@ -1,0 +1,86 @@
+Namespace Driver.Cosem
+
+    ''' <summary>
+    ''' Invoke id and priority, a data access result, then the block number. The result comes before
+    ''' the block number both ways.
+    ''' </summary>
+    Friend Class SetResponseForLastDataBlock
+        Inherits SubPDU
+
+        Private mInvokeIdAndPriority As InvokeIdAndPriority
+        Public Property InvokeIdAndPriority() As InvokeIdAndPriority
+            Get
+                Return mInvokeIdAndPriority
+            End Get
+            Set(value As InvokeIdAndPriority)
+                mInvokeIdAndPriority = value
+            End Set
+        End Property
+
+        Private mResult As DataAccessResult
+        Public Property Result() As DataAccessResult
+            Get
+                Return mResult
+            End Get
+            Set(value As DataAccessResult)
+                mResult = value
+            End Set
+        End Property
+
+        Private mBlockNumber As TypeUnsigned32
+        Public Property BlockNumber() As TypeUnsigned32
+            Get
+                Return mBlockNumber
+            End Get
+            Set(value As TypeUnsigned32)
+                mBlockNumber = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' Members are Nothing here and all three must be set before Bytes is read. ToString also
+        ''' calls mResult.ToString directly.
+        ''' </summary>
+        Public Sub New()
+            MyBase.New(SubPduType.SetResponseForLastDataBlock)
+        End Sub
+
+        ''' <summary>
+        ''' Order matters. Swapping the reads would consume the result bytes as part of the block
+        ''' number.
+        ''' </summary>
+        Public Sub New(bytes As List(Of Byte))
+            Me.New()
+            mInvokeIdAndPriority = New InvokeIdAndPriority(bytes)
+            mResult = New DataAccessResult(bytes)
+            mBlockNumber = New TypeUnsigned32(bytes)
+        End Sub
+
+        Public Overrides ReadOnly Property Bytes As List(Of Byte)
+            Get
+                Dim ret As New List(Of Byte)
+                With ret
+                    .AddRange(mInvokeIdAndPriority.Bytes)
+                    .AddRange(mResult.Bytes)
+                    .AddRange(mBlockNumber.Bytes)
+                End With
+                Return ret
+            End Get
+        End Property
+
+        Public Overrides Function ToString() As String
+            Dim sb As New Text.StringBuilder
+            sb.AppendLine(Misc.MemberToString(Risorse.TestiApp.InvokeIdAndPriority, mInvokeIdAndPriority))
+            sb.AppendLine(Misc.AddTrattino(Risorse.TestiApp.Result))
+            sb.AppendLine(Misc.Indent(mResult.ToString))
+            sb.AppendLine(Misc.MemberToString(Risorse.TestiApp.BlockNumber, mBlockNumber))
+            Return sb.ToString
+        End Function
+
+        Public Overrides Function GetValue() As Object
+            Return Nothing
+        End Function
+
+    End Class
+
+End Namespace
