@@ -1,5 +1,6 @@
 Imports Landador.Driver
 Imports Landador.DriverIO
+Imports SerialParameters = Landador.Driver.SerialParameters
 Imports Landador.Risorse
 Imports Landador.Utils
 

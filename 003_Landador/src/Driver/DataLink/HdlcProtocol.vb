@@ -62,6 +62,8 @@ Friend Class HdlcProtocol
 
         ' connect channel callbacks
         mChannelPh.DataReceivedCallback = AddressOf DataReceived
+        mChannelPh.ErrorCallback = AddressOf channelErrorCallback
+        mChannelPh.TimeoutCallback = AddressOf timeoutCallback
 
     End Sub
 

@@ -32,6 +32,8 @@ Friend Class WrapperTCP
 
         ' connect channel callbacks
         mChannelPh.DataReceivedCallback = AddressOf DataReceived
+        mChannelPh.ErrorCallback = AddressOf channelErrorCallback
+        mChannelPh.TimeoutCallback = AddressOf timeoutCallback
 
     End Sub
 
