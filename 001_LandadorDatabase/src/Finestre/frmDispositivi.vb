@@ -445,7 +445,7 @@ Public Class frmDispositivi
                 ' From an unsaved new device, elementIndex is -1, so Next goes to index 0 and Prev
                 ' to -1.
                 doScroll(elementIndex + 1I)
-            Case Landador.Controlli.NavigationBar.PerformScrollType.Prev
+            Case Landador.Controlli.NavigationBar.PerformScrollType.Previous
                 doScroll(elementIndex - 1I)
             Case Landador.Controlli.NavigationBar.PerformScrollType.Last
                 doScroll(elementsCount - 1I)

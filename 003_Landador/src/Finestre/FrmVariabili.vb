@@ -695,7 +695,7 @@ Friend Class frmVariabili
                         doScroll(0)
                   Case NavigationBar.PerformScrollType.Next
                         doScroll(elementIndex + 1)
-                  Case NavigationBar.PerformScrollType.Prior
+                  Case NavigationBar.PerformScrollType.Previous
                         doScroll(elementIndex - 1)
                   Case NavigationBar.PerformScrollType.Last
                         doScroll(elementsCount - 1)

@@ -346,7 +346,7 @@ Friend Class frmConnessioni
                 doScroll(0)
             Case Landador.Controlli.NavigationBar.PerformScrollType.Next
                 doScroll(elementIndex + 1)
-            Case Landador.Controlli.NavigationBar.PerformScrollType.Prev
+            Case Landador.Controlli.NavigationBar.PerformScrollType.Previous
                 doScroll(elementIndex - 1)
             Case Landador.Controlli.NavigationBar.PerformScrollType.Last
                 doScroll(elementsCount - 1)

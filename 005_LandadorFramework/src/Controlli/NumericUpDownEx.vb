@@ -1,0 +1,45 @@
+Namespace Controlli
+
+    ''' <summary>
+    ''' A NumericUpDown that reads its value as an integer type and takes a value clamped to its range.
+    ''' </summary>
+    Public Class NumericUpDownEx
+        Inherits NumericUpDown
+
+        Public ReadOnly Property IntegerValue As Integer
+            Get
+                Return CInt(Value)
+            End Get
+        End Property
+
+        Public ReadOnly Property UShortValue As UShort
+            Get
+                Return CUShort(Value)
+            End Get
+        End Property
+
+        Public ReadOnly Property UIntegerValue As UInteger
+            Get
+                Return CUInt(Value)
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' Sets Value, clamped to Minimum..Maximum instead of throwing.
+        ''' </summary>
+        Public Sub SetValue(ByVal v As Decimal)
+            Value = Math.Max(Minimum, Math.Min(Maximum, v))
+        End Sub
+
+        ''' <summary>
+        ''' Appends the range to the control's tool tip. Minimum and Maximum are not changed.
+        ''' </summary>
+        Public Sub AddMinMaxToToolTip(ByVal tt As ToolTip, ByVal min As Decimal, ByVal max As Decimal)
+            Dim range As String = String.Format("Min: {0} - Max: {1}", min, max)
+            Dim text As String = tt.GetToolTip(Me)
+            tt.SetToolTip(Me, If(String.IsNullOrEmpty(text), range, text & Environment.NewLine & range))
+        End Sub
+
+    End Class
+
+End Namespace
