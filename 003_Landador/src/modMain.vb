@@ -15,6 +15,8 @@ Friend Module modMain
 
 	Public ReadOnly Property LandadorApplication As New LandadorApplication
 
+	Public Const NO_NAME As String = "__NO_NAME__"
+
 	Private Function isProcessCommandLine() As Boolean
 
 		Return False
@@ -24,8 +26,10 @@ Friend Module modMain
 	Sub Main()
 
 		' UserInteractive is False when the process runs as a Windows service, so that case
-		' skips the forms and goes to InitService.
-		If Environment.UserInteractive Then
+		' skips the forms and goes to InitService. Mono always answers False: there only a start
+		' by mono-service is the service.
+		If Environment.UserInteractive OrElse (Type.GetType("Mono.Runtime") IsNot Nothing AndAlso
+				Not Environment.GetCommandLineArgs()(0).EndsWith("mono-service.exe", StringComparison.OrdinalIgnoreCase)) Then
 
 			' If run with command line parameters...
 			If (isProcessCommandLine()) Then

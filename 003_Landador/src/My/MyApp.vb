@@ -1,0 +1,25 @@
+Namespace My
+
+	''' <summary>
+	''' The windowed start of the program: initialises the application and hands the main window
+	''' over to it and to the Windows Forms application base.
+	''' </summary>
+	Friend Class MyApp
+		Inherits ApplicationServices.WindowsFormsApplicationBase
+
+		Public Sub New()
+			MyBase.New(ApplicationServices.AuthenticationMode.Windows)
+			EnableVisualStyles = True
+			ShutdownStyle = ApplicationServices.ShutdownMode.AfterMainFormCloses
+		End Sub
+
+		Protected Overrides Sub OnCreateMainForm()
+			LandadorApplication.Init(False, False)
+			Dim form As New Finestre.frmMain(LandadorApplication)
+			LandadorApplication.FormMain = form
+			MainForm = form
+		End Sub
+
+	End Class
+
+End Namespace
