@@ -202,7 +202,7 @@ Friend MustInherit Class LandadorApplicationOpc
 		Logger.Impostazioni = Setting.SettingsLog
 		License = New License(Logger)
 		HTMLHelp = New HTMLHelp()
-		Dim updateAddress = Configuration.ConfigurationManager.AppSettings("UpdateAddress")
+		Dim updateAddress = System.Configuration.ConfigurationManager.AppSettings("UpdateAddress")
 		If Not String.IsNullOrEmpty(updateAddress) Then Update.CheckUpdate.UpdateAddress = updateAddress
 		mProgetto = New Project()
 		Language = Setting.Language
@@ -305,7 +305,7 @@ Friend MustInherit Class LandadorApplicationOpc
 	''' </summary>
 	Public Sub StartServiceChannel()
 		If mServiceHost IsNot Nothing Then Return
-		Dim address = Configuration.ConfigurationManager.AppSettings("ServiceChannelAddress")
+		Dim address = System.Configuration.ConfigurationManager.AppSettings("ServiceChannelAddress")
 		If String.IsNullOrEmpty(address) Then address = "net.tcp://127.0.0.1:8523/Dlms2Modbus"
 		Try
 			Dim host = New ServiceHost(GetType(Communication.ServiceChannel))

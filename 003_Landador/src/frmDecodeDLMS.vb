@@ -120,7 +120,7 @@ Friend Class frmDecodeDLMS
         Dim l As New List(Of Byte)
         l.AddRange(bytes)
         ' The single Data value is wrapped in a GetDataResult only to reuse its text formatting.
-        Dim d As New Data(l)
+        Dim d As New Driver.Cosem.Data(l)
         Dim t As New GetDataResult
         t.Type = GetDataResult.GetDataResultType.Data
         t.Data = d
@@ -397,7 +397,7 @@ Friend Class frmDecodeDLMS
               .InvokeIdAndPriority = mDisp.GetInvokeIDPriority
               Dim asso As New AssociationLN
               .AttributeDescriptor = asso.ListOfAD(0)
-              Dim d As New Data
+              Dim d As New Driver.Cosem.Data
               Dim i32 As New TypeInteger32
               With i32
                 .Value = 55
@@ -419,7 +419,7 @@ Friend Class frmDecodeDLMS
               .InvokeIdAndPriority = mDisp.GetInvokeIDPriority
               Dim asso As New AssociationLN
               .MethodDescriptor = asso.ActionReplyToHlsAuthentication()
-              Dim d As New Data
+              Dim d As New Driver.Cosem.Data
               Dim o As New OctetString
               Dim authenticationValue As Byte() = System.Text.Encoding.ASCII.GetBytes(mDisp.AuthenticationValue)
 

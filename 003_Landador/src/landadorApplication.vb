@@ -215,14 +215,14 @@ Friend Class LandadorApplication
 	Friend Overrides Sub Init(ByVal isSoftwareLicense As Boolean, ByVal isHardwareLicense As Boolean)
 		MyBase.Init(isSoftwareLicense, isHardwareLicense)
 		Logger.MaxControlItem = 20000
-		modMain.LandadorApplication = New DatabaseApplication(Me)
-		ModbusUIConfig.UpdateLanguage()
+		Database.modMain.LandadorApplication = New DatabaseApplication(Me)
+		ModbusUI.ModbusUIConfig.UpdateLanguage()
 	End Sub
 
 	Protected Overrides Sub setLanguage()
 		MyBase.setLanguage()
-		modMain.UpdateLanguage()
-		ModbusUIConfig.UpdateLanguage()
+		Database.modMain.UpdateLanguage()
+		ModbusUI.ModbusUIConfig.UpdateLanguage()
 	End Sub
 
 	''' <summary>
@@ -230,7 +230,7 @@ Friend Class LandadorApplication
 	''' when the base service initialisation runs.
 	''' </summary>
 	Friend Sub InitService(ByVal isSoftwareLicense As Boolean, ByVal isHardwareLicense As Boolean)
-		modMain.LandadorApplication = New DatabaseApplication(Me)
+		Database.modMain.LandadorApplication = New DatabaseApplication(Me)
 		MyBase.InitService(isSoftwareLicense, isHardwareLicense)
 	End Sub
 

@@ -33,7 +33,7 @@ Module modHelper
 
 	Public ReadOnly Property FileDateTimeFormat() As String
 		Get
-			Return If(LandadorApplication.Setting.Language = Languages.Italiano, "dd-MM-yyyy HH.mm", "MM-dd-yyyy HH.mm")
+			Return If(modMain.LandadorApplication.Setting.Language = Languages.Italiano, "dd-MM-yyyy HH.mm", "MM-dd-yyyy HH.mm")
 		End Get
 	End Property
 
@@ -128,7 +128,7 @@ Module modHelper
 		Dim ris As String = String.Empty
 		Dim i As Integer
 		Dim sep As String = ", "
-		Dim vect = LandadorApplication.Config.Constants.StatusValues.Where(Function(v) v.Meter = metertype.ToString).ToList
+		Dim vect = modMain.LandadorApplication.Config.Constants.StatusValues.Where(Function(v) v.Meter = metertype.ToString).ToList
 		For i = 0 To vect.Count - 1
 			If stato.Bit(vect(i).Bit) Then ris &= vect(i).Description & sep
 		Next

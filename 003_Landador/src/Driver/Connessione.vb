@@ -2476,7 +2476,7 @@ Public Class Connessione
         Try
             For i = 0 To Math.Min(mNumberOfVariablesRequest, mVariabili.Count) - 1
                 With mVariabili(0)
-                    If elements(i).Type = SingleWriteResponse.ResponseTypes.Success Then
+                    If elements(i).Type = SingleWriteResponse.SingleWriteResponseType.Success Then
                         Logger.WriteInfo(testoLog("Variable: " & .Name & " - Write Successful."), True)
                     Else
                         Logger.WriteError(testoLog("Variable: " & .Name & " - Error: " & elements(i).DataAccessError.ToString()), True)
@@ -3141,7 +3141,7 @@ Public Class Connessione
                 Case MessageDefinitions.ProgrammingCmd
                     ' A P0 reply carries the key that the P2 login of A1700 and Cewe meters uses
                     ' together with the password.
-                    If msg.Command = CommandIdentifiers.P AndAlso msg.CommandType = "0" AndAlso msg.DataSets.Count > 0 Then
+                    If msg.Command = Command.Password AndAlso msg.CommandType = "0" AndAlso msg.DataSets.Count > 0 Then
                         Try
                             disp.PasswordKey = msg.DataSets(0).StringValues(0)
                         Catch ex As Exception

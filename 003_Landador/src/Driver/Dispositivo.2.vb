@@ -235,7 +235,7 @@ Partial Public Class Dispositivo
             Dim ARN As ActionResponseNormal = CType(AR.Value, ActionResponseNormal)
             If(ARN.Result.Elements.Count = 1) then
                 Dim SAR as SingleActionResponse = ARN.Result.Elements(0)
-                if((CType(SAR.Result.Value,ActionResultEnum)) = ActionResultEnum.success) then ' verify if accepted
+                if((CType(SAR.Result.Value,ActionResult.ActionResultValues)) = ActionResult.ActionResultValues.Success) then ' verify if accepted
                     Dim ActionResponseResult As Byte() = CType(SAR.ReturnParameters.Value, OctetString).Value
                     ' Encoding.ASCII turns any non-ASCII character of AuthenticationValue into
                     ' '?', so such passwords produce a different key.
@@ -271,7 +271,7 @@ Partial Public Class Dispositivo
                 Dim association As New AssociationLN()
                 .MethodDescriptor = association.ActionReplyToHlsAuthentication()
 
-                Dim dm_out As New Data()
+                Dim dm_out As New Cosem.Data()
                 Dim os As New OctetString()
 
                 Dim key As Byte() = System.Text.Encoding.ASCII.GetBytes(AuthenticationValue)
@@ -292,7 +292,7 @@ Partial Public Class Dispositivo
     ''' Success needs exactly one element with result success; any other count is False.
     ''' </summary>
     Friend Function IsOKAuthenticationWriteResponse(ByVal WR As WriteResponse) As Boolean
-        If (WR.Elements.Count = 1 AndAlso DirectCast(WR.Elements(0).Type, DataAccessResultEnum) = DataAccessResultEnum.success) Then
+        If (WR.Elements.Count = 1 AndAlso CType(WR.Elements(0).Type, DataAccessResult.DataAccessResultValues) = DataAccessResult.DataAccessResultValues.Success) Then
             Return True
         Else
             Return False
@@ -518,7 +518,7 @@ Partial Public Class Dispositivo
     Public ReadOnly Property MeterConfig As MeterConfig
         Get
             ' Looked up on every access, so it follows the current MeterType.
-            Return LandadorApplication.MetersConfig.Meters(mMeterType)
+            Return LandadorApplication.MetersConfig.GetMeterConfig(mMeterType)
         End Get
     End Property
     Public ReadOnly Property IsA1700() As Boolean

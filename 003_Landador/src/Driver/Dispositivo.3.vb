@@ -287,7 +287,7 @@ Partial Public Class Dispositivo
 #End Region
 
 #Region "PROFILI"
-    Friend Function ReadProfileSAD(pg As cosem.ProfGeneric) As cosem.SelectiveAccessDescriptor
+    Friend Function ReadProfileSAD(pg As CosemIC.ProfGeneric) As cosem.SelectiveAccessDescriptor
         checkLicenza()
         Dim sad As New cosem.SelectiveAccessDescriptor With {.AccessSelector = New cosem.TypeUnsigned8}
 
@@ -330,7 +330,7 @@ Partial Public Class Dispositivo
         Return sad
     End Function
     'ONLY FOR HOT DLMS PROFILE DOWNLOAD, OTHER PART ARE DISABLED
-    Friend Function ReadProfileSAD2(pg As cosem.ProfGeneric, stepProfileDateFrom As Date, stepProfileDateTo As Date) As cosem.SelectiveAccessDescriptor
+    Friend Function ReadProfileSAD2(pg As CosemIC.ProfGeneric, stepProfileDateFrom As Date, stepProfileDateTo As Date) As cosem.SelectiveAccessDescriptor
         Dim sad As New cosem.SelectiveAccessDescriptor With {.AccessSelector = New cosem.TypeUnsigned8}
         sad.AccessSelector.Value = 1 'range selector
         Dim p2 As New cosem.RangeDescriptor
@@ -350,7 +350,7 @@ Partial Public Class Dispositivo
 
         Return sad
     End Function
-    Friend Function ReadProfileSAD_ByEntry(pg As cosem.ProfGeneric, num As Integer) As cosem.SelectiveAccessDescriptor
+    Friend Function ReadProfileSAD_ByEntry(pg As CosemIC.ProfGeneric, num As Integer) As cosem.SelectiveAccessDescriptor
         checkLicenza()
         Dim sad As New cosem.SelectiveAccessDescriptor With {.AccessSelector = New cosem.TypeUnsigned8}
         sad.AccessSelector.Value = 2 'entry selector
@@ -370,7 +370,7 @@ Partial Public Class Dispositivo
         If pg Is Nothing Then
             Throw New Exception(Landador.Risorse.TestiApp.UnknownGenericProfile & tmp)
         End If
-        pa.VariableName = pg.GetAttribute(2)
+        pa.VariableName = pg(2)
 
         If CBool(mVariableProfileIsEntry.Value) Then
             pa.Selector = cosem.ParametrisedAccess.AccessSelectorType.Entry
@@ -417,7 +417,7 @@ Partial Public Class Dispositivo
         If pg Is Nothing Then
             Throw New Exception(Landador.Risorse.TestiApp.UnknownGenericProfile & tmp)
         End If
-        pa.VariableName = pg.GetAttribute(2)
+        pa.VariableName = pg(2)
         pa.Selector = cosem.ParametrisedAccess.AccessSelectorType.Range
         Dim sap2 As New cosem.RangeDescriptor With {.RestrictingObject = pg.CaptureObjects(0)}
         Dim ctDate As New cosem.TypeDateTime() With {.Value = stepProfileDateFrom}
@@ -434,7 +434,7 @@ Partial Public Class Dispositivo
         Return list
     End Function
 
-    Friend Function ReadProfileVAS_ByEntry(pg As cosem.ProfGeneric, num As Integer) As List(Of cosem.VariableAccessSpecification)
+    Friend Function ReadProfileVAS_ByEntry(pg As CosemIC.ProfGeneric, num As Integer) As List(Of cosem.VariableAccessSpecification)
         checkLicenza()
         Dim list As New List(Of cosem.VariableAccessSpecification)
         Dim vas As New cosem.VariableAccessSpecification

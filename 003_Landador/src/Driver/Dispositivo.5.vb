@@ -64,7 +64,7 @@ Partial Public Class Dispositivo
 
             dataStr = String.Empty
 
-            If dateTimeTmp <> Anno2000 OrElse sequence.Elements(0).Type <> Cosem.DataType.NullData Then
+            If dateTimeTmp <> Anno2000 OrElse sequence.Elements(0).Type <> Cosem.Data.DataType.NullData Then
 
                 profileRow = New LoadProfileRow(Me)
 
@@ -208,7 +208,7 @@ update_datastr:
                 Dim sequence As Cosem.SequenceStructure = dataSequence.Elements(i).Value
 
 
-                If dateTimeTmp <> Anno2000 OrElse sequence.Elements(0).Type <> Cosem.DataType.NullData Then
+                If dateTimeTmp <> Anno2000 OrElse sequence.Elements(0).Type <> Cosem.Data.DataType.NullData Then
 
                     For j As Integer = 0 To Math.Min(sequence.Elements.Count, profileGeneric.CaptureObjects.Count) - 1
                         dataValueString = String.Empty
@@ -296,7 +296,7 @@ update_datastr:
                 Dim sequence As Cosem.SequenceStructure = dataSequence.Elements(i).Value
 
 
-                If dateTimeTmp <> Anno2000 OrElse sequence.Elements(0).Type <> Cosem.DataType.NullData Then
+                If dateTimeTmp <> Anno2000 OrElse sequence.Elements(0).Type <> Cosem.Data.DataType.NullData Then
 
                     For j As Integer = 0 To Math.Min(sequence.Elements.Count, profileGeneric.CaptureObjects.Count) - 1
                         dataValueString = String.Empty
@@ -386,7 +386,7 @@ update_datastr:
                 Dim sequence As Cosem.SequenceStructure = dataSequence.Elements(i).Value
 
 
-                If dateTimeTmp <> Anno2000 OrElse sequence.Elements(0).Type <> Cosem.DataType.NullData Then
+                If dateTimeTmp <> Anno2000 OrElse sequence.Elements(0).Type <> Cosem.Data.DataType.NullData Then
 
                     For j As Integer = 0 To Math.Min(sequence.Elements.Count, profileGeneric.CaptureObjects.Count) - 1
                         dataValueString = String.Empty

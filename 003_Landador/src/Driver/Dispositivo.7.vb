@@ -581,13 +581,13 @@ Partial Public Class Dispositivo
         Dim classId As UShort = captureObject.ClassID
 
         Select Case classId
-            Case CosemClass.Data
+            Case CosemIC.ClassID.Data
                 Select Case captureObject.AttributeIndex
                     Case Else    ' value
                         Return getAttributeValue(element, captureObject)
                 End Select
 
-            Case CosemClass.Register
+            Case CosemIC.ClassID.Register
                 Select Case captureObject.AttributeIndex
                     Case 3    ' scaler_unit
                         Return getAttributeScalerUnit(element)
@@ -595,7 +595,7 @@ Partial Public Class Dispositivo
                         Return getAttributeValue(element, captureObject)
                 End Select
 
-            Case CosemClass.ExtendedRegister
+            Case CosemIC.ClassID.ExtendedRegister
                 Select Case captureObject.AttributeIndex
                     Case 3    ' scaler_unit
                         Return getAttributeScalerUnit(element)
@@ -607,7 +607,7 @@ Partial Public Class Dispositivo
                         Return getAttributeValue(element, captureObject)
                 End Select
 
-            Case CosemClass.DemandRegister
+            Case CosemIC.ClassID.DemandRegister
                 Select Case captureObject.AttributeIndex
                     Case 3    ' LastAverageValue
                         Return getAttributeValue(element, captureObject)

@@ -62,21 +62,21 @@ Partial Public Class Dispositivo
 
     'Parametri di comunicazione Protocollo Iec62056_21
 
-    Private ReadOnly mObjectList As ObjectList
-    Private ReadOnly mGenericProfileList As ProfileGenericList
+    Private ReadOnly mObjectList As New ObjectList
+    Private ReadOnly mGenericProfileList As New ProfileGenericList(Me)
 
     Private mIecWriteCommandW1 As Boolean
 
 
-    Private ReadOnly mVariabili As Variabili
+    Private ReadOnly mVariabili As New Variabili(Me)
 
     Private mOnline As Boolean
     Private mStato As StatoEnum
     Private mParent As Connessione
 
-    Private WithEvents mTmrPresenza As System.Timers.Timer
-    Private WithEvents mTmrPresenzaVar As System.Timers.Timer
-    Private WithEvents tmrWait As System.Timers.Timer
+    Private WithEvents mTmrPresenza As New System.Timers.Timer
+    Private WithEvents mTmrPresenzaVar As New System.Timers.Timer
+    Private WithEvents tmrWait As New System.Timers.Timer
 
     Private mVariableRefresh As VarInternal
     Private mVariableActive As VarInternal
@@ -134,7 +134,7 @@ Partial Public Class Dispositivo
     ''' the same number as a literal.
     ''' </summary>
     Public Const MAX_DOWNLOAD_DLMS_PROFILES As Integer = 4
-    Private ReadOnly mDownloadDlmsProfiles As List(Of DownloadProfile)
+    Private ReadOnly mDownloadDlmsProfiles As New List(Of DownloadProfile)
 
     Private mReadoutNumber As Integer
 

@@ -100,6 +100,7 @@ Public Class Project
 
 	Public Sub New()
 		MyBase.New(False)
+		File = NO_NAME
 	End Sub
 
 	Public Sub New(ByVal file As String)
@@ -154,7 +155,7 @@ Public Class Project
 	'Modbus Slave
 	Dim WithEvents mSlaves As New Landador.Modbus.ModbusSlaves
 
-	Public ReadOnly Property Slaves() As ModbusSlaves
+	Public ReadOnly Property Slaves() As ModbusSlaves Implements IModbusSlaveProject.Slaves
 		Get
 			Return mSlaves
 		End Get
@@ -248,14 +249,14 @@ Public Class Project
 		Return Nothing
 	End Function
 
-	Private Sub mSlaves_Log(ByVal sender As Object, ByVal e As Landador.Log.LogEventArgs) Handles mSlaves.Log
-		LandadorApplication.Logger.Write(e.Message, e.Type, True)
+	Private Sub mSlaves_Log(ByVal sender As Object, ByVal e As Landador.McLog.LogEventArgs) Handles mSlaves.Log
+		modMain.LandadorApplication.Logger.Write(e.Message, e.Type, True)
 	End Sub
 
 	Private Sub mSlaves_ConnectedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mSlaves.ConnectedChanged
 		Dim slave As Modbus.ModbusSlave = CType(sender, Modbus.ModbusSlave)
 		Dim st As String = If(slave.IsConnected, TestiApp.connected, TestiApp.disconnected)
-		LandadorApplication.Logger.WriteInfo(FormatWith("Slave {0}: {1}", slave.Name, st), True)
+		modMain.LandadorApplication.Logger.WriteInfo(FormatWith("Slave {0}: {1}", slave.Name, st), True)
 	End Sub
 
 #Region " IDisposable Support "

@@ -446,24 +446,24 @@ Public Class Variabile
 			Else
 
 				' CByte is not guarded here, so a value above 255 throws out of the Value setter.
-				If mElement.DataType = Data.DataType.TypeEnum Then
+				If mElement.DataType = Cosem.Data.DataType.TypeEnum Then
 					mValue = CByte(sval)
 					Return
 				End If
 
-				If mElement.DataType = Data.DataType.BitString Then
+				If mElement.DataType = Cosem.Data.DataType.BitString Then
 					' Stored as Boolean() so that ValoreToString can format it as a bit list.
 					Dim listabool As List(Of Boolean) = CType(sval, List(Of Boolean))
 					mValue = listabool.ToArray
 					Return
 				End If
 
-				If mElement.DataType = Data.DataType.SequenceStructure Then
+				If mElement.DataType = Cosem.Data.DataType.SequenceStructure Then
 					mValue = sval
 					Return
 				End If
 
-				If mElement.DataType = Data.DataType.SequenceArray Then
+				If mElement.DataType = Cosem.Data.DataType.SequenceArray Then
 					Dim sExpression As String = Me.getExpression
 					If sExpression.IsNotEmptyOrWhiteSpace Then
 						Try
@@ -493,7 +493,7 @@ Public Class Variabile
 				' The raw bytes are decoded according to the configured type. A buffer shorter
 				' than a branch needs falls through to the generic conversion below. Only the
 				' branches that decode a value here skip scaling.
-				If mElement.DataType = Data.DataType.OctetString AndAlso sval.GetType Is GetType(Byte()) Then
+				If mElement.DataType = Cosem.Data.DataType.OctetString AndAlso sval.GetType Is GetType(Byte()) Then
 					Dim bList As New List(Of Byte)
 					bList.AddRange(CType(sval, Byte()))
 					Try
@@ -755,37 +755,37 @@ tryScalingLable:
 		' writes keep the plain .NET value.
 		If Not mParent.IsProtocolIEC Then
 			Select Case mElement.DataType
-				Case Data.DataType.TypeBoolean
+				Case Cosem.Data.DataType.TypeBoolean
 					mValueToWrite = New TypeBoolean(CBool(mValueToWrite))
-				Case Data.DataType.TypeInteger8
+				Case Cosem.Data.DataType.TypeInteger8
 					mValueToWrite = New TypeInteger8(CSByte(mValueToWrite))
-				Case Data.DataType.TypeInteger16
+				Case Cosem.Data.DataType.TypeInteger16
 					mValueToWrite = New TypeInteger16(CShort(mValueToWrite))
-				Case Data.DataType.TypeInteger32
+				Case Cosem.Data.DataType.TypeInteger32
 					mValueToWrite = New TypeInteger32(CInt(mValueToWrite))
-				Case Data.DataType.TypeInteger64
+				Case Cosem.Data.DataType.TypeInteger64
 					mValueToWrite = New TypeInteger64(CLng(mValueToWrite))
-				Case Data.DataType.TypeUnsigned8
+				Case Cosem.Data.DataType.TypeUnsigned8
 					mValueToWrite = New TypeUnsigned8(CByte(newV))
-				Case Data.DataType.TypeUnsigned16
+				Case Cosem.Data.DataType.TypeUnsigned16
 					mValueToWrite = New TypeUnsigned16(CUShort(newV))
-				Case Data.DataType.TypeUnsigned32
+				Case Cosem.Data.DataType.TypeUnsigned32
 					mValueToWrite = New TypeUnsigned32(CUInt(newV))
-				Case Data.DataType.TypeUnsigned64
+				Case Cosem.Data.DataType.TypeUnsigned64
 					mValueToWrite = New TypeUnsigned64(CULng(newV))
-				Case Data.DataType.TypeFloat32
+				Case Cosem.Data.DataType.TypeFloat32
 					mValueToWrite = New TypeFloat32(CSng(newV))
-				Case Data.DataType.TypeFloat64
+				Case Cosem.Data.DataType.TypeFloat64
 					mValueToWrite = New TypeFloat64(CDbl(newV))
-				Case Data.DataType.TypeDateTime
+				Case Cosem.Data.DataType.TypeDateTime
 					mValueToWrite = New TypeDateTime(CDate(newV))
-				Case Data.DataType.TypeDate
+				Case Cosem.Data.DataType.TypeDate
 					mValueToWrite = New TypeDate(CDate(newV))
-				Case Data.DataType.TypeTime
+				Case Cosem.Data.DataType.TypeTime
 					mValueToWrite = New TypeTime(CDate(newV))
-				Case Data.DataType.TypeEnum
+				Case Cosem.Data.DataType.TypeEnum
 					mValueToWrite = New TypeUnsigned8(CByte(mValueToWrite))
-				Case Data.DataType.BitString
+				Case Cosem.Data.DataType.BitString
 					If TypeOf (mValueToWrite) Is Boolean() Then
 						Dim temp As Boolean() = CType(mValueToWrite, Boolean())
 						Dim tempList As New List(Of Boolean)
@@ -795,7 +795,7 @@ tryScalingLable:
 					End If
 				' Dates and times held in an octet string are encoded to their byte form. A failed
 				' cast of mValueToWrite makes the write fail.
-				Case Data.DataType.OctetString
+				Case Cosem.Data.DataType.OctetString
 					Dim os As New OctetString
 					Try
 						Select Case mTipoDati

@@ -45,7 +45,7 @@ Class NodoConnessione
         ' Name is the key for keyed lookups in the tree, so it is kept equal to the shown text,
         ' here and in UpdateName.
         Me.Name = conn.Name
-        Me.mConn.Target = LandadorApplication.FormMain
+        Me.mConn.Target = modMain.LandadorApplication.FormMain
     End Sub
 #End Region
 
@@ -79,7 +79,7 @@ Class NodoConnessione
         ImageKey = StatusKey
         SelectedImageKey = StatusKey
         If Me.IsSelected Then
-            LandadorApplication.FormMain.bsDispositivo.ResetBindings(False)
+            modMain.LandadorApplication.FormMain.bsDispositivo.ResetBindings(False)
         End If
     End Sub
 
@@ -88,7 +88,7 @@ Class NodoConnessione
     End Sub
 
     Private Sub mConn_PerformAction(ByVal sender As Object, ByVal e As DeviceEventArgs) Handles mConn.PerformAction
-        LandadorApplication.FormMain.StatusForm.Close()
+        modMain.LandadorApplication.FormMain.StatusForm.Close()
     End Sub
 
 #End Region

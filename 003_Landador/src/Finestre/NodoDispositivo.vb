@@ -44,7 +44,7 @@ Class NodoDispositivo
         Me.mDisp = disp
         Me.Text = disp.Name
         Me.Name = disp.Name
-        Me.mDisp.Target = LandadorApplication.FormMain
+        Me.mDisp.Target = modMain.LandadorApplication.FormMain
     End Sub
 #End Region
 
@@ -95,12 +95,12 @@ Class NodoDispositivo
         SelectedImageKey = StatusKey
         ' The refresh runs when the parent connection node is selected, not this node.
         If Parent.IsSelected Then
-            LandadorApplication.FormMain.bsDispositivo.ResetBindings(False)
+            modMain.LandadorApplication.FormMain.bsDispositivo.ResetBindings(False)
         End If
     End Sub
 
     Private Sub mDisp_VarChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mDisp.VarChanged
-        LandadorApplication.FormMain.VariablesUpdate(Me)
+        modMain.LandadorApplication.FormMain.VariablesUpdate(Me)
     End Sub
 
     Private Sub mDisp_ObjectListReaded(ByVal sender As Object, ByVal total As Integer, ByVal current As Integer, ByVal isObjectList As Boolean) Handles mDisp.ObjectListReaded
@@ -108,7 +108,7 @@ Class NodoDispositivo
         ' name.
         Dim mDisp As Dispositivo = CType(sender, Dispositivo)
         If isObjectList Then
-            With LandadorApplication.FormMain.StatusForm
+            With modMain.LandadorApplication.FormMain.StatusForm
                 .Options = Landador.Background.WindowOptions.ToInfinity
                 ' Integer division rounds down, so 3 of 8 objects gives 37 percent. total must not
                 ' be zero here.
@@ -118,7 +118,7 @@ Class NodoDispositivo
         Else
             ' current is counted from 1. Element current - 1 of the connection's ElementsToRead
             ' supplies the logical name.
-            LandadorApplication.FormMain.StatusForm.Text = Risorse.TestiApp.ReadFromDevice.FormatWith("Object List Value") & mDisp.Connessione.ElementsToRead(current - 1).LogicalName.ToString
+            modMain.LandadorApplication.FormMain.StatusForm.Text = Risorse.TestiApp.ReadFromDevice.FormatWith("Object List Value") & mDisp.Connessione.ElementsToRead(current - 1).LogicalName.ToString
         End If
     End Sub
 #End Region

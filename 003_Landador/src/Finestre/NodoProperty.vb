@@ -42,7 +42,7 @@ Class NodoProperty
         Me.mDisp = disp
         Me.Text = "Property"
         Me.Name = Me.Text
-        Me.mDisp.Target = LandadorApplication.FormMain
+        Me.mDisp.Target = modMain.LandadorApplication.FormMain
 
         ' The node starts with the disconnected icon, whatever the device status is at
         ' construction.
@@ -102,7 +102,7 @@ Class NodoProperty
         SelectedImageKey = StatusKey
         ' The bindings are refreshed only while the parent node is selected.
         If Parent.IsSelected Then
-            LandadorApplication.FormMain.bsDispositivo.ResetBindings(False)
+            modMain.LandadorApplication.FormMain.bsDispositivo.ResetBindings(False)
         End If
     End Sub
 #End Region

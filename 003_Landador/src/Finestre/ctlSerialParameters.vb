@@ -70,7 +70,7 @@ Public Class ctlSerialParameters
         ' Load serial baudrate from configuration
         MyBase.New()
         Me.InitializeComponent()
-        Dim Config As Risorse.Configuration = LandadorApplication.Config
+        Dim Config As Risorse.Configuration = modMain.LandadorApplication.Config
         ' InitializeComponent must run first, because it creates the combo boxes that are filled
         ' here.
         ControlUtils.LoadComboBox(Me.cmbBaudrate, Config.Baudrate)

@@ -20,7 +20,7 @@ Partial Friend Class frmDispositivi
 
    Private mEP As ErrorProvider = New ErrorProvider
    Private mTask As DeviceTask = DeviceTask.None
-   Private mConformance As Conformance = New Conformance(24)
+   Private mConformance As Driver.Cosem.Conformance = New Driver.Cosem.Conformance(24)
 
    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
       If disposing Then
@@ -111,8 +111,8 @@ Partial Friend Class frmDispositivi
       mCtlDDP = GetControlList(Of ctlDownloadDlmsProfile)(tpProfileDLMS, CtlDownloadDlmsProfile0)
       ' The order matters: cancella selects index 0, which is IEC.
       With cmbProtocol.Items
-         .Add(ProtocolType.IEC.ToString())
-         .Add(ProtocolType.DLMS.ToString())
+         .Add(Driver.ProtocolType.IEC.ToString())
+         .Add(Driver.ProtocolType.DLMS.ToString())
       End With
       Dim cfg As Risorse.Configuration = mLandadorApplication.Config
       SetDataSourceCombo(cmbHdlcAddressSize, cfg.AddressSize)
@@ -268,7 +268,7 @@ Partial Friend Class frmDispositivi
       cmbAuthentication.SelectedIndex = 0
 
       txtAuthenticationValue.Text = "12345678"
-      mConformance.SetDefaultValue(ReferencingType.SN)
+      mConformance.SetDefaultValue(Driver.Cosem.ReferencingType.SN)
       chkResponseOnSetMode.Checked = False
 
       cmbProtocol.SelectedIndex = 0

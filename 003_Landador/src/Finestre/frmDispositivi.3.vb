@@ -44,7 +44,7 @@ Partial Friend Class frmDispositivi
 
             ' Security is forced to None only when authentication is None. Any other
             ' authentication leaves the device's current Security unchanged.
-            If .Authentication = AuthenticationType.None Then
+            If .Authentication = AuthenticationType.NO_SECURITY Then
                 ' se non c'è autenticazione posso dire anche che la security è None
                 .Security = Landador.Driver.Cosem.Security.None
             End If

@@ -647,8 +647,8 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub startConnection(ByVal task As Connessione.TaskType)
-        ' Starting is skipped while simulation is checked, unless the task is Empty.
-        If msStrumentiSimulation.Checked = False OrElse task = task.Empty Then
+        ' Starting is skipped while simulation is checked, unless the task is Polling.
+        If msStrumentiSimulation.Checked = False OrElse task = Connessione.TaskType.Polling Then
 
             If mLandadorApplication.Progetto.Connessioni.Count > 0 Then
 

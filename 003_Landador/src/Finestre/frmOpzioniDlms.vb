@@ -91,7 +91,7 @@ Friend Class frmOpzioniDlms
         mListOfChk(6).Enabled = False
         mListOfChk(7).Enabled = False
 
-        If mReferencing = ReferencingType.ShortName Then
+        If mReferencing = ReferencingType.SN Then
             mListOfChk(8).Enabled = False
             mListOfChk(9).Enabled = False
             mListOfChk(10).Enabled = False

@@ -32,7 +32,7 @@ Namespace Licensing
 
 		Private Shared ReadOnly Property ServerAddress As String
 			Get
-				Dim address = Configuration.ConfigurationManager.AppSettings("LicenseServer")
+				Dim address = System.Configuration.ConfigurationManager.AppSettings("LicenseServer")
 				Return If(String.IsNullOrEmpty(address), "http://127.0.0.1:8524/check", address)
 			End Get
 		End Property

@@ -93,11 +93,12 @@ Public Class DlmsMap
         Return mItem.Value
     End Function
     Public Overrides Function GetQuality() As Communication.Quality
+        If isVarInternal() Then Return Communication.Quality.Valid
         Dim reg = DirectCast(mItem, Variabile)
         If reg.Dispositivo.Status = StatoEnum.Errore OrElse reg.Status = StatoEnum.Errore Then
-            Return Quality.NotValid
+            Return Communication.Quality.NotValid
         End If
-        Return Quality.Valid
+        Return Communication.Quality.Valid
     End Function
     Private Function isVarInternal() As Boolean
         Return TypeOf mItem Is VarInternal

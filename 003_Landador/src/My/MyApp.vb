@@ -14,9 +14,9 @@ Namespace My
 		End Sub
 
 		Protected Overrides Sub OnCreateMainForm()
-			LandadorApplication.Init(False, False)
-			Dim form As New Finestre.frmMain(LandadorApplication)
-			LandadorApplication.FormMain = form
+			modMain.LandadorApplication.Init(False, False)
+			Dim form As New Finestre.frmMain(modMain.LandadorApplication)
+			modMain.LandadorApplication.FormMain = form
 			MainForm = form
 		End Sub
 

@@ -394,7 +394,7 @@ Namespace Driver.Cosem
                     ' The length covers everything after the PDU tag and this byte. For example,
                     ' 40 bytes in total give a length of 38. It is a single byte, so a body over
                     ' 255 bytes does not fit the Byte conversion.
-                    Bytes(1) = Bytes.Count - 2
+                    Bytes.Item(1) = Bytes.Count - 2
                 End With
 
             End Get

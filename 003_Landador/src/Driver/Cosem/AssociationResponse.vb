@@ -243,7 +243,7 @@ Namespace Driver.Cosem
                                     l.AddRange(mGloPdu.ValueDecrypted)
                                     l.RemoveAt(0)
                                     Me.mInitiateResponse = New InitiateResponse(l)
-                                ElseIf mGloPdu.ValueDecrypted(0) = PduType.ConfimedServiceError Then
+                                ElseIf mGloPdu.ValueDecrypted(0) = PduType.ConfirmedServiceError Then
                                     Dim l As New List(Of Byte)
                                     l.AddRange(mGloPdu.ValueDecrypted)
                                     l.RemoveAt(0)
@@ -346,7 +346,7 @@ Namespace Driver.Cosem
                     ' The length covers everything after the first two bytes. For example, 30
                     ' bytes in total give a length of 28. It is a single byte, so a body over 255
                     ' bytes does not fit the Byte conversion.
-                    Bytes(1) = Bytes.Count - 2
+                    Bytes.Item(1) = Bytes.Count - 2
                 End With
             End Get
         End Property

@@ -37,7 +37,7 @@ Public Class CaptureObject
         End Get
         Set(ByVal value As String)
             mLogicalName.FromStringDec(value)
-            mDescription = LandadorApplication.ConfigObis.ObisCodes.GetObisDescription(mLogicalName)
+            mDescription = modMain.LandadorApplication.ConfigObis.ObisCodes.GetObisDescription(mLogicalName)
         End Set
     End Property
     ''' <summary>
@@ -54,7 +54,7 @@ Public Class CaptureObject
         End Get
         Set(ByVal value As OctetString)
             mLogicalName = value
-            mDescription = LandadorApplication.ConfigObis.ObisCodes.GetObisDescription(mLogicalName)
+            mDescription = modMain.LandadorApplication.ConfigObis.ObisCodes.GetObisDescription(mLogicalName)
         End Set
     End Property
     ' Attribute Index
@@ -104,7 +104,7 @@ Public Class CaptureObject
             Dim result As String
             ' Falls back to the numeric attribute index when the configuration has no row for this
             ' class and attribute.
-            Dim dr = LandadorApplication.Config.AttributesValue.FindByClassIDAttributeID(mClassID, mAttributeIndex)
+            Dim dr = modMain.LandadorApplication.Config.AttributesValue.FindByClassIDAttributeID(mClassID, mAttributeIndex)
             If dr Is Nothing Then
                 result = mAttributeIndex.ToString
             Else
@@ -149,7 +149,7 @@ Public Class CaptureObject
             End If
             If seq.Elements(1).Type = Data.DataType.OctetString Then
                 mLogicalName.Value = CType(seq.Elements(1).Value, OctetString).Value
-                mDescription = LandadorApplication.ConfigObis.ObisCodes.GetObisDescription(mLogicalName)
+                mDescription = modMain.LandadorApplication.ConfigObis.ObisCodes.GetObisDescription(mLogicalName)
             Else
                 Throw New PduException(Me, TestiApp.BadElementDataType.FormatWith(2, seq.Elements(1).Type.ToString))
             End If
@@ -220,7 +220,7 @@ Public Class CaptureObject
     Private Sub calculateSubObjects()
         mSubObjects.Clear()
         If Me.AttributeIndex = 0 Then
-            For Each a As Integer In LandadorApplication.Config.GetClassAttributes(Me.ClassID)
+            For Each a As Integer In modMain.LandadorApplication.Config.GetClassAttributes(Me.ClassID)
                 ' Attribute 0 stands for the whole object; entries of 0 or below are skipped so
                 ' that no sub-object stands for the whole object again.
                 If a > 0 Then

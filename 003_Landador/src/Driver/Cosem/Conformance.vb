@@ -57,7 +57,7 @@ Public Class Conformance
         For i As Integer = 0 To mBits.Count - 1
             mBits.Item(i) = False
         Next
-        If referencing = ReferencingType.LogicalNameReferencing Then
+        If referencing = ReferencingType.SN Then
             mBits.Item(3) = True    ' Read
             mBits.Item(4) = True    ' Write
             mBits.Item(18) = True   ' Parametrized Access

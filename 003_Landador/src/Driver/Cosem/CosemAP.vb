@@ -636,7 +636,13 @@ Friend Class CosemAP
                         Case Else
                             throwCosemException("Bad last command!")
                     End Select 'mLastCommand
-                ' Frames that arrive in Idle or while a release is pending are only logged above.
+                Case CosemState.AssociationReleasePendig
+                    If TypeOf PDUReceived Is ReleaseResponse Then
+                        mLastCommand = Commands.None
+                        State = CosemState.Idle
+                        OnReleaseCon()
+                    End If
+                ' Frames that arrive in Idle are only logged above.
                 Case Else
             End Select 'state
         Catch ce As CosemException

@@ -177,6 +177,8 @@ Namespace Driver.Cosem
 					getTypeFromSubPduType = DataType.TypeDateTime
 				Case SubPduType.TypeDate
 					getTypeFromSubPduType = DataType.TypeDate
+				Case SubPduType.TypeTime
+					getTypeFromSubPduType = DataType.TypeTime
 				Case SubPduType.DontCare
 					getTypeFromSubPduType = DataType.DontCare
 

@@ -25,7 +25,7 @@ Namespace Driver.Cosem
                 mLogicalName = value
                 ' Description is looked up only when this setter runs. The byte constructor
                 ' assigns the field directly, so Description stays empty until LogicalName is set.
-                mDescription = LandadorApplication.ConfigObis.ObisCodes.GetObisDescription(mLogicalName)
+                mDescription = modMain.LandadorApplication.ConfigObis.ObisCodes.GetObisDescription(mLogicalName)
             End Set
         End Property
 
@@ -185,7 +185,7 @@ Namespace Driver.Cosem
                 ' Only class IDs defined in the ClassID enum are looked up in the configuration.
                 ' Any other value is shown as its raw number.
                 If [Enum].IsDefined(GetType(CosemIC.ClassID), mClassID) Then
-                    Return LandadorApplication.Config.ClassID.FindByID(mClassID).Desc
+                    Return modMain.LandadorApplication.Config.ClassID.FindByID(mClassID).Desc
                 Else
                     Return mClassID.ToString
                 End If
@@ -198,7 +198,7 @@ Namespace Driver.Cosem
             End Get
             Set(ByVal value As OctetString)
                 mLogicalName = value
-                mDescription = LandadorApplication.ConfigObis.ObisCodes.GetObisDescription(mLogicalName)
+                mDescription = modMain.LandadorApplication.ConfigObis.ObisCodes.GetObisDescription(mLogicalName)
             End Set
         End Property
 
@@ -216,7 +216,7 @@ Namespace Driver.Cosem
                 Dim av As AttributesValueRow
                 ' When the configuration has no row for this class and attribute pair, the numeric
                 ' index is shown instead.
-                av = LandadorApplication.Config.AttributesValue.FindByClassIDAttributeID(mClassID, mAttributeIndex)
+                av = modMain.LandadorApplication.Config.AttributesValue.FindByClassIDAttributeID(mClassID, mAttributeIndex)
                 If av Is Nothing Then
                     Return mAttributeIndex.ToString
                 Else
@@ -268,7 +268,7 @@ Namespace Driver.Cosem
                         ' Only the value is taken into the existing OctetString; the parsed
                         ' element object is not kept.
                         mLogicalName.Value = DirectCast(.Elements(1).Value, OctetString).Value
-                        mDescription = LandadorApplication.ConfigObis.ObisCodes.GetObisDescription(mLogicalName)
+                        mDescription = modMain.LandadorApplication.ConfigObis.ObisCodes.GetObisDescription(mLogicalName)
                     Else
                         Throw New PduException(Me, TestiApp.BadElementDataType.FormatWith(2, .Elements(1).Type.ToString))
                     End If

@@ -19,7 +19,7 @@ Namespace Driver.CosemIC
     Sub New(ss As SequenceStructure)
       Me.New()
       Dim sa As SequenceArray = CType(ss.Elements(0).Value, SequenceArray)
-      For Each sdu As Data In sa.Elements
+      For Each sdu As Cosem.Data In sa.Elements
         Dim sdu_ss As SequenceStructure = CType(sdu.Value, SequenceStructure)
         Dim am As AccessMode = CType(CType(sdu_ss.Elements(1).Value, TypeEnum).Value, AccessMode)
         Dim ara As New AttributeAccess(CType(sdu_ss.Elements(0).Value, TypeInteger8).Value, am)

@@ -39,7 +39,7 @@ Public MustInherit Class BaseIC
         End Get
         Set(ByVal value As String)
             mLogicalName.FromStringDec(value)
-            mDescription = LandadorApplication.ConfigObis.ObisCodes.GetObisDescription(mLogicalName)
+            mDescription = modMain.LandadorApplication.ConfigObis.ObisCodes.GetObisDescription(mLogicalName)
         End Set
     End Property
 
@@ -57,7 +57,7 @@ Public MustInherit Class BaseIC
         End Get
         Set(ByVal value As OctetString)
             mLogicalName = value
-            mDescription = LandadorApplication.ConfigObis.ObisCodes.GetObisDescription(mLogicalName)
+            mDescription = modMain.LandadorApplication.ConfigObis.ObisCodes.GetObisDescription(mLogicalName)
         End Set
     End Property
 
@@ -184,7 +184,7 @@ Public MustInherit Class BaseIC
         Get
             ' Counts the attributes configured for this class ID, not the attributes actually
             ' present in the meter.
-            Return LandadorApplication.Config.GetClassAttributes(CType(mClassID, UShort)).Count
+            Return modMain.LandadorApplication.Config.GetClassAttributes(CType(mClassID, UShort)).Count
         End Get
     End Property
 

@@ -40,12 +40,12 @@ Namespace Driver.CosemIC
     ''' <summary>
     ''' Attributes without a listed type, LogicalName included, give NullData.
     ''' </summary>
-    Public Function GetDataType(attributeID As Integer) As Data.DataType
-      Dim dt As Data.DataType = Data.DataType.NullData
+    Public Function GetDataType(attributeID As Integer) As Cosem.Data.DataType
+      Dim dt As Cosem.Data.DataType = Cosem.Data.DataType.NullData
       Select Case attributeID
-        Case AttributeIDs.OutputState : dt = Data.DataType.TypeBoolean
-        Case AttributeIDs.ControlState : dt = Data.DataType.TypeEnum
-        Case AttributeIDs.ControlMode : dt = Data.DataType.TypeEnum
+        Case AttributeIDs.OutputState : dt = Cosem.Data.DataType.TypeBoolean
+        Case AttributeIDs.ControlState : dt = Cosem.Data.DataType.TypeEnum
+        Case AttributeIDs.ControlMode : dt = Cosem.Data.DataType.TypeEnum
       End Select
       Return dt
     End Function

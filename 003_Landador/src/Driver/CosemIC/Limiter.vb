@@ -227,17 +227,17 @@ Namespace Driver.CosemIC
     ''' Cosem.Data.DataType associati
     ''' </remarks>
     ''' <returns></returns>
-    Public Function GetDataType(attributeID As Integer) As Data.DataType
+    Public Function GetDataType(attributeID As Integer) As Cosem.Data.DataType
       ' Attributes 1, 3, 4 and 5 fall through to NullData, as do unknown numbers.
       Select Case attributeID
-        Case 2 : Return Data.DataType.VisibleString
-        Case 6 : Return Data.DataType.TypeUnsigned32
-        Case 7 : Return Data.DataType.TypeUnsigned32
-        Case 8 : Return Data.DataType.SequenceStructure
-        Case 9 : Return Data.DataType.ArrayUnsigned16
-        Case 10 : Return Data.DataType.TypeBoolean
-        Case 11 : Return Data.DataType.SequenceStructure
-        Case Else : Return Data.DataType.NullData
+        Case 2 : Return Cosem.Data.DataType.VisibleString
+        Case 6 : Return Cosem.Data.DataType.TypeUnsigned32
+        Case 7 : Return Cosem.Data.DataType.TypeUnsigned32
+        Case 8 : Return Cosem.Data.DataType.SequenceStructure
+        Case 9 : Return Cosem.Data.DataType.ArrayUnsigned16
+        Case 10 : Return Cosem.Data.DataType.TypeBoolean
+        Case 11 : Return Cosem.Data.DataType.SequenceStructure
+        Case Else : Return Cosem.Data.DataType.NullData
       End Select
     End Function
 
@@ -298,21 +298,21 @@ Namespace Driver.CosemIC
       ' Only scalar, string and date/time types are accepted. For any other type, such as arrays
       ' or structures, MonitoredElement stays Nothing.
       Select Case element.DataType
-        Case Data.DataType.TypeBoolean, _
-             Data.DataType.TypeInteger32, _
-             Data.DataType.TypeUnsigned32, _
-             Data.DataType.VisibleString, _
-             Data.DataType.TypeInteger8, _
-             Data.DataType.TypeInteger16, _
-             Data.DataType.TypeUnsigned8, _
-             Data.DataType.TypeUnsigned16, _
-             Data.DataType.TypeInteger64, _
-             Data.DataType.TypeUnsigned64, _
-             Data.DataType.TypeFloat32, _
-             Data.DataType.TypeFloat64, _
-             Data.DataType.TypeDateTime, _
-             Data.DataType.TypeDate, _
-             Data.DataType.TypeTime
+        Case Cosem.Data.DataType.TypeBoolean, _
+             Cosem.Data.DataType.TypeInteger32, _
+             Cosem.Data.DataType.TypeUnsigned32, _
+             Cosem.Data.DataType.VisibleString, _
+             Cosem.Data.DataType.TypeInteger8, _
+             Cosem.Data.DataType.TypeInteger16, _
+             Cosem.Data.DataType.TypeUnsigned8, _
+             Cosem.Data.DataType.TypeUnsigned16, _
+             Cosem.Data.DataType.TypeInteger64, _
+             Cosem.Data.DataType.TypeUnsigned64, _
+             Cosem.Data.DataType.TypeFloat32, _
+             Cosem.Data.DataType.TypeFloat64, _
+             Cosem.Data.DataType.TypeDateTime, _
+             Cosem.Data.DataType.TypeDate, _
+             Cosem.Data.DataType.TypeTime
         Case Else
           Exit Sub
       End Select

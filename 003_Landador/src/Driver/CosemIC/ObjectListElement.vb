@@ -116,7 +116,7 @@ Public Class ObjectListElement
             ' Only IDs defined in the ClassID enum are looked up in the configured table; any
             ' other ID shows as its number.
             If [Enum].IsDefined(GetType(CosemIC.ClassID), mClassID) Then
-                Return LandadorApplication.Config.ClassID.FindByID(mClassID).Desc
+                Return modMain.LandadorApplication.Config.ClassID.FindByID(mClassID).Desc
             Else
                 Return mClassID.ToString
             End If
@@ -247,7 +247,7 @@ Public Class ObjectListElement
 
     Public ReadOnly Property DataTypeToString() As String
         Get
-            Return LandadorApplication.Config.DlmsDataType.FindByID(CByte(mDataType)).Desc
+            Return modMain.LandadorApplication.Config.DlmsDataType.FindByID(CByte(mDataType)).Desc
         End Get
     End Property
 
@@ -297,7 +297,7 @@ Public Class ObjectListElement
                 Case Units.NotDefined, Units.Count, Units.Unitless
                     Return String.Empty
                 Case Else
-                    Return LandadorApplication.Config.UnitValue.FindByID(CByte(mUnit)).UdM
+                    Return modMain.LandadorApplication.Config.UnitValue.FindByID(CByte(mUnit)).UdM
             End Select
         End Get
     End Property
@@ -355,7 +355,7 @@ Public Class ObjectListElement
             Try
                 setOleValue()
             Catch ex As Exception
-                LandadorApplication.Logger.WriteException(ex.ToString, True)
+                modMain.LandadorApplication.Logger.WriteException(ex.ToString, True)
             End Try
         End Set
     End Property
@@ -364,7 +364,7 @@ Public Class ObjectListElement
         Get
             ' Falls back to the number when the configuration has no name for this class and
             ' attribute.
-            Dim drv As Risorse.ConstDS.AttributesValueRow = LandadorApplication.Config.AttributesValue.FindByClassIDAttributeID(mClassID, mAttributeID)
+            Dim drv As Risorse.ConstDS.AttributesValueRow = modMain.LandadorApplication.Config.AttributesValue.FindByClassIDAttributeID(mClassID, mAttributeID)
             If drv IsNot Nothing Then
                 Return drv.Desc
             Else
@@ -1182,7 +1182,7 @@ Public Class ObjectListElement
     ''' only by the LogicalName and LogicalNameValue setters.
     ''' </summary>
     Public Sub UpdateDescription()
-        mDescription = LandadorApplication.ConfigObis.ObisCodes.GetObisDescription(mLogicalName)
+        mDescription = modMain.LandadorApplication.ConfigObis.ObisCodes.GetObisDescription(mLogicalName)
     End Sub
 
     ''' <summary>

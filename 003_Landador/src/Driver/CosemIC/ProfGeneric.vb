@@ -192,17 +192,17 @@ Namespace Driver.CosemIC
     ''' Cosem.Data.DataType associati
     ''' </remarks>
     ''' <returns></returns>
-    Public Function GetDataType(attributeID As Integer) As Data.DataType
+    Public Function GetDataType(attributeID As Integer) As Cosem.Data.DataType
       ' Capture objects (3) and sort object (6) have no entry and return NullData, as do unknown
       ' numbers.
       Select Case attributeID
-        Case 2 : Return Data.DataType.SequenceArray
-        Case 4 : Return Data.DataType.TypeUnsigned32
-        Case 5 : Return Data.DataType.TypeUnsigned8
-        Case 7 : Return Data.DataType.TypeUnsigned32
-        Case 8 : Return Data.DataType.TypeUnsigned32
+        Case 2 : Return Cosem.Data.DataType.SequenceArray
+        Case 4 : Return Cosem.Data.DataType.TypeUnsigned32
+        Case 5 : Return Cosem.Data.DataType.TypeUnsigned8
+        Case 7 : Return Cosem.Data.DataType.TypeUnsigned32
+        Case 8 : Return Cosem.Data.DataType.TypeUnsigned32
       End Select
-      Return Data.DataType.NullData
+      Return Cosem.Data.DataType.NullData
     End Function
 
     '*********************************************************************************
