@@ -622,7 +622,7 @@ Namespace Driver
 
                         Dim strValue As String = "NULL"
 
-                        If proj.DictionaryVars(var).Map1.GetQuality = Quality.Good Then
+                        If proj.DictionaryVars(var).Map1.GetQuality = Communication.Quality.Valid Then
                             strValue = getSqlStringValue(var, var.Value)
                         End If
 
@@ -773,7 +773,7 @@ Namespace Driver
 
                         Dim strValue As String = "NULL"
 
-                        If proj.DictionaryVars(var).Map1.GetQuality = Quality.Good Then
+                        If proj.DictionaryVars(var).Map1.GetQuality = Communication.Quality.Valid Then
                             strValue = getSqlStringValue(var, var.Value)
                         End If
 

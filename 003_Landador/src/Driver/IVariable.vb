@@ -13,6 +13,9 @@ Namespace Driver
 		Property Subscribed As Boolean
 		Property Dynamic As Boolean
 		Property Description As String
+		ReadOnly Property Name As String
+		ReadOnly Property Datatype As ProtocolDataType
+		ReadOnly Property Length As Integer
 		Event Updated(ByVal sender As Object, ByVal e As EventArgs)
 	End Interface
 End Namespace

@@ -21,7 +21,9 @@ Namespace Driver
 			mParent = parent
 		End Sub
 
-		Public ReadOnly Property Name As String
+		Public ReadOnly Property Name As String Implements IVariable.Name
+
+		Public ReadOnly Property Length As Integer = 1 Implements IVariable.Length
 
 		Public Property Description As String Implements IVariable.Description
 
@@ -58,7 +60,7 @@ Namespace Driver
 		''' <summary>
 		''' The protocol type of the current value; VisibleString for any type without one.
 		''' </summary>
-		Public ReadOnly Property Datatype As ProtocolDataType
+		Public ReadOnly Property Datatype As ProtocolDataType Implements IVariable.Datatype
 			Get
 				Select Case True
 					Case TypeOf mValue Is Boolean : Return ProtocolDataType.TypeBoolean

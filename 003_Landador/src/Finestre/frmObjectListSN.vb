@@ -333,12 +333,12 @@ Friend Class frmObjectListSN
                             ' The enum type is checked first, then DataType 0. Class 8 overrides
                             ' the copied data type only in the last branch.
                             If .Element.DataType = Driver.Cosem.Data.DataType.TypeEnum Then
-                                .TipoDati = CType(17, Risorse.Costanti.TipoDati)
+                                .TipoDati = Driver.ProtocolDataType.TypeUnsigned8
                             ElseIf CByte(.Element.DataType) = 0 Then
-                                .TipoDati = CType(5, Risorse.Costanti.TipoDati)
+                                .TipoDati = Driver.ProtocolDataType.TypeInteger32
                             Else
                                 .TipoDati = .Element.DataType
-                                If .Element.ClassID = 8 Then .TipoDati = CType(25, Risorse.Costanti.TipoDati)
+                                If .Element.ClassID = 8 Then .TipoDati = Driver.ProtocolDataType.TypeDateTime
                             End If
                         End With
                         mDispositivo.Variabili.Add(Var)

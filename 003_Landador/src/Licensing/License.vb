@@ -43,7 +43,7 @@ Namespace Licensing
 		''' with separators.
 		''' </summary>
 		Public Shared Function GetInstallationCode() As String
-			Dim hash = Security.Cryptography.SHA1.Create().ComputeHash(Text.Encoding.UTF8.GetBytes(Environment.MachineName))
+			Dim hash = System.Security.Cryptography.SHA1.Create().ComputeHash(Text.Encoding.UTF8.GetBytes(Environment.MachineName))
 			Dim hardwareId = BitConverter.ToString(hash, 0, 4).Replace("-", "")
 			Dim version = Reflection.Assembly.GetExecutingAssembly().GetName().Version
 			Dim platform = If(Environment.OSVersion.Platform = PlatformID.Unix, 5, 0)

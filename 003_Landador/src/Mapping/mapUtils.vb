@@ -2,9 +2,9 @@ Namespace Mapping
 Module mapUtils
      Public Function IsArray(t As Driver.ProtocolDataType) As Boolean
 		Select Case t
-			Case Driver.ProtocolDataType.TypeArrayInt8, Driver.ProtocolDataType.TypeArrayInt16, Driver.ProtocolDataType.TypeArrayInt32, Driver.ProtocolDataType.TypeArrayInt64, _
-			Driver.ProtocolDataType.TypeArrayReal, Driver.ProtocolDataType.TypeArrayString, Driver.ProtocolDataType.TypeArrayUInt16, _
-			Driver.ProtocolDataType.TypeArrayUInt32, Driver.ProtocolDataType.TypeArrayUInt64, Driver.ProtocolDataType.TypeArrayUInt8
+			Case Driver.ProtocolDataType.ArrayInteger8, Driver.ProtocolDataType.ArrayInteger16, Driver.ProtocolDataType.ArrayInteger32, Driver.ProtocolDataType.ArrayInteger64, _
+			Driver.ProtocolDataType.ArrayFloat32, Driver.ProtocolDataType.ArrayFloat64, Driver.ProtocolDataType.ArrayUnsigned16, _
+			Driver.ProtocolDataType.ArrayUnsigned32, Driver.ProtocolDataType.ArrayUnsigned64, Driver.ProtocolDataType.ArrayUnsigned8
 				Return True
 			Case Else
 				Return False

@@ -10,7 +10,7 @@ Partial Public Class ConstDS
         
         <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "17.0.0.0")>  _
-        Public Sub AddDatetimeFormatRow(ByVal row As DatetimeFormatRow)
+        Public Overloads Sub AddDatetimeFormatRow(ByVal row As DatetimeFormatRow)
             Me.Rows.Add(row)
         End Sub
         
@@ -269,7 +269,7 @@ Partial Public Class ConstDS
         
         <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "17.0.0.0")>  _
-        Public Sub AddDateTimeFormatShortRow(ByVal row As DateTimeFormatShortRow)
+        Public Overloads Sub AddDateTimeFormatShortRow(ByVal row As DateTimeFormatShortRow)
             Me.Rows.Add(row)
         End Sub
         
