@@ -74,7 +74,9 @@ Partial Friend Class frmMain
         End With
         Dim res As Integer = 0
         If res = 0 AndAlso Not mLandadorApplication.DriverAvviato Then
-            Application.Exit()
+            ' Mono's Application.Exit raises this Closing event again: exit only once.
+            Static exiting As Boolean
+            If Not exiting Then exiting = True : Application.Exit()
         Else
             ' The driver is stopped through the same handler as the Stop menu item, so its stop
             ' logic runs before the window goes away.

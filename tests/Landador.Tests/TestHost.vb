@@ -1,0 +1,73 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+
+''' <summary>
+''' What the job tests share: the application initialised once as My.MyApp does before it builds
+''' the main window, and the meter stand-in (stubs/meter) started on free ports of 127.0.0.1.
+''' </summary>
+Public Module TestHost
+
+	Private ReadOnly mLock As New Object
+	Private mStarted As Boolean
+
+	''' <summary>modMain.LandadorApplication after Init, as the program's start leaves it.</summary>
+	Friend Function App() As Landador.LandadorApplication
+		SyncLock mLock
+			If Not mStarted Then
+				Landador.modMain.LandadorApplication.Init(False, False)
+				mStarted = True
+			End If
+		End SyncLock
+		Return Landador.modMain.LandadorApplication
+	End Function
+
+	''' <summary>A port nobody listens on.</summary>
+	Public Function FreePort() As Integer
+		Dim l As New TcpListener(IPAddress.Loopback, 0)
+		l.Start()
+		Dim port = CType(l.LocalEndpoint, IPEndPoint).Port
+		l.Stop()
+		Return port
+	End Function
+
+End Module
+
+''' <summary>The meter stand-in as a child process; its options as in stubs/meter/README.md.</summary>
+Public NotInheritable Class MeterStandIn
+	Implements IDisposable
+
+	Private ReadOnly mProcess As Process
+	Public ReadOnly Output As New Text.StringBuilder
+
+	Public Sub New(ByVal ParamArray args As String())
+		Dim exe = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory,
+			"../../../../../stubs/meter/bin/Release/net48/MeterStandIn.exe"))
+		Dim psi As New ProcessStartInfo("mono", """" & exe & """ " & String.Join(" ", args)) With {
+			.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+		mProcess = Process.Start(psi)
+		Dim ready As New Threading.ManualResetEventSlim
+		Dim ports = args.Count(Function(a) a = "--wrapper" OrElse a = "--hdlc" OrElse a = "--consereth" OrElse a = "--iec" OrElse a = "--modem")
+		Dim listening = 0
+		AddHandler mProcess.OutputDataReceived, Sub(s, e)
+													SyncLock Output
+														Output.AppendLine(e.Data)
+														If e.Data IsNot Nothing AndAlso e.Data.Contains("listening on") Then
+															listening += 1
+															If listening >= ports Then ready.Set()
+														End If
+													End SyncLock
+												End Sub
+		mProcess.BeginOutputReadLine()
+		If Not ready.Wait(20000) Then Throw New TimeoutException("meter stand-in did not start: " & Output.ToString)
+	End Sub
+
+	Public Sub Dispose() Implements IDisposable.Dispose
+		Try
+			If Not mProcess.HasExited Then mProcess.Kill()
+		Catch ex As InvalidOperationException
+		End Try
+		mProcess.Dispose()
+	End Sub
+
+End Class
