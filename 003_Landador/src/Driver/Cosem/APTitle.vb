@@ -18,11 +18,11 @@ Class APTitle
 
     Overrides Function ToString() As String
         ' An empty title prints "(null)". Otherwise the visible text is followed by BitConverter
-        ' hex, for example "(41-42)".
+        ' hex, for example "(41-42)". NUL bytes are left out of the text: a text box ends at the first.
         If mValue.Count = 0 Then
             Return "(null)"
         Else
-            Return ValueString & " (" & BitConverter.ToString(Value) & ")"
+            Return ValueString.Replace(vbNullChar, "") & " (" & BitConverter.ToString(Value) & ")"
         End If
     End Function
 

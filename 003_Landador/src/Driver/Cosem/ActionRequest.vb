@@ -101,7 +101,7 @@ Namespace Driver.Cosem
                     Case ActionTypeEnum.WithFirstBlock
                         .Append(Misc.Indent((DirectCast(mValue, ActionRequestWithFirstBlock)).ToString))
                 End Select
-                AddCryptedMessage(PduType.GloGetRequest, sb)
+                AddCryptedMessage(PduType.GloActionRequest, sb)
                 Return .ToString
             End With
         End Function

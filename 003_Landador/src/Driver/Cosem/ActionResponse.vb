@@ -90,7 +90,7 @@ Namespace Driver.Cosem
                     Case ActionResponseTypeEnum.WithBlock
                         .Append(Misc.Indent((DirectCast(mValue, ActionResponseWithBlock)).ToString))
                 End Select
-                Me.AddCryptedMessage(PduType.GloGetResponse, sb)
+                Me.AddCryptedMessage(PduType.GloActionResponse, sb)
                 Return .ToString
             End With
         End Function
