@@ -4,6 +4,8 @@
 set -u
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+# The program keeps its settings in the user's application data folder: the tests get a folder of their own.
+export XDG_CONFIG_HOME=$(mktemp -d)
 dotnet build Landador.sln -c Release -v q -nologo || { echo "0 passed, 1 failed"; exit 1; }
 runner=$(ls -d "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
 passed=0; failed=0

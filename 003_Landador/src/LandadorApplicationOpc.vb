@@ -40,6 +40,8 @@ Friend MustInherit Class LandadorApplicationOpc
 	Public Property HelpPrefix As String = String.Empty
 	Public Property Chiusura As Boolean
 	Public Property VariableProjectName As VarInternal
+	''' <summary>Address of the control channel: the setting ServiceChannelAddress of the program's .config file.</summary>
+	Public Property ServiceChannelAddress As String = System.Configuration.ConfigurationManager.AppSettings("ServiceChannelAddress")
 
 #Region " Tags "
 
@@ -217,10 +219,10 @@ Friend MustInherit Class LandadorApplicationOpc
 		If ServiceSetting.SettingsServiceLog Is Nothing Then ServiceSetting.SettingsServiceLog = New ImpostazioniLog()
 		ServiceLogger = New Log()
 		ServiceLogger.Impostazioni = ServiceSetting.SettingsServiceLog
-		Logger = ServiceLogger
 		Config = New Risorse.Configuration()
 		Config.Load()
 		Setting = Settings.RestoreOrEmpty(FileImpostazioni)
+		Logger = New Log() With {.Impostazioni = Setting.SettingsLog}
 		License = New License(Logger)
 		HTMLHelp = New HTMLHelp()
 		mLanguage = ServiceSetting.Language
@@ -291,7 +293,9 @@ Friend MustInherit Class LandadorApplicationOpc
 	End Sub
 
 	Public Sub SaveServiceSetting()
-		ServiceSetting?.Save(FileImpostazioniServizio)
+		If ServiceSetting Is Nothing Then Return
+		If ServiceLogger IsNot Nothing Then ServiceSetting.SettingsServiceLog = ServiceLogger.Impostazioni
+		ServiceSetting.Save(FileImpostazioniServizio)
 	End Sub
 
 	''' <summary>The licence terms shipped beside the program.</summary>
@@ -300,12 +304,12 @@ Friend MustInherit Class LandadorApplicationOpc
 	End Function
 
 	''' <summary>
-	''' Hosts the control channel (WCF duplex over NetTcpBinding, no security) at the address of the
-	''' setting ServiceChannelAddress in the program's .config file, on this machine by default.
+	''' Hosts the control channel (WCF duplex over NetTcpBinding, no security) at ServiceChannelAddress,
+	''' on this machine by default.
 	''' </summary>
 	Public Sub StartServiceChannel()
 		If mServiceHost IsNot Nothing Then Return
-		Dim address = System.Configuration.ConfigurationManager.AppSettings("ServiceChannelAddress")
+		Dim address = ServiceChannelAddress
 		If String.IsNullOrEmpty(address) Then address = "net.tcp://127.0.0.1:8523/Dlms2Modbus"
 		Try
 			Dim host = New ServiceHost(GetType(Communication.ServiceChannel))

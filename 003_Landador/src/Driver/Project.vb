@@ -170,6 +170,7 @@ Public Class Project
 		End Get
 	End Property
 
+	<Xml.Serialization.XmlIgnore>
 	Public ReadOnly Property DictionaryVars() As Dictionary(Of Modbus.Variable, Mapping.Mapping)
 		Get
 			Return mMBSlaveDictionaryVars
