@@ -219,7 +219,7 @@ Partial Public Class Dispositivo
     ''' is on.
     ''' </summary>
     Public Function GetInvokeIDPriority() As InvokeIdAndPriority
-        Return GetInvokeIDPriority(1, mPriority = 1 OrElse mConformance(9), mServiceClass = 1)
+        Return GetInvokeIDPriority(1, mPriority = 1 OrElse mConformance.Bit(9), mServiceClass = 1)
     End Function
     Public Function GetInvokeIDPriority(ByVal invokeId As Integer, ByVal priority As Boolean, ByVal serviceClass As Boolean) As InvokeIdAndPriority
         Return New InvokeIdAndPriority(invokeId, priority, serviceClass)

@@ -269,7 +269,7 @@ Namespace Driver
 
         Public Function CheckIncomingData(ByVal str As String, ByVal disp As Dispositivo) As Integer
             ' A leading NUL is discarded. A reply made of only that NUL is not yet complete.
-            If str.Length > 0 AndAlso str.StartsWith(vbNullChar) Then
+            If str.Length > 0 AndAlso str.StartsWith(vbNullChar, StringComparison.Ordinal) Then
                 str = str.Substring(1)
                 If str.Length = 0 Then
                     Return CheckIncomingDataResult.NotEnoughData
@@ -321,7 +321,7 @@ Namespace Driver
         Public Function ParseMessage(ByVal str As String, ByVal disp As Dispositivo) As DlmsMessage
             ' The same NUL stripping as in CheckIncomingData, so both functions see the same
             ' frame.
-            If str.Length > 0 AndAlso str.StartsWith(vbNullChar) Then
+            If str.Length > 0 AndAlso str.StartsWith(vbNullChar, StringComparison.Ordinal) Then
                 str = str.Substring(1)
             End If
             Dim dlms As DlmsMessage = New DlmsMessage

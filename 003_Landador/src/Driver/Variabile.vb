@@ -721,10 +721,11 @@ tryScalingLable:
 					Case Else
 						error_msg = "Bad Data Type"
 				End Select
-				' In simulation, the converted value is applied at once through Value, which
-				' scales it again. It is marked connected, and no write is queued.
+				' In simulation, the converted value is applied at once through Me.Value (plain
+				' Value is the parameter), which scales it again. It is marked connected, and no
+				' write is queued.
 				If mParent.Connessione.IsSimulation Then
-					Value = mValueToWrite
+					Me.Value = mValueToWrite
 					Status = StatoEnum.Connesso
 					Return True
 				End If
@@ -785,6 +786,8 @@ tryScalingLable:
 					mValueToWrite = New TypeTime(CDate(newV))
 				Case Cosem.Data.DataType.TypeEnum
 					mValueToWrite = New TypeUnsigned8(CByte(mValueToWrite))
+				Case Cosem.Data.DataType.VisibleString
+					mValueToWrite = New VisibleString() With {.ValueString = mValueToWrite.ToString}
 				Case Cosem.Data.DataType.BitString
 					If TypeOf (mValueToWrite) Is Boolean() Then
 						Dim temp As Boolean() = CType(mValueToWrite, Boolean())

@@ -17,6 +17,7 @@ Namespace DriverIO
 		Private Const O_RDWR As Integer = &H2
 		Private Const O_NOCTTY As Integer = &H100
 		Private Const POLLIN As Short = &H1
+		Private Const EINTR As Integer = 4
 
 		<StructLayout(LayoutKind.Sequential)>
 		Private Structure PollFd
@@ -62,6 +63,8 @@ Namespace DriverIO
 		Public Function Read(ByVal buffer() As Byte, ByVal timeout As Integer) As Integer
 			Dim pfd As New PollFd With {.Fd = mFd, .Events = POLLIN}
 			Dim ready As Integer = sysPoll(pfd, New IntPtr(1), timeout)
+			' A signal (Mono's own, e.g. to suspend threads for the GC) ends the wait early: no input.
+			If ready < 0 AndAlso Marshal.GetLastWin32Error() = EINTR Then Return 0
 			If ready < 0 Then failed("poll")
 			If ready = 0 Then Return 0
 			Dim count As Integer = sysRead(mFd, buffer, New IntPtr(buffer.Length)).ToInt32

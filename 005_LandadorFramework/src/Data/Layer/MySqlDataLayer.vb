@@ -4,8 +4,12 @@ Namespace Data.Layer
 	Public Class MySqlDataLayer
 		Inherits DataLayer
 
+		''' <summary>
+		''' The statements are plain ones: the connection takes no part in an ambient (distributed)
+		''' transaction that the process may hold, which MariaDB would refuse as an XA transaction.
+		''' </summary>
 		Public Sub New(ByVal connectionString As String)
-			mConnection = New MySqlConnector.MySqlConnection(connectionString)
+			mConnection = New MySqlConnector.MySqlConnection(New MySqlConnector.MySqlConnectionStringBuilder(connectionString) With {.AutoEnlist = False}.ConnectionString)
 		End Sub
 
 		Public Overrides ReadOnly Property DatabaseType As DatabaseTypes

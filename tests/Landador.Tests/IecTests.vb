@@ -1,0 +1,266 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Text.RegularExpressions
+Imports System.Windows.Forms
+Imports Landador.Driver
+
+''' <summary>
+''' J7, J8 for IEC 62056-21, and J9: a connection with its IEC device and variables (OBIS codes) built
+''' as the dialogs build them, added to the main window and started by its Start item, against the
+''' meter stand-in (stubs/meter).
+''' </summary>
+<Collection("App")>
+Public Class IecTests
+
+	''' <summary>
+	''' A raw-TCP connection and an IEC device with the dialog's IEC line (300 baud 7E1); each variable
+	''' given as "name=code:type" (type: Config VarDataType ID).
+	''' </summary>
+	Private Shared Function NewConnection(ByVal port As Integer, ByVal ParamArray vars As String()) As Connessione
+		Dim c As New Connessione With {.Name = "IEC", .TipoConnessione = TipiConnessione.ConnComOnTcp, .HostRemoto = "127.0.0.1", .PortaRemota = port}
+		Dim d As New Dispositivo With {.Name = "Meter", .Attivo = True, .ProtocolType = ProtocolType.IEC, .Timeout = 2000, .RefreshTime = 60,
+			.TimeFormat = "HH:mm:ss", .TimeFormatShort = "HH:mm"}
+		With d.IecSerialParameters
+			.BaudRate = 300
+			.DataBits = 7
+			.Parity = DriverIO.ParityEnum.Even
+			.StopBits = DriverIO.StopBitEnum.One
+		End With
+		c.Dispositivi.Add(d)
+		For Each v As String In vars
+			Dim p As String() = v.Split("="c, ":"c)
+			d.Variabili.Add(New Variabile With {.Name = p(0), .Attivo = True, .Indirizzo = p(1), .TipoDati = CInt(p(2))})
+		Next
+		Return c
+	End Function
+
+	''' <summary>
+	''' Opens the main window, adds the connection as Paste does, presses Start, runs the body, then
+	''' presses Stop and closes the window.
+	''' </summary>
+	Private Shared Sub RunStarted(ByVal c As Connessione, ByVal body As Action)
+		Dim app = TestHost.App()
+		Using form As New Landador.Finestre.frmMain(app)
+			app.FormMain = form
+			form.Show()
+			Application.DoEvents()
+			Dim simulation As Boolean = form.msStrumentiSimulation.Checked
+			form.msStrumentiSimulation.Checked = False
+			form.AddConnessione(c)
+			form.msStart.PerformClick()
+			Try
+				body()
+			Finally
+				form.msStop.PerformClick()
+				form.msStrumentiSimulation.Checked = simulation
+				form.Close()
+			End Try
+		End Using
+	End Sub
+
+	''' <summary>Waits (pumping the window's messages: the driver's timers run on it) until cond holds.</summary>
+	Private Shared Function WaitFor(ByVal cond As Func(Of Boolean), Optional ByVal ms As Integer = 15000) As Boolean
+		Dim sw = Stopwatch.StartNew()
+		While sw.ElapsedMilliseconds < ms
+			If cond() Then Return True
+			Application.DoEvents()
+			Threading.Thread.Sleep(20)
+		End While
+		Return cond()
+	End Function
+
+	Private Shared Function Text(ByVal meter As MeterStandIn) As String
+		SyncLock meter.Output
+			Return meter.Output.ToString
+		End SyncLock
+	End Function
+
+	''' <summary>The value the stand-in last answered for an IEC code (unit dropped).</summary>
+	Private Shared Function Answer(ByVal meter As MeterStandIn, ByVal code As String) As String
+		Dim m = Regex.Matches(Text(meter), Regex.Escape(code) & "\(([^)*]*)[^)]*\)")
+		Return m(m.Count - 1).Groups(1).Value
+	End Function
+
+	Private Shared Function Connected(ByVal d As Dispositivo) As Boolean
+		Return d.Variabili.Cast(Of Variabile).All(Function(v) v.Status = StatoEnum.Connesso)
+	End Function
+
+	Private Shared Function Number(ByVal s As String) As Single
+		Return Single.Parse(s, CultureInfo.InvariantCulture)
+	End Function
+
+	<Fact>
+	Public Sub J7_PollingReadsIecValuesWithR1()
+		Dim port = TestHost.FreePort()
+		Using meter As New MeterStandIn("--iec", port.ToString)
+			Dim c = NewConnection(port, "Energy=1.8.0:24", "Voltage=32.7.0:23", "Serial=C.1.0:10")
+			Dim d = c.Dispositivi(0)
+			RunStarted(c, Sub() Assert.True(WaitFor(Function() Connected(d)), Text(meter)))
+			Assert.Contains("<SOH>R1<STX>1.8.0()", Text(meter))
+			Assert.Equal(Number(Answer(meter, "1.8.0")), d.Variabili(0).Value)
+			Assert.Equal(Number(Answer(meter, "32.7.0")), d.Variabili(1).Value)
+			Assert.Equal("STANDIN0001", d.Variabili(2).Value)
+		End Using
+	End Sub
+
+	<Fact>
+	Public Sub J7_ReadoutInPollingFillsTheVariables()
+		Dim port = TestHost.FreePort()
+		Using meter As New MeterStandIn("--iec", port.ToString)
+			Dim c = NewConnection(port, "Energy=1.8.0:24", "Serial=C.1.0:10")
+			Dim d = c.Dispositivi(0)
+			d.Readout = True
+			RunStarted(c, Sub() Assert.True(WaitFor(Function() Connected(d)), Text(meter)))
+			Assert.Contains("IEC <- <ACK>000<CR><LF>", Text(meter))
+			Assert.DoesNotContain("<SOH>R1", Text(meter))
+			Assert.Equal(Number(Answer(meter, "1.8.0")), d.Variabili(0).Value)
+			Assert.Equal("STANDIN0001", d.Variabili(1).Value)
+		End Using
+	End Sub
+
+	<Fact>
+	Public Sub J7_ModeESwitchesFromIecToHdlc()
+		Dim port = TestHost.FreePort()
+		Using meter As New MeterStandIn("--iec", port.ToString)
+			Dim c = NewConnection(port)
+			Dim d = c.Dispositivi(0)
+			d.ProtocolType = ProtocolType.DLMS
+			d.Referencing = Cosem.ReferencingType.LN
+			d.HdlcClientAddress = 16
+			d.HdlcAddressSize = 1
+			d.HdlcLogicalAddress = 1
+			Dim v As New Variabile With {.Name = "Energy", .Attivo = True}
+			v.Element.LogicalName.Value = New Byte() {1, 0, 1, 8, 0, 255}
+			v.Element.ClassID = 3
+			v.Element.AttributeID = 2
+			v.TipoDati = ProtocolDataType.TypeFloat64
+			d.Variabili.Add(v)
+			RunStarted(c, Sub() Assert.True(WaitFor(Function() Connected(d)), Text(meter)))
+			Dim out = Text(meter)
+			Assert.Contains("IEC <- <ACK>2", out)
+			Dim hex = Regex.Match(out, "GET 3/1\.0\.1\.8\.0\.255/2 -> 06 ([0-9A-F ]{11})").Groups(1).Value
+			Assert.Equal(CDbl(Convert.ToUInt32(hex.Replace(" ", ""), 16)), v.Value)
+		End Using
+	End Sub
+
+	<Fact>
+	Public Sub J8_IecWriteAfterP1PasswordIsReadBack()
+		Dim port = TestHost.FreePort()
+		Using meter As New MeterStandIn("--iec", port.ToString, "--password", "12345678")
+			Dim c = NewConnection(port, "Serial=C.1.0:10")
+			Dim d = c.Dispositivi(0)
+			d.RefreshTime = 1
+			d.PasswordW5 = "12345678"
+			Dim s = d.Variabili(0)
+			RunStarted(c, Sub()
+							  Assert.True(WaitFor(Function() Connected(d)), Text(meter))
+							  Dim value As Object = "NEWSERIAL"
+							  Assert.True(s.WriteValue(value))
+							  Assert.True(WaitFor(Function() "NEWSERIAL".Equals(s.Value)), Text(meter))
+						  End Sub)
+			Dim out = Text(meter)
+			Dim password = out.IndexOf("IEC <- <SOH>P1<STX>(12345678)")
+			Assert.True(password > 0, out)
+			Assert.True(out.IndexOf("IEC <- <SOH>W5<STX>C.1.0(NEWSERIAL)") > password, out)
+		End Using
+	End Sub
+
+	<Fact>
+	Public Sub ClockIsSetWhenTheMeterClockDrifts()
+		Dim port = TestHost.FreePort()
+		Using meter As New MeterStandIn("--iec", port.ToString)
+			Dim c = NewConnection(port, "Time=0.9.1:27")
+			Dim d = c.Dispositivi(0)
+			d.RefreshTime = 1
+			d.ClockVariableName = "Time"
+			d.ClockDiffMin = 5
+			d.EnableClockDiffMax = False
+			Dim t = d.Variabili(0)
+			' Seconds between the meter's time of day and ours.
+			Dim drift As Func(Of Double) = Function()
+											   Dim s = Math.Abs((CDate(t.Value).TimeOfDay - Now.TimeOfDay).TotalSeconds)
+											   Return Math.Min(s, 86400 - s)
+										   End Function
+			RunStarted(c, Sub()
+							  Assert.True(WaitFor(Function() Connected(d)), Text(meter))
+							  Dim late As Object = Now.AddMinutes(-10)
+							  t.WriteValue(late)
+							  ' The write is read back 10 minutes late; the driver then sets the clock.
+							  Assert.True(WaitFor(Function() Regex.Matches(Text(meter), "W5<STX>0\.9\.1\(").Count = 2 AndAlso drift() < 5), Text(meter))
+						  End Sub)
+		End Using
+	End Sub
+
+	<Fact>
+	Public Sub RefusedP1PasswordLeavesTheValueUnwritten()
+		Dim port = TestHost.FreePort()
+		Using meter As New MeterStandIn("--iec", port.ToString, "--password", "12345678")
+			Dim c = NewConnection(port, "Serial=C.1.0:10")
+			Dim d = c.Dispositivi(0)
+			d.RefreshTime = 1
+			d.PasswordW5 = "00000000"
+			Dim s = d.Variabili(0)
+			RunStarted(c, Sub()
+							  Assert.True(WaitFor(Function() Connected(d)), Text(meter))
+							  Dim value As Object = "NEWSERIAL"
+							  Assert.True(s.WriteValue(value))
+							  ' The meter answers NAK; the session breaks off and the next one reads again.
+							  Assert.True(WaitFor(Function() Regex.Matches(Text(meter), "C\.1\.0\(STANDIN0001\)").Count >= 2), Text(meter))
+							  Assert.False(s.Scrivi)
+						  End Sub)
+			Dim out = Text(meter)
+			Assert.Contains("IEC <- <SOH>P1<STX>(00000000)", out)
+			Assert.DoesNotContain("W5", out)
+			Assert.Equal("STANDIN0001", s.Value)
+		End Using
+	End Sub
+
+	<Fact>
+	Public Sub UnknownCodeMarksTheVariableErrore()
+		Dim port = TestHost.FreePort()
+		Using meter As New MeterStandIn("--iec", port.ToString)
+			Dim c = NewConnection(port, "Unknown=9.9.9:24", "Serial=C.1.0:10")
+			Dim d = c.Dispositivi(0)
+			RunStarted(c, Sub()
+							  Assert.True(WaitFor(Function() d.Variabili(1).Status = StatoEnum.Connesso), Text(meter))
+							  Assert.Equal(StatoEnum.Errore, d.Variabili(0).Status)
+						  End Sub)
+			Assert.Contains("(ER01)", Text(meter))
+		End Using
+	End Sub
+
+	<Fact>
+	Public Sub J9_DialsThroughTheModemReadsAndHangsUp()
+		Dim port = TestHost.FreePort()
+		' COM8 is this pty (App.config).
+		Dim link = Path.GetFullPath("ttyCOM8")
+		Using meter As New MeterStandIn("--modem", port.ToString)
+			Using socat = Process.Start(New ProcessStartInfo("socat", "pty,link=" & link & ",raw,echo=0 tcp:127.0.0.1:" & port) With {.UseShellExecute = False})
+				Try
+					Assert.True(WaitFor(Function() File.Exists(link), 5000))
+					Dim c = NewConnection(port, "Energy=1.8.0:24", "Serial=C.1.0:10")
+					c.TipoConnessione = TipiConnessione.ConnCOM
+					c.PortaCOM = 8
+					Dim d = c.Dispositivi(0)
+					d.ModemEnabled = True
+					d.ModemTelephon = "0123456"
+					RunStarted(c, Sub()
+									  Assert.True(WaitFor(Function() Connected(d)), Text(meter))
+									  Assert.True(WaitFor(Function() Text(meter).Contains("modem <- ATH")), Text(meter))
+									  Assert.True(WaitFor(Function() Text(meter).Substring(Text(meter).IndexOf("modem <- ATH")).Contains("OK")), Text(meter))
+								  End Sub)
+					Dim out = Text(meter)
+					Dim dial = out.IndexOf("modem <- ATE1DT0123456")
+					Assert.True(dial >= 0, out)
+					Assert.True(out.IndexOf("CONNECT") > dial, out)
+					Assert.True(out.IndexOf("IEC <- <SOH>B0") < out.IndexOf("modem <- +++"), out)
+					Assert.Equal(Number(Answer(meter, "1.8.0")), d.Variabili(0).Value)
+					Assert.Equal("STANDIN0001", d.Variabili(1).Value)
+				Finally
+					If Not socat.HasExited Then socat.Kill()
+				End Try
+			End Using
+		End Using
+	End Sub
+
+End Class
