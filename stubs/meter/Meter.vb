@@ -242,7 +242,7 @@ Friend Class Meter
         add(ObjKind.Clock, 8, 0, "0.0.1.0.0.255", &H1600, 9, 6).Writable = {2, 3}
         add(ObjKind.Disconnect, 70, 0, "0.0.96.3.10.255", &H1700, 4, 2)
         add(ObjKind.Profile, 7, 1, "1.0.99.1.0.255", &H1800, 8, 2)
-        add(ObjKind.Sap, 17, 0, "0.0.41.0.0.255", &H1900, 2, 0)
+        add(ObjKind.Sap, 17, 0, "0.0.41.0.0.255", &HFC00, 2, 0)
         add(ObjKind.Association, 15, 1, "0.0.40.0.0.255", &HFA00, 2, 1)
         For Each ln As String In {"0.0.1.0.0.255", "1.0.1.8.0.255", "1.0.2.8.0.255"}
             Dim o As CosemObject = Objects.First(Function(x) LnText(x.Ln) = ln)

@@ -594,10 +594,12 @@ Namespace Driver
             End If
 
             ' For text files the table is checked and created before every insert. For other types
-            ' this happens only in Connetti.
-            If DataLayer.DatabaseType = Landador.Data.Layer.DatabaseTypes.TextFile Then
-                CreateTable(dispositivo)
-            End If
+            ' this happens only in Connetti. Every table's timer does it on the one data layer.
+            SyncLock mSyncLock
+                If DataLayer.DatabaseType = Landador.Data.Layer.DatabaseTypes.TextFile Then
+                    CreateTable(dispositivo)
+                End If
+            End SyncLock
 
             Const sqlInsert As String = "INSERT INTO {0} VALUES ({1})"
 
@@ -651,14 +653,14 @@ Namespace Driver
                 Dim strSql As String = sqlInsert.FormatWith(dispositivo.Name, value)
 
 
-                .Sql = .ReplaceDelimiters(strSql)
-                .CommandType = CommandType.Text
-
                 Try
                     Dim error_ As Boolean
-                    ' The command text and execution share the single data layer, so running the
-                    ' query and reading IsError are kept together under one lock.
-                    SyncLock DataLayer
+                    ' The command text and execution share the single data layer with the other
+                    ' tables' timers, so setting the query, running it and reading IsError are kept
+                    ' together under the one lock of this connection.
+                    SyncLock mSyncLock
+                        .Sql = .ReplaceDelimiters(strSql)
+                        .CommandType = CommandType.Text
                         .ExecuteNonQuery()
                         error_ = .IsError
                     End SyncLock

@@ -13,6 +13,8 @@ Namespace Finestre
             MyBase.New()
             mDisp = disp
             UpdateName()
+            ImageKey = "Dispositivo"
+            SelectedImageKey = ImageKey
         End Sub
 
         Public ReadOnly Property Dispositivo As Dispositivo

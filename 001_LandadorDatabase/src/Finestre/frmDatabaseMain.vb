@@ -68,6 +68,7 @@ Namespace Finestre
             TV.Dock = DockStyle.Left
             TV.Width = 220
             TV.HideSelection = False
+            TV.ImageList = New Controlli.IconImageList().ImageList
             VSplitter.Dock = DockStyle.Left
 
             pnlButtons.Dock = DockStyle.Top

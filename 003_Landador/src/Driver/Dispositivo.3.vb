@@ -476,8 +476,9 @@ Partial Public Class Dispositivo
         If dati.IsNotEmptyOrWhiteSpace Then
             ' Slashes and colons cannot appear in Windows file names, so they are swapped. A
             ' format "dd/MM/yyyy HH:mm:ss" becomes "dd-MM-yyyy HH.mm.ss", giving "<folder>\<Name>
-            ' <logical name> <timestamp>.csv".
-            genProfFilename = mDateTimeFormat.Replace("/", "-").Replace(":", ".")
+            ' <logical name> <timestamp>.csv". A device without IEC formats (set only by
+            ' frmOpzioniIEC) takes the application's format.
+            genProfFilename = If(mDateTimeFormat, Me.LandadorApplication.DateTimeFormat.DateTime).Replace("/", "-").Replace(":", ".")
             genProfDataFilename = pg.LogicalName.ToString & " " & Now.ToString(genProfFilename) & ".csv"
             genProfFormat = options.GenericProfileFolder & "\" & Name & " " & genProfDataFilename
 

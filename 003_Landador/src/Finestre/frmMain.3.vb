@@ -463,6 +463,26 @@ Partial Friend Class frmMain
                     bsDispositivo.ResetBindings(False)
 
                     mLandadorApplication.Modificato = True
+
+                Case "grdConnessioni"
+                    ' The selected rows' connections go as in the tree's branch above, from the
+                    ' bottom row up.
+                    sel = grdConnessioni.Selection
+                    If sel.IsValid Then
+                        For i = sel.BottomRow To sel.TopRow Step -1
+                            Dim nconn As NodoConnessione = GetNodoConnessione(getConnFromGrid(i))
+                            Do While nconn.Nodes.Count > 0
+                                eliminaDispositivo(CType(nconn.Nodes(0), NodoDispositivo))
+                            Loop
+                            nconn.Connessione.RemoveTags()
+                            mLandadorApplication.Progetto.Connessioni.Remove(nconn.Connessione)
+                            TV.Nodes.Remove(nconn)
+                        Next
+                    End If
+
+                    AggiornaGrids()
+
+                    mLandadorApplication.Modificato = True
             End Select
         Catch ex As System.Exception
             mLandadorApplication.Logger.WriteException(ex.ToString, True)

@@ -432,6 +432,7 @@ Friend Class frmSchedule
     End Sub
 
     Private Sub controlChanged(ByVal sender As Object, ByVal e As ItemCheckEventArgs) Handles lbWeekDay.ItemCheck, lbMonthDay.ItemCheck
+        modifica(True)
     End Sub
 End Class
 End Namespace

@@ -30,12 +30,8 @@ Namespace Licensing
 			End Get
 		End Property
 
-		Private Shared ReadOnly Property ServerAddress As String
-			Get
-				Dim address = System.Configuration.ConfigurationManager.AppSettings("LicenseServer")
-				Return If(String.IsNullOrEmpty(address), "http://127.0.0.1:8524/check", address)
-			End Get
-		End Property
+		''' <summary>The licence server: the setting LicenseServer, or its default.</summary>
+		Public Shared Property ServerAddress As String = If(System.Configuration.ConfigurationManager.AppSettings("LicenseServer"), "http://127.0.0.1:8524/check")
 
 		''' <summary>
 		''' This machine's installation code: application id, a hardware id taken from the machine
@@ -101,12 +97,12 @@ Namespace Licensing
 			Dim code = GetInstallationCode()
 			Dim info = If(readRegistration(), New Reg.ApplicationInfo(ApplicationId, code, String.Empty, Environment.MachineName))
 			Using frm As New Form With {.Text = "Registration", .FormBorderStyle = FormBorderStyle.FixedDialog,
-					.StartPosition = FormStartPosition.CenterParent, .ClientSize = New Size(420, 150),
+					.StartPosition = FormStartPosition.CenterParent, .ClientSize = New Size(520, 150),
 					.MinimizeBox = False, .MaximizeBox = False}
-				Dim txtCode As New TextBox With {.Text = code, .ReadOnly = True, .Bounds = New Rectangle(150, 15, 255, 20), .Name = "txtInstallationCode"}
-				Dim txtReg As New TextBox With {.Text = info.RegistrationCode, .Bounds = New Rectangle(150, 50, 255, 20), .Name = "txtRegistrationCode"}
-				Dim btnOk As New Button With {.Text = "OK", .DialogResult = DialogResult.OK, .Bounds = New Rectangle(245, 110, 75, 25)}
-				Dim btnCancel As New Button With {.Text = "Cancel", .DialogResult = DialogResult.Cancel, .Bounds = New Rectangle(330, 110, 75, 25)}
+				Dim txtCode As New TextBox With {.Text = code, .ReadOnly = True, .Bounds = New Rectangle(150, 15, 355, 20), .Name = "txtInstallationCode"}
+				Dim txtReg As New TextBox With {.Text = info.RegistrationCode, .Bounds = New Rectangle(150, 50, 355, 20), .Name = "txtRegistrationCode"}
+				Dim btnOk As New Button With {.Text = "OK", .DialogResult = DialogResult.OK, .Bounds = New Rectangle(345, 110, 75, 25)}
+				Dim btnCancel As New Button With {.Text = "Cancel", .DialogResult = DialogResult.Cancel, .Bounds = New Rectangle(430, 110, 75, 25)}
 				frm.Controls.AddRange({New Label With {.Text = "Installation code", .Bounds = New Rectangle(10, 18, 135, 20)}, txtCode,
 					New Label With {.Text = "Registration code", .Bounds = New Rectangle(10, 53, 135, 20)}, txtReg, btnOk, btnCancel})
 				frm.AcceptButton = btnOk
@@ -116,7 +112,8 @@ Namespace Licensing
 					info.RegistrationCode = txtReg.Text.Trim
 					Directory.CreateDirectory(Path.GetDirectoryName(RegistrationFile))
 					info.Save(RegistrationFile)
-					CheckIfLicenseIsValid().Wait()
+					' Off the UI thread: its awaits would wait for this blocked thread.
+					Task.Run(Function() CheckIfLicenseIsValid()).Wait()
 					MessageBox.Show(owner, If(mLicenzaOK, "Licence granted", "Licence refused"), frm.Text)
 				End If
 			End Using

@@ -8,6 +8,24 @@ Namespace Controlli
 
     Public Class ComboBoxEx2
         Inherits ComboBox
+
+        ''' <summary>
+        ''' Mono's ListControl finds the item by Equals on the bound value, where .NET's data view
+        ''' first converts it to the column's type: the forms set enums (and an Integer on an SByte
+        ''' column), so the value is converted to the column's type here.
+        ''' </summary>
+        Public Shadows Property SelectedValue As Object
+            Get
+                Return MyBase.SelectedValue
+            End Get
+            Set(ByVal value As Object)
+                Dim pd = If(DataManager Is Nothing OrElse String.IsNullOrEmpty(ValueMember), Nothing, DataManager.GetItemProperties().Find(ValueMember, True))
+                If pd IsNot Nothing AndAlso pd.PropertyType.IsPrimitive AndAlso TypeOf value Is IConvertible AndAlso value.GetType() IsNot pd.PropertyType Then
+                    value = Convert.ChangeType(value, pd.PropertyType)
+                End If
+                MyBase.SelectedValue = value
+            End Set
+        End Property
     End Class
 
     Public Class GroupBoxEx

@@ -6,6 +6,20 @@ Namespace Controlli
     Public Class NumericUpDownEx
         Inherits NumericUpDown
 
+        ''' <summary>
+        ''' The forms put a value in by setting Text. .NET's Value then parses that text; Mono's keeps
+        ''' the old value, so the text is parsed here.
+        ''' </summary>
+        Public Overrides Property Text As String
+            Get
+                Return MyBase.Text
+            End Get
+            Set(ByVal value As String)
+                MyBase.Text = value
+                ParseEditText()
+            End Set
+        End Property
+
         Public ReadOnly Property IntegerValue As Integer
             Get
                 Return CInt(Value)
