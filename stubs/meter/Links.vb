@@ -63,12 +63,12 @@ Friend Module Links
             If resp Is Nothing Then Continue Do
             Dim msg As Byte() = Cat(New Byte() {h(0), h(1), h(4), h(5), h(2), h(3)}, Be16(resp.Length), resp)
             Log(name, "wrapper -> " & HexOf(msg))
-            s.Write(msg, 0, msg.Length)
+            Answer(s, msg)
         Loop
     End Sub
 
     Public Sub RunLine(ByVal s As Stream, ByVal name As String)
-        Dim line As New LineLink(name, Sub(b As Byte()) s.Write(b, 0, b.Length))
+        Dim line As New LineLink(name, Sub(b As Byte()) Answer(s, b))
         Do
             Dim b As Byte() = readSome(s)
             If b Is Nothing Then Return
@@ -81,8 +81,7 @@ Friend Module Links
     ''' </summary>
     Public Sub RunConsereth(ByVal s As Stream, ByVal name As String)
         Dim line As New LineLink(name, Sub(b As Byte())
-                                           Dim m As Byte() = Cat(New Byte() {3}, Be16(b.Length), b)
-                                           s.Write(m, 0, m.Length)
+                                           Answer(s, Cat(New Byte() {3}, Be16(b.Length), b))
                                        End Sub)
         Dim buf As New List(Of Byte)
         Do
@@ -112,8 +111,7 @@ Friend Module Links
         Dim cmd As New StringBuilder
         Dim say As Action(Of String) = Sub(t As String)
                                            Log(name, "modem -> " & Shown(t))
-                                           Dim b As Byte() = Encoding.ASCII.GetBytes(t)
-                                           s.Write(b, 0, b.Length)
+                                           Answer(s, Encoding.ASCII.GetBytes(t))
                                        End Sub
         Do
             Dim b As Byte() = readSome(s)
@@ -150,7 +148,7 @@ Friend Module Links
                 If Regex.IsMatch(rest, "(^|[^&])E1") Then echo = True
                 If Regex.IsMatch(rest, "(^|[^&])D") Then
                     Thread.Sleep(300)
-                    line = New LineLink(name, Sub(m As Byte()) s.Write(m, 0, m.Length))
+                    line = New LineLink(name, Sub(m As Byte()) Answer(s, m))
                     online = True
                     say(vbCrLf & "CONNECT 9600" & vbCrLf)
                 ElseIf Regex.IsMatch(rest, "(^|[^&])H") Then

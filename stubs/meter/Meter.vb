@@ -501,8 +501,8 @@ Friend Class Meter
             Dim code As String = iecCode(address)
             If mIecText.ContainsKey(code) Then Return mIecText(code)
             Select Case code
-                Case "0.9.1" : Return MeterNow().ToString("HH:mm:ss")
-                Case "0.9.2" : Return MeterNow().ToString("yy-MM-dd")
+                Case "0.9.1" : Return MeterNow().ToString("HHmmss")
+                Case "0.9.2" : Return MeterNow().ToString("yyMMdd")
                 Case "F.F" : Return "00000000"
             End Select
             Dim o As CosemObject = iecObject(code)

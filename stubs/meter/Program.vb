@@ -15,6 +15,7 @@ Friend Class Settings
     Public Dk As Byte() = Nothing
     Public SysTitle As Byte() = Hex("4D4D4D0000BC614E")
     Public Period As Integer = 900
+    Public Delay As Integer = 50
 End Class
 
 Friend Module Program
@@ -38,6 +39,7 @@ Friend Module Program
                 Case "--systitle"
                     Config.SysTitle = If(v.Length = 16, Hex(v), Text.Encoding.ASCII.GetBytes(v.PadRight(8).Substring(0, 8)))
                 Case "--period" : Config.Period = CInt(v)
+                Case "--delay" : Config.Delay = CInt(v)
                 Case Else
                     Console.Error.WriteLine("unknown option " & args(i))
                     Environment.Exit(2)
@@ -45,7 +47,7 @@ Friend Module Program
         Next
         If ports.Count = 0 Then
             Console.Error.WriteLine("usage: MeterStandIn.exe [--wrapper P] [--hdlc P] [--consereth P] [--iec P] [--modem P] " &
-                                    "[--password S] [--hls-key S] [--ek HEX] [--ak HEX] [--dk HEX] [--systitle HEX] [--period S]")
+                                    "[--password S] [--hls-key S] [--ek HEX] [--ak HEX] [--dk HEX] [--systitle HEX] [--period S] [--delay MS]")
             Environment.Exit(2)
         End If
         If Config.HlsKey Is Nothing Then Config.HlsKey = Config.Password
@@ -87,6 +89,14 @@ Friend Module Program
             Log(name, "error: " & ex.Message)
         End Try
         Log(name, "closed")
+    End Sub
+
+    ''' <summary>
+    ''' Waits as a meter's line does before its answer (Config.Delay ms), then sends it.
+    ''' </summary>
+    Friend Sub Answer(ByVal s As IO.Stream, ByVal b As Byte())
+        Thread.Sleep(Config.Delay)
+        s.Write(b, 0, b.Length)
     End Sub
 
     Friend Sub Log(ByVal name As String, ByVal text As String)

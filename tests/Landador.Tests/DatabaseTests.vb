@@ -250,6 +250,33 @@ Public Class DatabaseTests
 	End Sub
 
 	''' <summary>
+	''' #21 from the window against the meter stand-in: an UPDATE of the bidirectional row mapped to
+	''' the meter's serial makes the program SET it on the meter, and the next read shows it.
+	''' </summary>
+	<Fact>
+	Public Sub UpdatedBidirectionalRowIsSetOnTheMeter()
+		Dim port = TestHost.FreePort()
+		Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "landador_" & Guid.NewGuid().ToString("N") & ".db")
+		Using meter As New MeterStandIn("--wrapper", port.ToString)
+			Dim log = Function() RepublishTests.output(meter)
+			RepublishTests.withMainWindow(Sub(app, main, serial)
+				Dim disp = RepublishTests.databaseTable(app, main, file, True, "Seriale", DatabaseDataType.Varchar, serial)
+				main.msStart.PerformClick()
+				' the row read once more after the table got the meter's value: a change from here on is the user's
+				Dim lastRead = DirectCast(GetType(Dispositivo).GetField("mLastRead", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(disp), Dictionary(Of Variabile, String))
+				Assert.True(RepublishTests.waitFor(Function() lastRead.Values.Contains("STANDIN0001")), log())
+				Using cmd = disp.Connessione.DataLayer.Connection.CreateCommand()
+					cmd.CommandText = "UPDATE campioni SET Seriale = 'STANDIN0042'"
+					cmd.ExecuteNonQuery()
+				End Using
+				Assert.True(RepublishTests.waitFor(Function() log().Contains("SET 1/0.0.96.1.0.255/2 = 0A 0B 53 54 41 4E 44 49 4E 30 30 34 32")), log())
+				Assert.True(RepublishTests.waitFor(Function() Equals(serial.Value, "STANDIN0042")), log())
+			End Sub, RepublishTests.standInProject(port, "Serial", "0.0.96.1.0.255", 1, Landador.Driver.ProtocolDataType.VisibleString))
+		End Using
+		IO.File.Delete(file)
+	End Sub
+
+	''' <summary>
 	''' frmDispositivi takes a table name of word characters (at most 32) that the connection does
 	''' not hold yet; Apply adds the table with its Timestamp column.
 	''' </summary>

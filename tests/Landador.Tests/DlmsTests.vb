@@ -170,7 +170,8 @@ Public Class DlmsTests
 
 	''' <summary>
 	''' J8: values written from the grid while running (LN SET of the serial, ACTION on the disconnect
-	''' control) are read back; a clock written 30 s behind is then set again by IsClockToUpdate.
+	''' control, both ways) are read back; a clock written 30 s behind is then set again by
+	''' IsClockToUpdate, and polling goes on.
 	''' </summary>
 	<Fact>
 	Public Sub WriteLnVariablesDisconnectControlAndClock()
@@ -190,11 +191,17 @@ Public Class DlmsTests
 							 Assert.True(output.WriteValue(CObj(False)))
 							 Assert.True(WaitFor(Function() Equals(serial.Value, "STANDIN0042") AndAlso Equals(output.Value, False)), "not written: " & Text(meter) & log.ToString)
 							 Assert.Contains("ACTION 70/0.0.96.3.10.255/1 -> action-result 0", Text(meter))
+							 Assert.True(output.WriteValue(CObj(True)))
+							 Assert.True(WaitFor(Function() Equals(output.Value, True)), "not reconnected: " & Text(meter) & log.ToString)
+							 Assert.Contains("ACTION 70/0.0.96.3.10.255/2 -> action-result 0", Text(meter))
 
 							 Assert.True(clock.WriteValue(CObj(Now.AddSeconds(-30))))
 							 Dim clockSets = Function() Text(meter).Split({"SET 8/0.0.1.0.0.255/2 "}, StringSplitOptions.None).Length - 1
 							 Assert.True(WaitFor(Function() clockSets() >= 2), "clock not set again: " & Text(meter) & log.ToString)
 							 Assert.True(WaitFor(Function() Math.Abs((CDate(clock.Value) - Now).TotalSeconds) < 3), "clock: " & clock.Value.ToString)
+							 Dim reads = Function() Text(meter).Split({"GET 1/0.0.96.1.0.255/2"}, StringSplitOptions.None).Length
+							 Dim before = reads()
+							 Assert.True(WaitFor(Function() reads() > before + 1), "polling stopped: " & Text(meter) & log.ToString)
 						 End Sub)
 		End Using
 	End Sub

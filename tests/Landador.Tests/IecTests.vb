@@ -18,20 +18,23 @@ Public Class IecTests
 	''' </summary>
 	Private Shared Function NewConnection(ByVal port As Integer, ByVal ParamArray vars As String()) As Connessione
 		Dim c As New Connessione With {.Name = "IEC", .TipoConnessione = TipiConnessione.ConnComOnTcp, .HostRemoto = "127.0.0.1", .PortaRemota = port}
-		Dim d As New Dispositivo With {.Name = "Meter", .Attivo = True, .ProtocolType = ProtocolType.IEC, .Timeout = 2000, .RefreshTime = 60,
-			.TimeFormat = "HH:mm:ss", .TimeFormatShort = "HH:mm"}
+		c.Dispositivi.Add(NewDevice("Meter", vars))
+		Return c
+	End Function
+
+	Private Shared Function NewDevice(ByVal name As String, ByVal ParamArray vars As String()) As Dispositivo
+		Dim d As New Dispositivo With {.Name = name, .Attivo = True, .ProtocolType = ProtocolType.IEC, .Timeout = 2000, .RefreshTime = 60}
 		With d.IecSerialParameters
 			.BaudRate = 300
 			.DataBits = 7
 			.Parity = DriverIO.ParityEnum.Even
 			.StopBits = DriverIO.StopBitEnum.One
 		End With
-		c.Dispositivi.Add(d)
 		For Each v As String In vars
 			Dim p As String() = v.Split("="c, ":"c)
 			d.Variabili.Add(New Variabile With {.Name = p(0), .Attivo = True, .Indirizzo = p(1), .TipoDati = CInt(p(2))})
 		Next
-		Return c
+		Return d
 	End Function
 
 	''' <summary>
@@ -229,8 +232,11 @@ Public Class IecTests
 		End Using
 	End Sub
 
-	<Fact>
-	Public Sub J9_DialsThroughTheModemReadsAndHangsUp()
+	''' <summary>
+	''' Runs body with the stand-in's modem port behind the COM8 pty (socat) and a COM8 connection whose
+	''' device dials 0123456 through the modem.
+	''' </summary>
+	Private Shared Sub ThroughModem(ByVal body As Action(Of MeterStandIn, Connessione))
 		Dim port = TestHost.FreePort()
 		' COM8 is this pty (App.config).
 		Dim link = Path.GetFullPath("ttyCOM8")
@@ -241,26 +247,59 @@ Public Class IecTests
 					Dim c = NewConnection(port, "Energy=1.8.0:24", "Serial=C.1.0:10")
 					c.TipoConnessione = TipiConnessione.ConnCOM
 					c.PortaCOM = 8
-					Dim d = c.Dispositivi(0)
-					d.ModemEnabled = True
-					d.ModemTelephon = "0123456"
-					RunStarted(c, Sub()
-									  Assert.True(WaitFor(Function() Connected(d)), Text(meter))
-									  Assert.True(WaitFor(Function() Text(meter).Contains("modem <- ATH")), Text(meter))
-									  Assert.True(WaitFor(Function() Text(meter).Substring(Text(meter).IndexOf("modem <- ATH")).Contains("OK")), Text(meter))
-								  End Sub)
-					Dim out = Text(meter)
-					Dim dial = out.IndexOf("modem <- ATE1DT0123456")
-					Assert.True(dial >= 0, out)
-					Assert.True(out.IndexOf("CONNECT") > dial, out)
-					Assert.True(out.IndexOf("IEC <- <SOH>B0") < out.IndexOf("modem <- +++"), out)
-					Assert.Equal(Number(Answer(meter, "1.8.0")), d.Variabili(0).Value)
-					Assert.Equal("STANDIN0001", d.Variabili(1).Value)
+					c.Dispositivi(0).ModemEnabled = True
+					c.Dispositivi(0).ModemTelephon = "0123456"
+					body(meter, c)
 				Finally
 					If Not socat.HasExited Then socat.Kill()
 				End Try
 			End Using
 		End Using
+	End Sub
+
+	<Fact>
+	Public Sub J9_DialsThroughTheModemReadsAndHangsUp()
+		ThroughModem(Sub(meter, c)
+						 Dim d = c.Dispositivi(0)
+						 RunStarted(c, Sub()
+										   Assert.True(WaitFor(Function() Connected(d)), Text(meter))
+										   Assert.True(WaitFor(Function() Text(meter).Contains("modem <- ATH")), Text(meter))
+										   Assert.True(WaitFor(Function() Text(meter).Substring(Text(meter).IndexOf("modem <- ATH")).Contains("OK")), Text(meter))
+									   End Sub)
+						 Dim out = Text(meter)
+						 Dim dial = out.IndexOf("modem <- ATE1DT0123456")
+						 Assert.True(dial >= 0, out)
+						 Assert.True(out.IndexOf("CONNECT") > dial, out)
+						 Assert.True(out.IndexOf("IEC <- <SOH>B0") < out.IndexOf("modem <- +++"), out)
+						 Assert.Equal(Number(Answer(meter, "1.8.0")), d.Variabili(0).Value)
+						 Assert.Equal("STANDIN0001", d.Variabili(1).Value)
+					 End Sub)
+	End Sub
+
+	''' <summary>Issue #24: after each hang-up polling goes on, so every device on the modem is dialled again.</summary>
+	<Fact>
+	Public Sub J9_RedialsEachModemDeviceEveryReadInterval()
+		ThroughModem(Sub(meter, c)
+						 Dim d = c.Dispositivi(0)
+						 Dim d2 = NewDevice("Meter2", "Time=0.9.1:27")
+						 d2.ModemEnabled = True
+						 d2.ModemTelephon = "0654321"
+						 c.Dispositivi.Add(d2)
+						 d.RefreshTime = 1
+						 d2.RefreshTime = 1
+						 Dim calls As Func(Of String, Integer) = Function(n) Regex.Matches(Text(meter), "modem <- ATE1DT" & n).Count
+						 RunStarted(c, Sub()
+										   Assert.True(WaitFor(Function() Connected(d2)), Text(meter))
+										   ' The meter's time of day, read again on the next call.
+										   Dim first = d2.Variabili(0).Value
+										   Assert.True(WaitFor(Function() calls("0123456") >= 2 AndAlso calls("0654321") >= 2 AndAlso Not first.Equals(d2.Variabili(0).Value), 30000), Text(meter))
+										   ' Stop does not wait for a hang-up, so the calls are let end first.
+										   d.RefreshTime = 60
+										   d2.RefreshTime = 60
+										   Assert.True(WaitFor(Function() d.IsWaiting AndAlso d2.IsWaiting), Text(meter))
+									   End Sub)
+						 Assert.True(Regex.Matches(Text(meter), "modem <- ATH").Count >= 3, Text(meter))
+					 End Sub)
 	End Sub
 
 End Class

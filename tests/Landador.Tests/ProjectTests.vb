@@ -91,6 +91,45 @@ Public Class ProjectTests
 		End Using
 	End Sub
 
+	''' <summary>J4: a device's DLMS options open only once it exists, with its values, and keep what is changed.</summary>
+	<Fact>
+	Public Sub DlmsOptionsOpenOnlyForACreatedDevice()
+		Dim app = TestHost.App()
+		Dim form = OpenMain(app)
+		Try
+			AddConnection(app, form, "Wrapper1", TipiConnessione.WrapperTCP, 4061)
+			Dim conn = form.GetNodoConnessione(app.Progetto.GetConnessione("Wrapper1"))
+			Using f As New frmDispositivi(app, conn)
+				f.Show(form)
+				Application.DoEvents()
+				f.cmbProtocol.SelectedIndex = 1
+				Assert.False(f.btnOpzioniDLMS.Enabled)
+			End Using
+			Dim meter = AddDevice(app, form, conn, "Meter1", True)
+			meter.Dispositivo.MaxPduSize = 512
+			Dim shown As Decimal
+			Using f As New frmDispositivi(app, conn, meter), poll As New Timer With {.Interval = 100}
+				f.Show(form)
+				Application.DoEvents()
+				AddHandler poll.Tick, Sub()
+										  Dim o = Application.OpenForms.OfType(Of frmOpzioniDlms).FirstOrDefault
+										  If o Is Nothing OrElse Not o.Visible Then Return
+										  poll.Stop()
+										  shown = o.txtMaxPduSize.Value
+										  o.txtMaxPduSize.Value = 256
+										  Nav(o).btnOK.PerformClick()
+									  End Sub
+				poll.Start()
+				f.btnOpzioniDLMS.PerformClick()
+				Nav(f).btnOK.PerformClick()
+			End Using
+			Assert.Equal(512D, shown)
+			Assert.Equal(256US, meter.Dispositivo.MaxPduSize)
+		Finally
+			CloseMain(app, form)
+		End Try
+	End Sub
+
 	''' <summary>Two connections with their meters and variables, built in the dialogs, saved and reopened.</summary>
 	Private Shared Sub BuildProject(ByVal app As Landador.LandadorApplication, ByVal form As frmMain)
 		AddConnection(app, form, "Wrapper1", TipiConnessione.WrapperTCP, 4061)

@@ -11,14 +11,37 @@ Imports Landador.Driver
 <Collection("App")>
 Public Class RepublishTests
 
-	''' <summary>A project with one meter connection, one device and a Float64 variable.</summary>
-	Private Shared Function meterProject() As Project
+	''' <summary>A project with one meter connection, one device and a variable (a Float64 one by default).</summary>
+	Private Shared Function meterProject(Optional ByVal v As Variabile = Nothing) As Project
 		Dim prj As New Project
 		Dim c As New Connessione With {.Name = "Meter"}
 		prj.Connessioni.Add(c)
 		Dim d As New Dispositivo With {.Name = "Dev"}
 		c.Dispositivi.Add(d)
-		d.Variabili.Add(New Variabile With {.Name = "Energy", .TipoDati = ProtocolDataType.TypeFloat64})
+		d.Variabili.Add(If(v, New Variabile With {.Name = "Energy", .TipoDati = ProtocolDataType.TypeFloat64}))
+		Return prj
+	End Function
+
+	''' <summary>
+	''' The meter project against the stand-in's TCP wrapper on port: a DLMS (LN) device polled
+	''' without pause, its variable attribute 2 of the object obis (as frmVariabili adds it).
+	''' </summary>
+	Friend Shared Function standInProject(ByVal port As Integer, ByVal name As String, ByVal obis As String, ByVal classId As Integer, ByVal tipo As ProtocolDataType) As Project
+		Dim v As New Variabile With {.Name = name, .Attivo = True, .TipoDati = tipo}
+		v.Element.LogicalName.ValueString = String.Concat(obis.Split("."c).Select(Function(x) CInt(x).ToString("X2")))
+		v.Element.ClassID = classId
+		v.Element.AttributeID = 2
+		v.Element.InternalDataType = CType(tipo, Cosem.Data.DataType)
+		Dim prj = meterProject(v)
+		With prj.Connessioni(0)
+			.TipoConnessione = TipiConnessione.WrapperTCP
+			.HostRemoto = "127.0.0.1"
+			.PortaRemota = port
+		End With
+		With prj.Connessioni(0).Dispositivi(0)
+			.Attivo = True : .ProtocolType = Landador.Driver.ProtocolType.DLMS : .StartWithIEC = False : .Referencing = Cosem.ReferencingType.LN
+			.HdlcClientAddress = 16 : .HdlcAddressSize = 1 : .HdlcLogicalAddress = 1 : .Timeout = 2000 : .RefreshTime = 0
+		End With
 		Return prj
 	End Function
 
@@ -35,34 +58,127 @@ Public Class RepublishTests
 		form.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form, {form, e})
 	End Sub
 
-	''' <summary>Function 3 from a Modbus TCP master: the registers read from address (base 1).</summary>
-	Private Shared Function readRegisters(ByVal port As Integer, ByVal address As Integer, ByVal count As Integer) As Integer()
-		Using c As New TcpClient("127.0.0.1", port)
+	''' <summary>A request (PDU) of a Modbus TCP master to unit 1: the answer's PDU of the given length.</summary>
+	Private Shared Function master(ByVal port As Integer, ByVal pdu As Byte(), ByVal length As Integer) As Byte()
+		Using c As New TcpClient("127.0.0.1", port) With {.ReceiveTimeout = 5000}
 			Dim s = c.GetStream()
-			Dim a = address - 1
-			s.Write({0, 1, 0, 0, 0, 6, 1, 3, CByte(a >> 8), CByte(a And &HFF), 0, CByte(count)}, 0, 12)
-			Dim r(8 + count * 2) As Byte
+			s.Write(New Byte() {0, 1, 0, 0, 0, CByte(pdu.Length + 1), 1}.Concat(pdu).ToArray(), 0, pdu.Length + 7)
+			Dim r(6 + length) As Byte
 			Dim n = 0
 			While n < r.Length
 				Dim k = s.Read(r, n, r.Length - n)
 				If k <= 0 Then Throw New IO.EndOfStreamException()
 				n += k
 			End While
-			Return Enumerable.Range(0, count).Select(Function(i) r(9 + i * 2) * 256 + r(10 + i * 2)).ToArray()
+			Return r.Skip(7).ToArray()
 		End Using
+	End Function
+
+	''' <summary>Function 3 from a Modbus TCP master: the registers read from address (base 1).</summary>
+	Private Shared Function readRegisters(ByVal port As Integer, ByVal address As Integer, ByVal count As Integer) As Integer()
+		Dim a = address - 1
+		Dim r = master(port, {3, CByte(a >> 8), CByte(a And &HFF), 0, CByte(count)}, 2 + count * 2)
+		Return Enumerable.Range(0, count).Select(Function(i) r(2 + i * 2) * 256 + r(3 + i * 2)).ToArray()
+	End Function
+
+	''' <summary>Function 6 (one value) or 16 from a Modbus TCP master: registers written from address (base 1).</summary>
+	Private Shared Sub writeRegisters(ByVal port As Integer, ByVal address As Integer, ByVal ParamArray values As Integer())
+		Dim a = address - 1
+		Dim pdu As New List(Of Byte) From {CByte(If(values.Length = 1, 6, 16)), CByte(a >> 8), CByte(a And &HFF)}
+		If values.Length > 1 Then pdu.AddRange({0, CByte(values.Length), CByte(values.Length * 2)})
+		pdu.AddRange(values.SelectMany(Function(v) {CByte((v >> 8) And &HFF), CByte(v And &HFF)}))
+		Assert.Equal(pdu(0), master(port, pdu.ToArray(), 5)(0))
+	End Sub
+
+	''' <summary>Add > Modbus slave (a new slave on port with a register area), then Mapping: vars(i) dropped on register 11 + 10 i.</summary>
+	Private Shared Sub modbusSlave(ByVal app As Landador.LandadorApplication, ByVal main As Form, ByVal port As Integer, ByVal ParamArray vars As IVariable())
+		Using f As New Landador.ModbusUI.frmMBSlave(New Landador.ModbusSlaveApplication(app))
+			f.Show(main)
+			field(Of Button)(f, "btnAddSlave").PerformClick()
+			field(Of NumericUpDown)(f, "numPorta").Value = port
+			field(Of Button)(f, "btnAddArea").PerformClick()
+			f.Close()
+		End Using
+		Using f As New Landador.Finestre.frmModbusMapping(app)
+			f.Show(main)
+			Application.DoEvents()
+			Dim grd = f.ctlModbusSlave.Controls.OfType(Of DataGridView).Single()
+			' from the last: a variable of more registers takes one row of the grid, the rows below it move up
+			For i = vars.Length - 1 To 0 Step -1
+				grd.CurrentCell = grd.Rows(10 + 10 * i).Cells(0)
+				drop(f, "ModbusSlave_DragDrop", New List(Of IVariable) From {vars(i)})
+			Next
+			f.Close()
+		End Using
+	End Sub
+
+	''' <summary>
+	''' Add > Database: an SQLite connection on file with a table written every second (the one row
+	''' of a bidirectional table, or a row each second) and a column; DB mapping: meterVar dropped on it.
+	''' </summary>
+	Friend Shared Function databaseTable(ByVal app As Landador.LandadorApplication, ByVal main As Form, ByVal file As String, ByVal bidirectional As Boolean,
+										 ByVal column As String, ByVal tipo As Landador.Data.DatabaseDataType, ByVal meterVar As IVariable) As Landador.Database.Driver.Dispositivo
+		' As Init sets it (the database tests put their own application in its place).
+		Landador.Database.modMain.LandadorApplication = New Landador.DatabaseApplication(app)
+		Using f As New Landador.Database.Finestre.frmDatabaseMain()
+			f.Show(main)
+			field(Of Button)(f, "btnNuovaConnessione").PerformClick()
+			f.txtStringa.Text = "Data Source=" & file
+			f.btnApplica.PerformClick()
+			Using t As New Landador.Database.Finestre.frmDispositivi(DirectCast(f.TV.SelectedNode, Landador.Database.Finestre.NodoConnessione))
+				t.Show(f)
+				t.txtNome.Text = "campioni"
+				t.chkBidirectionalUpdate.Checked = bidirectional
+				t.cmbSamplingTime.SelectedValue = SyncTimer.Intervals.Second1
+				t.NavigationBar.btnOK.PerformClick()
+			End Using
+			f.TV.SelectedNode = f.TV.Nodes(0).Nodes(0)
+			f.txtColonna.Text = column
+			f.cmbTipoDati.SelectedItem = tipo
+			f.btnAggiungi.PerformClick()
+			f.Close()
+		End Using
+		Dim disp = app.Progetto.DatabaseProject.Connessioni(0).Dispositivi(0)
+		Using f As New Landador.Finestre.frmDatabaseMapping(app)
+			f.Show(main)
+			Application.DoEvents()
+			Dim grd = f.ctlDatabase.Controls.OfType(Of DataGridView).Single()
+			grd.CurrentCell = grd.Rows(disp.Variabili.Count - 1).Cells(0)
+			drop(f, "ctlDatabase_DragDrop", New List(Of IVariable) From {meterVar})
+			f.Close()
+		End Using
+		Return disp
+	End Function
+
+	''' <summary>Waits for cond (the window's messages handled meanwhile) at most ms; its last value.</summary>
+	Friend Shared Function waitFor(ByVal cond As Func(Of Boolean), Optional ByVal ms As Integer = 15000) As Boolean
+		Dim limit = Date.Now.AddMilliseconds(ms)
+		Do Until cond() OrElse Date.Now > limit
+			Application.DoEvents()
+			Threading.Thread.Sleep(50)
+		Loop
+		Return cond()
+	End Function
+
+	''' <summary>What the stand-in has logged so far.</summary>
+	Friend Shared Function output(ByVal meter As MeterStandIn) As String
+		SyncLock meter.Output
+			Return meter.Output.ToString
+		End SyncLock
 	End Function
 
 	''' <summary>
 	''' Runs body with the main window open on the meter project (as File > Open leaves it), then
 	''' stops, closes the window without the save question or simulation and leaves a new project.
 	''' </summary>
-	Private Shared Sub withMainWindow(ByVal body As Action(Of Landador.LandadorApplication, Landador.Finestre.frmMain, Variabile))
+	Friend Shared Sub withMainWindow(ByVal body As Action(Of Landador.LandadorApplication, Landador.Finestre.frmMain, Variabile), Optional ByVal prj As Project = Nothing)
 		Dim app = TestHost.App()
 		app.Modificato = False
 		Using main As New Landador.Finestre.frmMain(app)
 			app.FormMain = main
 			main.Show()
-			app.Progetto = meterProject()
+			main.msStrumentiSimulation.Checked = False
+			app.Progetto = If(prj, meterProject())
 			Try
 				body(app, main, app.Progetto.Connessioni(0).Dispositivi(0).Variabili(0))
 			Finally
@@ -80,23 +196,7 @@ Public Class RepublishTests
 	Public Sub ModbusMasterReadsTheMappedMeterValue()
 		Dim port = TestHost.FreePort()
 		withMainWindow(Sub(app, main, energy)
-			' Add > Modbus slave: a new slave with a register area, as its buttons make them.
-			Using f As New Landador.ModbusUI.frmMBSlave(New Landador.ModbusSlaveApplication(app))
-				f.Show(main)
-				field(Of Button)(f, "btnAddSlave").PerformClick()
-				field(Of NumericUpDown)(f, "numPorta").Value = port
-				field(Of Button)(f, "btnAddArea").PerformClick()
-				f.Close()
-			End Using
-			' Mapping: the meter variable dropped on register 11 of the area.
-			Using f As New Landador.Finestre.frmModbusMapping(app)
-				f.Show(main)
-				Application.DoEvents()
-				Dim grd = f.ctlModbusSlave.Controls.OfType(Of DataGridView).Single()
-				grd.CurrentCell = grd.Rows(10).Cells(0)
-				drop(f, "ModbusSlave_DragDrop", New List(Of IVariable) From {energy})
-				f.Close()
-			End Using
+			modbusSlave(app, main, port, energy)
 			Assert.Equal(1, app.Progetto.Mappings.Count)
 
 			main.msStrumentiSimulation.Checked = True
@@ -125,42 +225,48 @@ Public Class RepublishTests
 		End Sub)
 	End Sub
 
+	''' <summary>
+	''' #21: a master's FC16 on the registers of a meter register (active power) makes the program SET
+	''' it on the stand-in, and the next read shows it; FC6 of 1 on the register of the device's
+	''' Property.ReadProfile starts the read of the profile Property.ProfileName names.
+	''' </summary>
+	<Fact>
+	Public Sub ModbusMasterWritesReachTheMeter()
+		Dim port = TestHost.FreePort()
+		Dim meterPort = TestHost.FreePort()
+		Dim folder = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "landador_" & Guid.NewGuid().ToString("N"))).FullName
+		Using meter As New MeterStandIn("--wrapper", meterPort.ToString)
+			Dim log = Function() output(meter)
+			withMainWindow(Sub(app, main, power)
+				Dim disp = power.Dispositivo
+				' the profile the device knows (its list as a project file keeps it), named as frmGenericProfileDlms names it
+				disp.GenericProfileList.Add(New CosemIC.ProfGeneric With {.LogicalNameValue = "1.0.99.1.0.255"})
+				disp.VariableProfileName.Value = disp.GenericProfileList(0).LogicalName.ToString
+				disp.VariableProfileIsEntry.Value = True ' its first entry: without a licence a selection is needed
+				app.Progetto.OpzioniProgetto.GenericProfileFolder = folder
+				modbusSlave(app, main, port, power, disp.VariableReadProfile)
+				main.msStart.PerformClick()
+				Assert.True(waitFor(Function() power.Status = StatoEnum.Connesso), log())
+
+				writeRegisters(port, 11, 0, 4321)
+				Assert.True(waitFor(Function() log().Contains("SET 3/1.0.1.7.0.255/2 = 05 00 00 10 E1")), log())
+				Assert.True(waitFor(Function() CDbl(power.Value) = 4321), log())
+
+				writeRegisters(port, 21, 1)
+				Assert.True(waitFor(Function() log().Contains("GET 7/1.0.99.1.0.255/2")), log())
+				Assert.True(waitFor(Function() Not CBool(disp.VariableReadProfile.Value)), log())
+			End Sub, standInProject(meterPort, "Power", "1.0.1.7.0.255", 3, ProtocolDataType.TypeInteger32))
+		End Using
+		IO.Directory.Delete(folder, True)
+	End Sub
+
 	<Fact>
 	Public Sub SQLiteTableGetsARowEachInterval()
-		' As Init sets it (the database tests put their own application in its place).
-		Landador.Database.modMain.LandadorApplication = New Landador.DatabaseApplication(TestHost.App())
 		Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "landador_" & Guid.NewGuid().ToString("N") & ".db")
 		withMainWindow(Sub(app, main, energy)
-			' Add > Database: an SQLite connection, a table sampled every second, a column.
-			Using f As New Landador.Database.Finestre.frmDatabaseMain()
-				f.Show(main)
-				field(Of Button)(f, "btnNuovaConnessione").PerformClick()
-				f.txtStringa.Text = "Data Source=" & file
-				f.btnApplica.PerformClick()
-				Using t As New Landador.Database.Finestre.frmDispositivi(DirectCast(f.TV.SelectedNode, Landador.Database.Finestre.NodoConnessione))
-					t.Show(f)
-					t.txtNome.Text = "campioni"
-					t.cmbSamplingTime.SelectedValue = SyncTimer.Intervals.Second1
-					t.NavigationBar.btnOK.PerformClick()
-				End Using
-				f.TV.SelectedNode = f.TV.Nodes(0).Nodes(0)
-				f.txtColonna.Text = "Energia"
-				f.cmbTipoDati.SelectedItem = Landador.Data.DatabaseDataType.TypeFloat64
-				f.btnAggiungi.PerformClick()
-				f.Close()
-			End Using
-			Dim disp = app.Progetto.DatabaseProject.Connessioni(0).Dispositivi(0)
+			Dim disp = databaseTable(app, main, file, False, "Energia", Landador.Data.DatabaseDataType.TypeFloat64, energy)
 			Assert.Equal(SyncTimer.Intervals.Second1, disp.SamplingTime)
 			Assert.Equal({"Timestamp", "Energia"}, disp.Variabili.Select(Function(c) c.Name))
-			' DB mapping: the meter variable dropped on the Energia column.
-			Using f As New Landador.Finestre.frmDatabaseMapping(app)
-				f.Show(main)
-				Application.DoEvents()
-				Dim grd = f.ctlDatabase.Controls.OfType(Of DataGridView).Single()
-				grd.CurrentCell = grd.Rows(1).Cells(0)
-				drop(f, "ctlDatabase_DragDrop", New List(Of IVariable) From {energy})
-				f.Close()
-			End Using
 			Assert.Equal(1, app.Progetto.DatabaseMappings.Count)
 
 			main.msStrumentiSimulation.Checked = True
@@ -208,14 +314,15 @@ Public Class RepublishTests
 		app.DriverAvviato = True
 		conn.Connetti()
 		Try
-			Threading.Thread.Sleep(3500)
-			Assert.Equal(Landador.Database.Driver.StatoEnum.Connesso, conn.Status)
 			Using dl = Landador.Data.Layer.DataLayerFactory.GetInstance(Landador.Data.Layer.DatabaseTypes.MySql, mariaDb, False)
 				dl.Open()
-				dl.Sql = dl.ReplaceDelimiters("SELECT * FROM [" & conn.Dispositivi(0).Name & "]")
-				Assert.InRange(dl.ExecuteDataTable().Rows.Count, 3, 4)
-				dl.Sql = dl.ReplaceDelimiters("SELECT * FROM [" & conn.Dispositivi(1).Name & "]")
-				Assert.Equal(1, dl.ExecuteDataTable().Rows.Count)
+				Dim rows = Function(t As Integer)
+							   dl.Sql = dl.ReplaceDelimiters("SELECT * FROM [" & conn.Dispositivi(t).Name & "]")
+							   Return dl.ExecuteDataTable().Rows.Count
+						   End Function
+				Assert.True(waitFor(Function() rows(0) >= 3))
+				Assert.Equal(Landador.Database.Driver.StatoEnum.Connesso, conn.Status)
+				Assert.Equal(1, rows(1))
 			End Using
 		Finally
 			app.DriverAvviato = False

@@ -130,6 +130,17 @@ Public Class TasksTests
 											   End Sub)
 	End Sub
 
+	''' <summary>readProfiles, then the stand-in's load profile to download from yesterday, as frmDispositivi's DLMS profile page sets it.</summary>
+	Private Shared Sub downloadFromYesterday(ByVal form As Landador.Finestre.frmMain, ByVal disp As Dispositivo)
+		readProfiles(form)
+		disp.CheckDownloadDlmsProfiles()
+		With disp.DownloadDlmsProfiles(0)
+			.Enabled = True
+			.LogicalName = disp.GenericProfileList(0).LogicalName
+			.DownloadFrom = Today.AddDays(-1)
+		End With
+	End Sub
+
 	''' <summary>The lines of the window's log pane.</summary>
 	Private Shared Function logText(ByVal form As Landador.Finestre.frmMain) As String
 		Application.DoEvents()
@@ -137,7 +148,7 @@ Public Class TasksTests
 		Return String.Join(vbLf, lv.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text & " " & i.SubItems(2).Text))
 	End Function
 
-	''' <summary>J10: the device dialog's Readout button; the readout lines become variables.</summary>
+	''' <summary>J10: the device dialog's Readout button; the readout lines become variables, and no error is logged.</summary>
 	<Fact>
 	Public Sub ReadoutAddsTheMeterValuesAsVariables()
 		Dim port = TestHost.FreePort()
@@ -151,6 +162,7 @@ Public Class TasksTests
 				Assert.Equal({"C.1.0", "1.8.0", "2.8.0", "32.7.0", "1.7.0", "1.6.0", "0.9.1", "0.9.2", "F.F"}, vars.Select(Function(v) v.Indirizzo))
 				Assert.Equal("1_8_0", vars(1).Name)
 				Assert.Empty(msgs)
+				Assert.DoesNotContain("Errore ", logText(form))
 				closeMain(form)
 			End Using
 		End Using
@@ -158,7 +170,8 @@ Public Class TasksTests
 
 	''' <summary>
 	''' J11: the object list read from the device equals the stand-in's objects; frmObjectListSN shows
-	''' the managed ones, a selected object becomes a variable and its value is read again.
+	''' the managed ones, a selected object becomes a variable and its value is read again, after
+	''' which the driver is stopped while the list is still open.
 	''' </summary>
 	<Fact>
 	Public Sub ObjectListShowsTheMeterObjectsAndAddsSelectedOnes()
@@ -168,6 +181,7 @@ Public Class TasksTests
 			Using form = openMain(wrapper(port), disp)
 				Dim shown As New List(Of String)
 				Dim reread As String = Nothing
+				Dim runningAfterReread As Boolean = True
 				Dim msgs = runTask(form, "btnLeggiListaOggetti",
 					Sub(dlg)
 						Dim grd = dlg.Controls.Find("grdObjList", True).OfType(Of C1.Win.FlexGrid.C1FlexGrid).First
@@ -179,6 +193,7 @@ Public Class TasksTests
 						click(dlg, "btnAddSelected")
 						click(dlg, "btnRereadOle")
 						reread = CType(grd.Rows(row).DataSource, CosemIC.ObjectListElement).ValueString
+						runningAfterReread = TestHost.App().DriverAvviato
 						dlg.Close()
 					End Sub)
 				Assert.Equal({"0.0.96.1.0.255/1", "1.0.1.8.0.255/3", "1.0.2.8.0.255/3", "1.0.32.7.0.255/3", "1.0.1.7.0.255/3", "1.0.1.6.0.255/4",
@@ -187,6 +202,7 @@ Public Class TasksTests
 				Assert.Equal(9, shown.Count)
 				Assert.Equal({"1.0.32.7.0.255_value"}, disp.Variabili.Cast(Of Variabile).Select(Function(v) v.Name))
 				Assert.InRange(Double.Parse(reread, Globalization.CultureInfo.InvariantCulture), 227.0, 233.0)
+				Assert.False(runningAfterReread)
 				Assert.Empty(msgs)
 				closeMain(form)
 			End Using
@@ -284,14 +300,7 @@ Public Class TasksTests
 		Using meter As New MeterStandIn("--wrapper", port.ToString)
 			Dim disp = dlmsDevice(Cosem.ReferencingType.LN)
 			Using form = openMain(wrapper(port), disp)
-				readProfiles(form)
-				' as frmDispositivi's DLMS profile page sets it
-				disp.CheckDownloadDlmsProfiles()
-				With disp.DownloadDlmsProfiles(0)
-					.Enabled = True
-					.LogicalName = disp.GenericProfileList(0).LogicalName
-					.DownloadFrom = Today.AddDays(-1)
-				End With
+				downloadFromYesterday(form, disp)
 				Dim folder = profileFolder()
 				runTask(form, "btnDownloadProfileDLMS")
 				Dim file = IO.Path.Combine(folder, "M1_Profile_01-00-63-01-00-FF.csv")
@@ -322,6 +331,69 @@ Public Class TasksTests
 		Assert.False(s.IsTimeScheduled(monday.AddDays(1)))
 		s.MonthDay(4) = True ' the 5th
 		Assert.True(s.IsTimeScheduled(monday.AddDays(1)))
+	End Sub
+
+	Private Const MariaDb As String = "Server=127.0.0.1;Port=3306;Database=landador_test;User ID=landador;Password=landador;SslMode=None"
+
+	''' <summary>The project's MariaDB connection named in Tools > Options as the profiles' database.</summary>
+	Private Shared Sub profilesToMariaDb()
+		Dim app = TestHost.App()
+		Landador.Database.modMain.LandadorApplication = New Landador.DatabaseApplication(app)
+		app.Progetto.DatabaseProject.Connessioni.Add(New Landador.Database.Driver.Connessione With {.Name = "db", .TipoConnessione = Landador.Data.Layer.DatabaseTypes.MySql, .StringaConnessione = MariaDb})
+		app.Progetto.OpzioniProgetto.SaveProfileOnDatabase = True
+		app.Progetto.OpzioniProgetto.Database = "db"
+	End Sub
+
+	''' <summary>The rows of a MariaDB table by time, then the table dropped.</summary>
+	Private Shared Function takeTable(ByVal table As String) As DataRow()
+		Using dl = Landador.Data.Layer.DataLayerFactory.GetInstance(Landador.Data.Layer.DatabaseTypes.MySql, MariaDb, False)
+			dl.Open()
+			Try
+				dl.Sql = dl.ReplaceDelimiters("SELECT * FROM [" & table & "] ORDER BY 1")
+				Return dl.ExecuteDataTable().Select()
+			Finally
+				dl.Sql = dl.ReplaceDelimiters("DROP TABLE IF EXISTS [" & table & "]")
+				dl.ExecuteNonQuery()
+			End Try
+		End Using
+	End Function
+
+	''' <summary>
+	''' J13 to a database: the device dialog's Download puts the DLMS load profile and IEC P.01 in
+	''' MariaDB tables; without a licence DLMS keeps the first seven rows of each step and its last,
+	''' IEC stores no measure after the sixth row.
+	''' </summary>
+	<Fact>
+	Public Sub LoadProfilesDownloadToMariaDb()
+		Dim port = TestHost.FreePort()
+		Dim iecPort = TestHost.FreePort()
+		Dim name = "T" & Date.Now.Ticks
+		Using meter As New MeterStandIn("--wrapper", port.ToString, "--iec", iecPort.ToString)
+			Dim disp = dlmsDevice(Cosem.ReferencingType.LN)
+			disp.Name = name
+			Using form = openMain(wrapper(port), disp)
+				downloadFromYesterday(form, disp)
+				profilesToMariaDb()
+				runTask(form, "btnDownloadProfileDLMS")
+				Dim rows = takeTable(name & "_Profile_01-00-63-01-00-FF")
+				Assert.True(rows.Length >= 8 AndAlso rows.Length < 96, rows.Length & logText(form))
+				Assert.Equal(450.0, CDbl(rows(5)(1)) - CDbl(rows(4)(1)))
+				closeMain(form)
+			End Using
+			Dim conn As New Connessione With {.Name = "C2", .TipoConnessione = TipiConnessione.ConnComOnTcp, .HostRemoto = "127.0.0.1", .PortaRemota = iecPort}
+			Dim iec As New Dispositivo With {.Name = name, .Attivo = True, .ProtocolType = ProtocolType.IEC, .MeterType = MeterType.EMH,
+				.EnableDownloadProfile1 = True, .DownloadProfile1From = Today.AddDays(-1),
+				.DateTimeFormat = "xyyMMddHHmmss", .DateTimeFormatShort = "xyyMMddHHmm"}
+			Using form = openMain(conn, iec)
+				profilesToMariaDb()
+				runTask(form, "btnDownloadProfileIEC")
+				Dim rows = takeTable(name & "_P.01")
+				Assert.True(rows.Length >= 96, rows.Length & logText(form))
+				Assert.Equal(450.0, CDbl(rows(5)(1)) - CDbl(rows(4)(1)))
+				Assert.True(IsDBNull(rows(6)(1)))
+				closeMain(form)
+			End Using
+		End Using
 	End Sub
 
 	''' <summary>
@@ -370,13 +442,7 @@ Public Class TasksTests
 				s.WeekDay(Now.DayOfWeek - 1 + If(Now.DayOfWeek = DayOfWeek.Sunday, 7, 0)) = True
 
 				' the due schedule while the driver runs
-				readProfiles(form)
-				disp.CheckDownloadDlmsProfiles()
-				With disp.DownloadDlmsProfiles(0)
-					.Enabled = True
-					.LogicalName = disp.GenericProfileList(0).LogicalName
-					.DownloadFrom = Today.AddDays(-1)
-				End With
+				downloadFromYesterday(form, disp)
 				Dim v As New Variabile With {.Name = "Voltage", .Attivo = True, .TipoDati = ProtocolDataType.TypeUnsigned16}
 				v.Element.LogicalName.ValueString = "0100200700FF"
 				v.Element.ClassID = 3

@@ -62,7 +62,16 @@ Public NotInheritable Class MeterStandIn
 		If Not ready.Wait(20000) Then Throw New TimeoutException("meter stand-in did not start: " & Output.ToString)
 	End Sub
 
+	''' <summary>Stops the stand-in once the driver has closed its lines (at most 3 s), as a meter outlives the sessions.</summary>
 	Public Sub Dispose() Implements IDisposable.Dispose
+		Dim sw = Stopwatch.StartNew()
+		Do While sw.ElapsedMilliseconds < 3000
+			SyncLock Output
+				Dim lines = Output.ToString
+				If Text.RegularExpressions.Regex.Matches(lines, "\] connected").Count = Text.RegularExpressions.Regex.Matches(lines, "\] closed").Count Then Exit Do
+			End SyncLock
+			Threading.Thread.Sleep(50)
+		Loop
 		Try
 			If Not mProcess.HasExited Then mProcess.Kill()
 		Catch ex As InvalidOperationException

@@ -2784,14 +2784,17 @@ Public Class Connessione
                     mVarToWrite.InScrittura = True
                     Logger.WriteInfo(testoLog(disp, TestiApp.WriteVar.FormatWith(mVarToWrite.Name, mVarToWrite.ValueToWrite.ToString())), True)
                     mVariabili.Add(mVarToWrite)
+                    ' Once sent, the answer can come on the channel's thread and set mVarToWrite to
+                    ' the next variable before this thread clears the flag of this one.
+                    Dim sent As Variabile = mVarToWrite
 
                     If mVarToWrite.Element.ClassID = 70 Then
                         If Not actionDisconnectControlReq() Then
-                            mVarToWrite.InScrittura = False
+                            sent.InScrittura = False
                             Exit Sub
                         End If
                     ElseIf Not writeVariablesReq() Then
-                        mVarToWrite.InScrittura = False
+                        sent.InScrittura = False
                         Exit Sub
                     End If
 
@@ -3728,11 +3731,14 @@ Public Class Connessione
                     End If
 
                 ' The hang-up reply ends the call. stopCommunication then finds the modem neither
-                ' idle-connected nor dialling, and completes the teardown.
+                ' idle-connected nor dialling, and completes the teardown; polling goes on as on a
+                ' direct link.
                 Case Modem.ModemCommands.HangUp
+                    ' With echo on, ATH comes back first; the call ends with the reply after it.
+                    If response = mModem.LastCommand Then mChannelPh.Receive() : Exit Sub
                     mModemConnected = False
                     OnPerformAction(dispositivoCorrente, mTaskConn)
-                    stopCommunication()
+                    If stopCommunication() AndAlso mTaskConn = TaskType.Polling Then pollingOrDelay()
             End Select
         End If
     End Sub

@@ -35,16 +35,16 @@ Partial Public Class Dispositivo
     Private mRetryOnLRCError As Integer
     ''' <summary>Tempo di attesa in millisecondi tra due messaggi consecutivi verso lo stesso dispositivo</summary>
     Private mDelayBetweenMessages As Integer
-    ''' <summary>Formato della data. Es dd/MM/yyyy oppure G</summary>
-    Private mDateFormat As String
+    ''' <summary>Formato della data. Es dd/MM/yyyy oppure G; all'inizio il primo formato delle opzioni IEC</summary>
+    Private mDateFormat As String = "yyMMdd"
     ''' <summary>Formato dell'ora. Es HH:mm:ss oppure T</summary>
-    Private mTimeFormat As String
+    Private mTimeFormat As String = "HHmmss"
     ''' <summary>Formato dell'ora. Es HH:mm oppure t</summary>
-    Private mTimeFormatShort As String
+    Private mTimeFormatShort As String = "HHmm"
     ''' <summary>Formato data + ora. Es dd/MM/yyyy + HH:mm:ss oppure g</summary>
-    Private mDateTimeFormat As String
+    Private mDateTimeFormat As String = "yyMMddHHmmss"
     ''' <summary>Formato data + ora. Es dd/MM/yyyy + HH:mm oppure g</summary>
-    Private mDateTimeFormatShort As String
+    Private mDateTimeFormatShort As String = "yyMMddHHmm"
 
     Private mHdlcAddressSize As Integer
     Private mHdlcLogicalAddress As Integer

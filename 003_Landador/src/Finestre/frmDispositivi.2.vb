@@ -98,8 +98,9 @@ Partial Friend Class frmDispositivi
             mConnessione.AddA1700Variables(mDispositivo)
          End If
       End If
-      ' cancella disables this for a new device. It becomes usable once the device exists.
+      ' cancella disables these for a new device. It becomes usable once the device exists.
       btnOpzioniIEC.Enabled = True
+      btnOpzioniDLMS.Enabled = True
       modifica(False)
       mLandadorApplication.Modificato = True
       mNodoDispositivo.UpdateName()
@@ -310,6 +311,7 @@ Partial Friend Class frmDispositivi
       End If
 
       btnOpzioniIEC.Enabled = False
+      btnOpzioniDLMS.Enabled = False
       cmbSchedulazione.SelectedIndex = 0
       ' Defaults to the first of the previous month. On 15 March this gives 1 February.
       Dim d As Date = Now().StartOfMonth().AddMonths(-1)

@@ -450,7 +450,7 @@ Partial Friend Class frmMain
         mLandadorApplication.Modificato = True
         startConnection(Driver.Connessione.TaskType.ReadObjectList)
         mStatusForm.Show(TestiApp.ReadFromDevice.FormatWith(TestiApp.ObjectList) & nodoDispositivo.Text, Background.WindowOptions.CancelOnly)
-        msStop.PerformClick()
+        msStop_Click(msStop, EventArgs.Empty)
         nodoDispositivo.Connessione.SelectedDeviceIndex = -1
 
         ' An empty object list shows a message instead of opening the list dialog.
@@ -476,7 +476,7 @@ Partial Friend Class frmMain
         ' This status window uses ProgressOnly rather than CancelOnly, unlike the other reads
         ' here.
         mStatusForm.Show(TestiApp.ReadFromDevice.FormatWith(TestiApp.SapAssignmentList) & nodoDispositivo.Text, Background.WindowOptions.ProgressOnly)
-        msStop.PerformClick()
+        msStop_Click(msStop, EventArgs.Empty)
         nodoDispositivo.Connessione.SelectedDeviceIndex = -1
 
         With nodoDispositivo.Dispositivo
@@ -508,7 +508,7 @@ Partial Friend Class frmMain
             TabControl.SelectedTab = tpLog
             startConnection(Driver.Connessione.TaskType.Readout)
             mStatusForm.Show(TestiApp.ReadFromDevice.FormatWith(TestiApp.Readout) & nodoDispositivo.Text, Background.WindowOptions.CancelOnly)
-            msStop.PerformClick()
+            msStop_Click(msStop, EventArgs.Empty)
             With nodoDispositivo
                 .Connessione.SelectedDeviceIndex = -1
                 .Dispositivo.ReadoutNumber = 0
@@ -557,7 +557,7 @@ Partial Friend Class frmMain
 
         startConnection(Driver.Connessione.TaskType.ReadGenericProfileDlms)
         mStatusForm.Show(TestiApp.ReadFromDevice.FormatWith("Generic Profile") & nodoDispositivo.Text, Background.WindowOptions.CancelOnly)
-        msStop.PerformClick()
+        msStop_Click(msStop, EventArgs.Empty)
         nodoDispositivo.Connessione.SelectedDeviceIndex = -1
     End Sub
     Public Sub ReadOleValue(ByVal ol As List(Of Driver.CosemIC.ObjectListElement))
@@ -577,7 +577,7 @@ Partial Friend Class frmMain
         ' The caption uses ol(0), so the list must hold at least one element; an empty list throws
         ' here.
         mStatusForm.Show(TestiApp.ReadFromDevice.FormatWith("Object List Value") & ol(0).LogicalName.ToString(), Background.WindowOptions.CancelOnly)
-        msStop.PerformClick()
+        msStop_Click(msStop, EventArgs.Empty)
         nodoDispositivo.Connessione.SelectedDeviceIndex = -1
     End Sub
     Public Sub ReadLoadProfile(ByVal task As Driver.Connessione.TaskType)
@@ -601,14 +601,14 @@ Partial Friend Class frmMain
         End Select
 
         mStatusForm.Show(TestiApp.ReadFromDevice.FormatWith(prof) & nodoDispositivo.Text, Background.WindowOptions.CancelOnly)
-        msStop.PerformClick()
+        msStop_Click(msStop, EventArgs.Empty)
 
         nodoDispositivo.Connessione.SelectedDeviceIndex = -1
     End Sub
 
     Private Sub mStatusForm_Cancel(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mStatusForm.Cancel
         ' A cancel stops the driver first and then closes the status window.
-        msStop.PerformClick()
+        msStop_Click(msStop, EventArgs.Empty)
         mStatusForm.Close()
     End Sub
 #End Region

@@ -74,7 +74,7 @@ Public Class DlmsMap
         End If
     End Sub
     Public Overrides Sub Write(o As Object)
-
+        If mItem IsNot Nothing Then mItem.WriteValue(o)
     End Sub
     Public Overrides ReadOnly Property IsWritable As Boolean
         Get

@@ -7,6 +7,14 @@ Namespace Controlli
         Inherits NumericUpDown
 
         ''' <summary>
+        ''' The forms give no Maximum to the boxes of addresses, times and sizes: they take any
+        ''' UInteger (NumericUpDown's own default stops at 100).
+        ''' </summary>
+        Public Sub New()
+            Maximum = UInteger.MaxValue
+        End Sub
+
+        ''' <summary>
         ''' The forms put a value in by setting Text. .NET's Value then parses that text; Mono's keeps
         ''' the old value, so the text is parsed here.
         ''' </summary>

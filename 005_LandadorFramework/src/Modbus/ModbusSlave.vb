@@ -188,6 +188,7 @@ Namespace Modbus
 					Dim a = FindArea(fc = 6, addr, 1)
 					If a Is Nothing Then Return eccezione(fc, 2)
 					a.Write(addr, {CUShort(If(fc = 5, If(qty = 0, 0, 1), qty))})
+					passaScritti(a, addr, 1)
 					Return CType(pdu.Clone(), Byte())
 				Case 15, 16
 					Dim isReg As Boolean = fc = 16
@@ -204,10 +205,24 @@ Namespace Modbus
 						End If
 					Next
 					a.Write(addr, v)
+					passaScritti(a, addr, qty)
 					Return New Byte() {fc, pdu(1), pdu(2), pdu(3), pdu(4)}
 			End Select
 			Return Nothing
 		End Function
+
+		''' <summary>
+		''' Passa all'altro lato del Mapping, se accetta scritture, il valore ora nell'immagine di
+		''' ogni variabile dell'area di cui il master ha scritto un registro (o coil).
+		''' </summary>
+		Private Shared Sub passaScritti(ByVal a As MemoryArea, ByVal addr As Integer, ByVal qty As Integer)
+			For Each v In a.Variables
+				Dim m = v.Map
+				If m Is Nothing OrElse m.MappedVar Is Nothing OrElse Not m.MappedVar.IsWritable Then Continue For
+				If v.AddressBase1 > addr + qty - 1 OrElse v.AddressBase1 + v.NumElements - 1 < addr Then Continue For
+				m.MappedVar.Write(m.GetValue())
+			Next
+		End Sub
 
 		Private Shared Function eccezione(ByVal fc As Byte, ByVal codice As Byte) As Byte()
 			Return New Byte() {CByte(fc Or &H80), codice}

@@ -15,6 +15,7 @@ Namespace Modbus
 
 		Public Sub New(ByVal v As Variable)
 			mVariable = v
+			v.Map = Me
 		End Sub
 
 		''' <summary>{slave, area, variabile}; vuota se la variabile non è più in uno slave.</summary>

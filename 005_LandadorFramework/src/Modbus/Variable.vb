@@ -18,6 +18,10 @@ Namespace Modbus
 		<XmlIgnore()>
 		Public Property MemoryArea As MemoryArea
 
+		''' <summary>Lato Modbus del Mapping della variabile (impostato da ModbusSlaveMap).</summary>
+		<XmlIgnore()>
+		Friend Property Map As ModbusSlaveMap
+
 		''' <summary>Registri (o coil) occupati: gli array contano Length elementi.</summary>
 		Public ReadOnly Property NumElements As Integer
 			Get
