@@ -14,8 +14,6 @@ Imports Landador.McLog
 <Collection("Database")>
 Public Class DatabaseTests
 
-	Private Const MariaDb As String = "Server=127.0.0.1;Port=3306;Database=landador_test;User ID=landador;Password=landador;SslMode=None"
-
 	''' <summary>The program side: running driver, licensed database, log lines kept.</summary>
 	Private Class App
 		Implements IDatabaseApplication, ILogControl
@@ -258,19 +256,19 @@ Public Class DatabaseTests
 		Dim port = TestHost.FreePort()
 		Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "landador_" & Guid.NewGuid().ToString("N") & ".db")
 		Using meter As New MeterStandIn("--wrapper", port.ToString)
-			Dim log = Function() RepublishTests.output(meter)
+			Dim log = Function() meter.Text()
 			RepublishTests.withMainWindow(Sub(app, main, serial)
 				Dim disp = RepublishTests.databaseTable(app, main, file, True, "Seriale", DatabaseDataType.Varchar, serial)
 				main.msStart.PerformClick()
 				' the row read once more after the table got the meter's value: a change from here on is the user's
 				Dim lastRead = DirectCast(GetType(Dispositivo).GetField("mLastRead", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(disp), Dictionary(Of Variabile, String))
-				Assert.True(RepublishTests.waitFor(Function() lastRead.Values.Contains("STANDIN0001")), log())
+				Assert.True(WaitFor(Function() lastRead.Values.Contains("STANDIN0001")), log())
 				Using cmd = disp.Connessione.DataLayer.Connection.CreateCommand()
 					cmd.CommandText = "UPDATE campioni SET Seriale = 'STANDIN0042'"
 					cmd.ExecuteNonQuery()
 				End Using
-				Assert.True(RepublishTests.waitFor(Function() log().Contains("SET 1/0.0.96.1.0.255/2 = 0A 0B 53 54 41 4E 44 49 4E 30 30 34 32")), log())
-				Assert.True(RepublishTests.waitFor(Function() Equals(serial.Value, "STANDIN0042")), log())
+				Assert.True(WaitFor(Function() log().Contains("SET 1/0.0.96.1.0.255/2 = 0A 0B 53 54 41 4E 44 49 4E 30 30 34 32")), log())
+				Assert.True(WaitFor(Function() Equals(serial.Value, "STANDIN0042")), log())
 			End Sub, RepublishTests.standInProject(port, "Serial", "0.0.96.1.0.255", 1, Landador.Driver.ProtocolDataType.VisibleString))
 		End Using
 		IO.File.Delete(file)

@@ -79,12 +79,6 @@ Public Class DlmsTests
 		End Try
 	End Sub
 
-	Private Shared Function Text(ByVal meter As MeterStandIn) As String
-		SyncLock meter.Output
-			Return meter.Output.ToString
-		End SyncLock
-	End Function
-
 	Private Shared Function WaitFor(ByVal cond As Func(Of Boolean), Optional ByVal ms As Integer = 15000) As Boolean
 		Dim sw = Stopwatch.StartNew()
 		While sw.ElapsedMilliseconds < ms
@@ -107,13 +101,13 @@ Public Class DlmsTests
 			Dim updates = 0
 			AddHandler volt.Updated, Sub(s, e) Threading.Interlocked.Increment(updates)
 			WhileRunning(Sub(log)
-							 Assert.True(WaitFor(Function() {serial, demand, volt}.All(Function(v) v.Status = StatoEnum.Connesso)), "no values: " & Text(meter) & log.ToString)
+							 Assert.True(WaitFor(Function() {serial, demand, volt}.All(Function(v) v.Status = StatoEnum.Connesso)), "no values: " & meter.Text() & log.ToString)
 							 Assert.Equal("STANDIN0001", CStr(serial.Value))
 							 Assert.Equal(2500.0, CDbl(demand.Value))
 							 Assert.InRange(CDbl(volt.Value), 227.0, 233.0)
 							 Assert.Equal(StatoEnum.Connesso, disp.Status)
 							 ' the next cycle opens a new association and updates the values again
-							 Assert.True(WaitFor(Function() Text(meter).Split({"AARQ"}, StringSplitOptions.None).Length > 2 AndAlso updates >= 2), "one cycle only: " & Text(meter))
+							 Assert.True(WaitFor(Function() meter.Text().Split({"AARQ"}, StringSplitOptions.None).Length > 2 AndAlso updates >= 2), "one cycle only: " & meter.Text())
 						 End Sub)
 		End Using
 	End Sub
@@ -158,7 +152,7 @@ Public Class DlmsTests
 					disp.Connessione.PortaCOM = 7
 					Dim serial = AddVar(disp, "Serial", "0.0.96.1.0.255", &H1000, 1, 2, ProtocolDataType.VisibleString)
 					WhileRunning(Sub(log)
-									 Assert.True(WaitFor(Function() serial.Status = StatoEnum.Connesso), "no values: " & Text(meter) & log.ToString)
+									 Assert.True(WaitFor(Function() serial.Status = StatoEnum.Connesso), "no values: " & meter.Text() & log.ToString)
 									 Assert.Equal("STANDIN0001", CStr(serial.Value))
 								 End Sub)
 				Finally
@@ -189,19 +183,19 @@ Public Class DlmsTests
 
 							 Assert.True(serial.WriteValue(CObj("STANDIN0042")))
 							 Assert.True(output.WriteValue(CObj(False)))
-							 Assert.True(WaitFor(Function() Equals(serial.Value, "STANDIN0042") AndAlso Equals(output.Value, False)), "not written: " & Text(meter) & log.ToString)
-							 Assert.Contains("ACTION 70/0.0.96.3.10.255/1 -> action-result 0", Text(meter))
+							 Assert.True(WaitFor(Function() Equals(serial.Value, "STANDIN0042") AndAlso Equals(output.Value, False)), "not written: " & meter.Text() & log.ToString)
+							 Assert.Contains("ACTION 70/0.0.96.3.10.255/1 -> action-result 0", meter.Text())
 							 Assert.True(output.WriteValue(CObj(True)))
-							 Assert.True(WaitFor(Function() Equals(output.Value, True)), "not reconnected: " & Text(meter) & log.ToString)
-							 Assert.Contains("ACTION 70/0.0.96.3.10.255/2 -> action-result 0", Text(meter))
+							 Assert.True(WaitFor(Function() Equals(output.Value, True)), "not reconnected: " & meter.Text() & log.ToString)
+							 Assert.Contains("ACTION 70/0.0.96.3.10.255/2 -> action-result 0", meter.Text())
 
 							 Assert.True(clock.WriteValue(CObj(Now.AddSeconds(-30))))
-							 Dim clockSets = Function() Text(meter).Split({"SET 8/0.0.1.0.0.255/2 "}, StringSplitOptions.None).Length - 1
-							 Assert.True(WaitFor(Function() clockSets() >= 2), "clock not set again: " & Text(meter) & log.ToString)
+							 Dim clockSets = Function() meter.Text().Split({"SET 8/0.0.1.0.0.255/2 "}, StringSplitOptions.None).Length - 1
+							 Assert.True(WaitFor(Function() clockSets() >= 2), "clock not set again: " & meter.Text() & log.ToString)
 							 Assert.True(WaitFor(Function() Math.Abs((CDate(clock.Value) - Now).TotalSeconds) < 3), "clock: " & clock.Value.ToString)
-							 Dim reads = Function() Text(meter).Split({"GET 1/0.0.96.1.0.255/2"}, StringSplitOptions.None).Length
+							 Dim reads = Function() meter.Text().Split({"GET 1/0.0.96.1.0.255/2"}, StringSplitOptions.None).Length
 							 Dim before = reads()
-							 Assert.True(WaitFor(Function() reads() > before + 1), "polling stopped: " & Text(meter) & log.ToString)
+							 Assert.True(WaitFor(Function() reads() > before + 1), "polling stopped: " & meter.Text() & log.ToString)
 						 End Sub)
 		End Using
 	End Sub
@@ -216,8 +210,8 @@ Public Class DlmsTests
 			WhileRunning(Sub(log)
 							 Assert.True(WaitFor(Function() serial.Status = StatoEnum.Connesso), "no values: " & log.ToString)
 							 Assert.True(serial.WriteValue(CObj("STANDIN0007")))
-							 Assert.True(WaitFor(Function() Equals(serial.Value, "STANDIN0007")), "not written: " & Text(meter) & log.ToString)
-							 Assert.Contains("WRITE 1008 = 0A 0B", Text(meter))
+							 Assert.True(WaitFor(Function() Equals(serial.Value, "STANDIN0007")), "not written: " & meter.Text() & log.ToString)
+							 Assert.Contains("WRITE 1008 = 0A 0B", meter.Text())
 						 End Sub)
 		End Using
 	End Sub
@@ -231,7 +225,7 @@ Public Class DlmsTests
 			disp.AuthenticationValue = "87654321"
 			Dim serial = AddVar(disp, "Serial", "0.0.96.1.0.255", &H1000, 1, 2, ProtocolDataType.VisibleString)
 			WhileRunning(Sub(log)
-							 Assert.True(WaitFor(Function() disp.Status = StatoEnum.Errore), "no error: " & Text(meter) & log.ToString)
+							 Assert.True(WaitFor(Function() disp.Status = StatoEnum.Errore), "no error: " & meter.Text() & log.ToString)
 							 Assert.Contains("AuthenticationFailure", log.ToString)
 							 Assert.False(disp.Online)
 							 Assert.NotEqual(StatoEnum.Connesso, serial.Status)

@@ -61,26 +61,10 @@ Public Class IecTests
 		End Using
 	End Sub
 
-	''' <summary>Waits (pumping the window's messages: the driver's timers run on it) until cond holds.</summary>
-	Private Shared Function WaitFor(ByVal cond As Func(Of Boolean), Optional ByVal ms As Integer = 15000) As Boolean
-		Dim sw = Stopwatch.StartNew()
-		While sw.ElapsedMilliseconds < ms
-			If cond() Then Return True
-			Application.DoEvents()
-			Threading.Thread.Sleep(20)
-		End While
-		Return cond()
-	End Function
-
-	Private Shared Function Text(ByVal meter As MeterStandIn) As String
-		SyncLock meter.Output
-			Return meter.Output.ToString
-		End SyncLock
-	End Function
 
 	''' <summary>The value the stand-in last answered for an IEC code (unit dropped).</summary>
 	Private Shared Function Answer(ByVal meter As MeterStandIn, ByVal code As String) As String
-		Dim m = Regex.Matches(Text(meter), Regex.Escape(code) & "\(([^)*]*)[^)]*\)")
+		Dim m = Regex.Matches(meter.Text(), Regex.Escape(code) & "\(([^)*]*)[^)]*\)")
 		Return m(m.Count - 1).Groups(1).Value
 	End Function
 
@@ -98,8 +82,8 @@ Public Class IecTests
 		Using meter As New MeterStandIn("--iec", port.ToString)
 			Dim c = NewConnection(port, "Energy=1.8.0:24", "Voltage=32.7.0:23", "Serial=C.1.0:10")
 			Dim d = c.Dispositivi(0)
-			RunStarted(c, Sub() Assert.True(WaitFor(Function() Connected(d)), Text(meter)))
-			Assert.Contains("<SOH>R1<STX>1.8.0()", Text(meter))
+			RunStarted(c, Sub() Assert.True(WaitFor(Function() Connected(d)), meter.Text()))
+			Assert.Contains("<SOH>R1<STX>1.8.0()", meter.Text())
 			Assert.Equal(Number(Answer(meter, "1.8.0")), d.Variabili(0).Value)
 			Assert.Equal(Number(Answer(meter, "32.7.0")), d.Variabili(1).Value)
 			Assert.Equal("STANDIN0001", d.Variabili(2).Value)
@@ -113,9 +97,9 @@ Public Class IecTests
 			Dim c = NewConnection(port, "Energy=1.8.0:24", "Serial=C.1.0:10")
 			Dim d = c.Dispositivi(0)
 			d.Readout = True
-			RunStarted(c, Sub() Assert.True(WaitFor(Function() Connected(d)), Text(meter)))
-			Assert.Contains("IEC <- <ACK>000<CR><LF>", Text(meter))
-			Assert.DoesNotContain("<SOH>R1", Text(meter))
+			RunStarted(c, Sub() Assert.True(WaitFor(Function() Connected(d)), meter.Text()))
+			Assert.Contains("IEC <- <ACK>000<CR><LF>", meter.Text())
+			Assert.DoesNotContain("<SOH>R1", meter.Text())
 			Assert.Equal(Number(Answer(meter, "1.8.0")), d.Variabili(0).Value)
 			Assert.Equal("STANDIN0001", d.Variabili(1).Value)
 		End Using
@@ -138,8 +122,8 @@ Public Class IecTests
 			v.Element.AttributeID = 2
 			v.TipoDati = ProtocolDataType.TypeFloat64
 			d.Variabili.Add(v)
-			RunStarted(c, Sub() Assert.True(WaitFor(Function() Connected(d)), Text(meter)))
-			Dim out = Text(meter)
+			RunStarted(c, Sub() Assert.True(WaitFor(Function() Connected(d)), meter.Text()))
+			Dim out = meter.Text()
 			Assert.Contains("IEC <- <ACK>2", out)
 			Dim hex = Regex.Match(out, "GET 3/1\.0\.1\.8\.0\.255/2 -> 06 ([0-9A-F ]{11})").Groups(1).Value
 			Assert.Equal(CDbl(Convert.ToUInt32(hex.Replace(" ", ""), 16)), v.Value)
@@ -156,12 +140,12 @@ Public Class IecTests
 			d.PasswordW5 = "12345678"
 			Dim s = d.Variabili(0)
 			RunStarted(c, Sub()
-							  Assert.True(WaitFor(Function() Connected(d)), Text(meter))
+							  Assert.True(WaitFor(Function() Connected(d)), meter.Text())
 							  Dim value As Object = "NEWSERIAL"
 							  Assert.True(s.WriteValue(value))
-							  Assert.True(WaitFor(Function() "NEWSERIAL".Equals(s.Value)), Text(meter))
+							  Assert.True(WaitFor(Function() "NEWSERIAL".Equals(s.Value)), meter.Text())
 						  End Sub)
-			Dim out = Text(meter)
+			Dim out = meter.Text()
 			Dim password = out.IndexOf("IEC <- <SOH>P1<STX>(12345678)")
 			Assert.True(password > 0, out)
 			Assert.True(out.IndexOf("IEC <- <SOH>W5<STX>C.1.0(NEWSERIAL)") > password, out)
@@ -185,11 +169,11 @@ Public Class IecTests
 											   Return Math.Min(s, 86400 - s)
 										   End Function
 			RunStarted(c, Sub()
-							  Assert.True(WaitFor(Function() Connected(d)), Text(meter))
+							  Assert.True(WaitFor(Function() Connected(d)), meter.Text())
 							  Dim late As Object = Now.AddMinutes(-10)
 							  t.WriteValue(late)
 							  ' The write is read back 10 minutes late; the driver then sets the clock.
-							  Assert.True(WaitFor(Function() Regex.Matches(Text(meter), "W5<STX>0\.9\.1\(").Count = 2 AndAlso drift() < 5), Text(meter))
+							  Assert.True(WaitFor(Function() Regex.Matches(meter.Text(), "W5<STX>0\.9\.1\(").Count = 2 AndAlso drift() < 5), meter.Text())
 						  End Sub)
 		End Using
 	End Sub
@@ -204,14 +188,14 @@ Public Class IecTests
 			d.PasswordW5 = "00000000"
 			Dim s = d.Variabili(0)
 			RunStarted(c, Sub()
-							  Assert.True(WaitFor(Function() Connected(d)), Text(meter))
+							  Assert.True(WaitFor(Function() Connected(d)), meter.Text())
 							  Dim value As Object = "NEWSERIAL"
 							  Assert.True(s.WriteValue(value))
 							  ' The meter answers NAK; the session breaks off and the next one reads again.
-							  Assert.True(WaitFor(Function() Regex.Matches(Text(meter), "C\.1\.0\(STANDIN0001\)").Count >= 2), Text(meter))
+							  Assert.True(WaitFor(Function() Regex.Matches(meter.Text(), "C\.1\.0\(STANDIN0001\)").Count >= 2), meter.Text())
 							  Assert.False(s.Scrivi)
 						  End Sub)
-			Dim out = Text(meter)
+			Dim out = meter.Text()
 			Assert.Contains("IEC <- <SOH>P1<STX>(00000000)", out)
 			Assert.DoesNotContain("W5", out)
 			Assert.Equal("STANDIN0001", s.Value)
@@ -225,10 +209,10 @@ Public Class IecTests
 			Dim c = NewConnection(port, "Unknown=9.9.9:24", "Serial=C.1.0:10")
 			Dim d = c.Dispositivi(0)
 			RunStarted(c, Sub()
-							  Assert.True(WaitFor(Function() d.Variabili(1).Status = StatoEnum.Connesso), Text(meter))
+							  Assert.True(WaitFor(Function() d.Variabili(1).Status = StatoEnum.Connesso), meter.Text())
 							  Assert.Equal(StatoEnum.Errore, d.Variabili(0).Status)
 						  End Sub)
-			Assert.Contains("(ER01)", Text(meter))
+			Assert.Contains("(ER01)", meter.Text())
 		End Using
 	End Sub
 
@@ -262,11 +246,11 @@ Public Class IecTests
 		ThroughModem(Sub(meter, c)
 						 Dim d = c.Dispositivi(0)
 						 RunStarted(c, Sub()
-										   Assert.True(WaitFor(Function() Connected(d)), Text(meter))
-										   Assert.True(WaitFor(Function() Text(meter).Contains("modem <- ATH")), Text(meter))
-										   Assert.True(WaitFor(Function() Text(meter).Substring(Text(meter).IndexOf("modem <- ATH")).Contains("OK")), Text(meter))
+										   Assert.True(WaitFor(Function() Connected(d)), meter.Text())
+										   Assert.True(WaitFor(Function() meter.Text().Contains("modem <- ATH")), meter.Text())
+										   Assert.True(WaitFor(Function() meter.Text().Substring(meter.Text().IndexOf("modem <- ATH")).Contains("OK")), meter.Text())
 									   End Sub)
-						 Dim out = Text(meter)
+						 Dim out = meter.Text()
 						 Dim dial = out.IndexOf("modem <- ATE1DT0123456")
 						 Assert.True(dial >= 0, out)
 						 Assert.True(out.IndexOf("CONNECT") > dial, out)
@@ -287,18 +271,18 @@ Public Class IecTests
 						 c.Dispositivi.Add(d2)
 						 d.RefreshTime = 1
 						 d2.RefreshTime = 1
-						 Dim calls As Func(Of String, Integer) = Function(n) Regex.Matches(Text(meter), "modem <- ATE1DT" & n).Count
+						 Dim calls As Func(Of String, Integer) = Function(n) Regex.Matches(meter.Text(), "modem <- ATE1DT" & n).Count
 						 RunStarted(c, Sub()
-										   Assert.True(WaitFor(Function() Connected(d2)), Text(meter))
+										   Assert.True(WaitFor(Function() Connected(d2)), meter.Text())
 										   ' The meter's time of day, read again on the next call.
 										   Dim first = d2.Variabili(0).Value
-										   Assert.True(WaitFor(Function() calls("0123456") >= 2 AndAlso calls("0654321") >= 2 AndAlso Not first.Equals(d2.Variabili(0).Value), 30000), Text(meter))
+										   Assert.True(WaitFor(Function() calls("0123456") >= 2 AndAlso calls("0654321") >= 2 AndAlso Not first.Equals(d2.Variabili(0).Value), 30000), meter.Text())
 										   ' Stop does not wait for a hang-up, so the calls are let end first.
 										   d.RefreshTime = 60
 										   d2.RefreshTime = 60
-										   Assert.True(WaitFor(Function() d.IsWaiting AndAlso d2.IsWaiting), Text(meter))
+										   Assert.True(WaitFor(Function() d.IsWaiting AndAlso d2.IsWaiting), meter.Text())
 									   End Sub)
-						 Assert.True(Regex.Matches(Text(meter), "modem <- ATH").Count >= 3, Text(meter))
+						 Assert.True(Regex.Matches(meter.Text(), "modem <- ATH").Count >= 3, meter.Text())
 					 End Sub)
 	End Sub
 

@@ -150,22 +150,6 @@ Public Class RepublishTests
 		Return disp
 	End Function
 
-	''' <summary>Waits for cond (the window's messages handled meanwhile) at most ms; its last value.</summary>
-	Friend Shared Function waitFor(ByVal cond As Func(Of Boolean), Optional ByVal ms As Integer = 15000) As Boolean
-		Dim limit = Date.Now.AddMilliseconds(ms)
-		Do Until cond() OrElse Date.Now > limit
-			Application.DoEvents()
-			Threading.Thread.Sleep(50)
-		Loop
-		Return cond()
-	End Function
-
-	''' <summary>What the stand-in has logged so far.</summary>
-	Friend Shared Function output(ByVal meter As MeterStandIn) As String
-		SyncLock meter.Output
-			Return meter.Output.ToString
-		End SyncLock
-	End Function
 
 	''' <summary>
 	''' Runs body with the main window open on the meter project (as File > Open leaves it), then
@@ -236,7 +220,7 @@ Public Class RepublishTests
 		Dim meterPort = TestHost.FreePort()
 		Dim folder = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "landador_" & Guid.NewGuid().ToString("N"))).FullName
 		Using meter As New MeterStandIn("--wrapper", meterPort.ToString)
-			Dim log = Function() output(meter)
+			Dim log = Function() meter.Text()
 			withMainWindow(Sub(app, main, power)
 				Dim disp = power.Dispositivo
 				' the profile the device knows (its list as a project file keeps it), named as frmGenericProfileDlms names it
@@ -246,15 +230,15 @@ Public Class RepublishTests
 				app.Progetto.OpzioniProgetto.GenericProfileFolder = folder
 				modbusSlave(app, main, port, power, disp.VariableReadProfile)
 				main.msStart.PerformClick()
-				Assert.True(waitFor(Function() power.Status = StatoEnum.Connesso), log())
+				Assert.True(WaitFor(Function() power.Status = StatoEnum.Connesso), log())
 
 				writeRegisters(port, 11, 0, 4321)
-				Assert.True(waitFor(Function() log().Contains("SET 3/1.0.1.7.0.255/2 = 05 00 00 10 E1")), log())
-				Assert.True(waitFor(Function() CDbl(power.Value) = 4321), log())
+				Assert.True(WaitFor(Function() log().Contains("SET 3/1.0.1.7.0.255/2 = 05 00 00 10 E1")), log())
+				Assert.True(WaitFor(Function() CDbl(power.Value) = 4321), log())
 
 				writeRegisters(port, 21, 1)
-				Assert.True(waitFor(Function() log().Contains("GET 7/1.0.99.1.0.255/2")), log())
-				Assert.True(waitFor(Function() Not CBool(disp.VariableReadProfile.Value)), log())
+				Assert.True(WaitFor(Function() log().Contains("GET 7/1.0.99.1.0.255/2")), log())
+				Assert.True(WaitFor(Function() Not CBool(disp.VariableReadProfile.Value)), log())
 			End Sub, standInProject(meterPort, "Power", "1.0.1.7.0.255", 3, ProtocolDataType.TypeInteger32))
 		End Using
 		IO.Directory.Delete(folder, True)
@@ -299,7 +283,6 @@ Public Class RepublishTests
 	''' </summary>
 	<Fact>
 	Public Sub TablesOfOneConnectionTakeTurns()
-		Const mariaDb = "Server=127.0.0.1;Port=3306;Database=landador_test;User ID=landador;Password=landador;SslMode=None"
 		Dim app = TestHost.App()
 		Landador.Database.modMain.LandadorApplication = New Landador.DatabaseApplication(app)
 		app.Progetto = New Project()
@@ -320,7 +303,7 @@ Public Class RepublishTests
 							   dl.Sql = dl.ReplaceDelimiters("SELECT * FROM [" & conn.Dispositivi(t).Name & "]")
 							   Return dl.ExecuteDataTable().Rows.Count
 						   End Function
-				Assert.True(waitFor(Function() rows(0) >= 3))
+				Assert.True(WaitFor(Function() rows(0) >= 3))
 				Assert.Equal(Landador.Database.Driver.StatoEnum.Connesso, conn.Status)
 				Assert.Equal(1, rows(1))
 			End Using

@@ -333,8 +333,6 @@ Public Class TasksTests
 		Assert.True(s.IsTimeScheduled(monday.AddDays(1)))
 	End Sub
 
-	Private Const MariaDb As String = "Server=127.0.0.1;Port=3306;Database=landador_test;User ID=landador;Password=landador;SslMode=None"
-
 	''' <summary>The project's MariaDB connection named in Tools > Options as the profiles' database.</summary>
 	Private Shared Sub profilesToMariaDb()
 		Dim app = TestHost.App()

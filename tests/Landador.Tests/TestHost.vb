@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
+Imports System.Text.RegularExpressions
 
 ''' <summary>
 ''' What the job tests share: the application initialised once as My.MyApp does before it builds
@@ -20,6 +21,20 @@ Public Module TestHost
 			End If
 		End SyncLock
 		Return Landador.modMain.LandadorApplication
+	End Function
+
+	''' <summary>The MariaDB database of the tests (tests/setup-mariadb.sh: landador_test, user landador on 127.0.0.1).</summary>
+	Public Const MariaDb As String = "Server=127.0.0.1;Port=3306;Database=landador_test;User ID=landador;Password=landador;SslMode=None"
+
+	''' <summary>Waits (pumping the window's messages: the driver's timers run on it) until cond holds.</summary>
+	Public Function WaitFor(ByVal cond As Func(Of Boolean), Optional ByVal ms As Integer = 15000) As Boolean
+		Dim sw = Stopwatch.StartNew()
+		While sw.ElapsedMilliseconds < ms
+			If cond() Then Return True
+			Windows.Forms.Application.DoEvents()
+			Threading.Thread.Sleep(20)
+		End While
+		Return cond()
 	End Function
 
 	''' <summary>A port nobody listens on.</summary>
@@ -62,14 +77,19 @@ Public NotInheritable Class MeterStandIn
 		If Not ready.Wait(20000) Then Throw New TimeoutException("meter stand-in did not start: " & Output.ToString)
 	End Sub
 
+	''' <summary>What the stand-in has logged so far.</summary>
+	Public Function Text() As String
+		SyncLock Output
+			Return Output.ToString
+		End SyncLock
+	End Function
+
 	''' <summary>Stops the stand-in once the driver has closed its lines (at most 3 s), as a meter outlives the sessions.</summary>
 	Public Sub Dispose() Implements IDisposable.Dispose
 		Dim sw = Stopwatch.StartNew()
 		Do While sw.ElapsedMilliseconds < 3000
-			SyncLock Output
-				Dim lines = Output.ToString
-				If Text.RegularExpressions.Regex.Matches(lines, "\] connected").Count = Text.RegularExpressions.Regex.Matches(lines, "\] closed").Count Then Exit Do
-			End SyncLock
+			Dim lines = Text()
+			If Regex.Matches(lines, "\] connected").Count = Regex.Matches(lines, "\] closed").Count Then Exit Do
 			Threading.Thread.Sleep(50)
 		Loop
 		Try

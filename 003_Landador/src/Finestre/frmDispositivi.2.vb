@@ -98,7 +98,7 @@ Partial Friend Class frmDispositivi
             mConnessione.AddA1700Variables(mDispositivo)
          End If
       End If
-      ' cancella disables these for a new device. It becomes usable once the device exists.
+      ' cancella disables these for a new device. They become usable once the device exists.
       btnOpzioniIEC.Enabled = True
       btnOpzioniDLMS.Enabled = True
       modifica(False)
