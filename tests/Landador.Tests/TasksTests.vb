@@ -359,7 +359,8 @@ Public Class TasksTests
 	''' <summary>
 	''' J13 to a database: the device dialog's Download puts the DLMS load profile and IEC P.01 in
 	''' MariaDB tables; without a licence DLMS keeps the first seven rows of each step and its last,
-	''' IEC stores no measure after the sixth row.
+	''' IEC stores no measure after the sixth row. The IEC profile variables the download adds are
+	''' saved with the project, with their types.
 	''' </summary>
 	<Fact>
 	Public Sub LoadProfilesDownloadToMariaDb()
@@ -380,17 +381,25 @@ Public Class TasksTests
 			End Using
 			Dim conn As New Connessione With {.Name = "C2", .TipoConnessione = TipiConnessione.ConnComOnTcp, .HostRemoto = "127.0.0.1", .PortaRemota = iecPort}
 			Dim iec As New Dispositivo With {.Name = name, .Attivo = True, .ProtocolType = ProtocolType.IEC, .MeterType = MeterType.EMH,
-				.EnableDownloadProfile1 = True, .DownloadProfile1From = Today.AddDays(-1),
+				.EnableDownloadProfile1 = True, .DownloadProfile1From = Today.AddDays(-1), .RowNumProfileVariables = 5,
 				.DateTimeFormat = "xyyMMddHHmmss", .DateTimeFormatShort = "xyyMMddHHmm"}
+			Dim file = IO.Path.GetTempFileName()
 			Using form = openMain(conn, iec)
+				TestHost.App().Progetto.File = file
 				profilesToMariaDb()
 				runTask(form, "btnDownloadProfileIEC")
 				Dim rows = takeTable(name & "_P.01")
 				Assert.True(rows.Length >= 96, rows.Length & logText(form))
 				Assert.Equal(450.0, CDbl(rows(5)(1)) - CDbl(rows(4)(1)))
 				Assert.True(IsDBNull(rows(6)(1)))
+				Assert.DoesNotContain("Exception", logText(form))
 				closeMain(form)
 			End Using
+			Dim saved = Project.Restore(file).GetConnessione("C2").GetDispositivo(name)
+			IO.File.Delete(file)
+			Dim types = saved.Variabili.Cast(Of Variabile).Where(Function(v) v.Name.EndsWith("_0")).Select(Function(v) v.Name & " " & v.Datatype.ToString)
+			Assert.Equal({"P01_timestamp_0 TypeDateTime", "P01_dateInt_0 TypeInteger32", "P01_timeInt_0 TypeInteger32", "P01_status_0 TypeInteger32",
+				"P01_180_0 TypeFloat64", "P01_280_0 TypeFloat64"}, types)
 		End Using
 	End Sub
 

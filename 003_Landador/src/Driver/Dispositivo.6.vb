@@ -174,7 +174,7 @@ Partial Public Class Dispositivo
 
 	Private Sub addPvarsProfili(ByVal dataset As DlmsDataSet)
 		If Not Me.CreateProfileVariables Then Exit Sub
-		Dim checkName As String = (dataset.Address & "_timestamp_").Replace(".", "")
+		Dim checkName As String = (dataset.Address & "_timestamp_0").Replace(".", "")
 		If Me.IsPresent(checkName) Then Exit Sub
 		' ValoriPx(3) holds the number of measures. Their names sit at 4, 6, 8… and their
 		' descriptions at 5, 7, 9…. Example: 2 measures read names from 4 and 6 and descriptions
