@@ -16,7 +16,7 @@ Public Class AppTests
 	Public Sub MainWindowOpensWithANewProject()
 		FromAFirstStart(
 			Sub(app)
-				Using form = Open(app)
+				Using form = TestHost.ShowMain(app)
 					Assert.Equal(Landador.modMain.NO_NAME, app.Progetto.File)
 					Assert.Equal(0, app.Progetto.Connessioni.Count)
 					Assert.True(form.MainMenuStrip IsNot Nothing OrElse form.Controls.OfType(Of MenuStrip).Any)
@@ -55,24 +55,6 @@ Public Class AppTests
 		app.Init(False, False)
 	End Sub
 
-	Private Shared Function Open(ByVal app As Landador.LandadorApplication) As frmMain
-		Dim form As New frmMain(app)
-		app.FormMain = form
-		form.Show()
-		Application.DoEvents()
-		Return form
-	End Function
-
-	''' <summary>Runs the window's events until <paramref name="cond"/> holds or <paramref name="ms"/> pass.</summary>
-	Private Shared Function Pump(ByVal cond As Func(Of Boolean), Optional ByVal ms As Integer = 10000) As Boolean
-		Dim sw = Stopwatch.StartNew()
-		While Not cond() AndAlso sw.ElapsedMilliseconds < ms
-			Application.DoEvents()
-			Threading.Thread.Sleep(20)
-		End While
-		Return cond()
-	End Function
-
 	''' <summary>Closes every modal window a menu opens, after <paramref name="onDialog"/> has seen it.</summary>
 	Private Shared Function OnModal(ByVal onDialog As Action(Of Form)) As Timer
 		Dim t As New Timer With {.Interval = 300}
@@ -91,7 +73,7 @@ Public Class AppTests
 	Public Sub OptionsAreSavedOnCloseAndAppliedAtTheNextStart()
 		FromAFirstStart(
 			Sub(app)
-				Using form = Open(app)
+				Using form = TestHost.ShowMain(app)
 					Assert.Equal("&Tools", form.msStrumenti.Text)
 					form.msStrumentiSimulation.PerformClick()
 					form.msStrumentiTopMost.PerformClick()
@@ -101,7 +83,7 @@ Public Class AppTests
 					form.Close()
 				End Using
 				Restart(app)
-				Using form = Open(app)
+				Using form = TestHost.ShowMain(app)
 					Assert.True(form.msStrumentiSimulation.Checked)
 					Assert.True(form.TopMost)
 					Assert.True(form.msStrumentiExitWithNoClient.Checked)
@@ -118,7 +100,7 @@ Public Class AppTests
 	Public Sub AutoStartGoesWithTheLastProject()
 		FromAFirstStart(
 			Sub(app)
-				Using form = Open(app)
+				Using form = TestHost.ShowMain(app)
 					form.msStrumentiAvvio.PerformClick()
 					Assert.True(form.msStrumentiUltimoProgetto.Checked)
 					form.msStrumentiUltimoProgetto.PerformClick()
@@ -135,7 +117,7 @@ Public Class AppTests
 			Sub(app)
 				app.Setting.CaricaUltimaConf = True
 				app.Setting.AvviaRidotto = True
-				Using form = Open(app)
+				Using form = TestHost.ShowMain(app)
 					Assert.False(form.msStrumentiUltimoProgetto.Checked)
 					Assert.False(form.msStrumentiRidotto.Checked)
 					Assert.NotEqual(-32000, form.Left)
@@ -169,7 +151,7 @@ Public Class AppTests
 									   "GenericProfile.htm", "OpzioniOPC.htm", "Log.htm", "MBS\ModbusSlave.htm", "Database\Database.htm"}
 						Assert.True(File.Exists(Path.Combine(app.HTMLHelp.Cartella, app.HelpPrefix & topic.Replace("\"c, "/"c))), topic)
 					Next
-					Using form = Open(app)
+					Using form = TestHost.ShowMain(app)
 						Dim shownCode As String = Nothing
 						Using t = OnModal(Sub(f)
 											  Dim code = f.Controls.Find("txtInstallationCode", False).FirstOrDefault
@@ -184,7 +166,7 @@ Public Class AppTests
 						Dim decode = Function(code As String) Landador.Base32.Base32ToBytes(Landador.Base32.TogliSeparatore(code))
 						Assert.Equal(decode(Landador.Licensing.License.GetInstallationCode()), decode(shownCode))
 						form.ShowLogger()
-						Assert.True(Pump(Function() form.ctlLogger.Control.Items.Cast(Of ListViewItem).Any(Function(i) i.SubItems(2).Text = "Licence refused: REFUSED")))
+						Assert.True(TestHost.WaitFor(Function() form.ctlLogger.Control.Items.Cast(Of ListViewItem).Any(Function(i) i.SubItems(2).Text = "Licence refused: REFUSED"), 10000))
 						Assert.False(app.License.LicenzaOK())
 						Assert.False(app.License.Option1LicenseIsOK())
 						form.Close()
@@ -233,7 +215,7 @@ Public Class AppTests
 		Try
 			FromAFirstStart(
 				Sub(app)
-					Using form = Open(app)
+					Using form = TestHost.ShowMain(app)
 						app.Progetto = NewProject(TestHost.FreePort(), 12)
 						app.Progetto.OpzioniProgetto.GenericProfileFolder = folder
 						Using t = OnModal(Sub(f) f.AcceptButton?.PerformClick())
@@ -261,7 +243,7 @@ Public Class AppTests
 		Try
 			FromAFirstStart(
 				Sub(app)
-					Using form = Open(app)
+					Using form = TestHost.ShowMain(app)
 						app.Progetto = NewProject(CType(meter.LocalEndpoint, IPEndPoint).Port, 1)
 						Dim conn = app.Progetto.Connessioni(0)
 						Dim disp = conn.Dispositivi(0)
@@ -275,7 +257,7 @@ Public Class AppTests
 
 						form.msStrumentiSimulation.PerformClick()
 						form.msStart.PerformClick()
-						Pump(Function() False, 500)
+						TestHost.WaitFor(Function() False, 500)
 						Assert.Equal(StatoEnum.Connesso, conn.Status)
 						Assert.Equal(StatoEnum.Connesso, disp.Status)
 						Assert.Equal(StatoEnum.Connesso, disp.Variabili(0).Status)

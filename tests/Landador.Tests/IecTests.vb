@@ -43,10 +43,7 @@ Public Class IecTests
 	''' </summary>
 	Private Shared Sub RunStarted(ByVal c As Connessione, ByVal body As Action)
 		Dim app = TestHost.App()
-		Using form As New Landador.Finestre.frmMain(app)
-			app.FormMain = form
-			form.Show()
-			Application.DoEvents()
+		Using form = TestHost.ShowMain(app)
 			Dim simulation As Boolean = form.msStrumentiSimulation.Checked
 			form.msStrumentiSimulation.Checked = False
 			form.AddConnessione(c)

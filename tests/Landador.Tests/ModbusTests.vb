@@ -1,4 +1,3 @@
-Imports System.Net
 Imports System.Net.Sockets
 Imports System.Windows.Forms
 Imports Landador.Modbus
@@ -6,16 +5,8 @@ Imports Landador.ModbusUI
 
 Public Class ModbusTests
 
-	Private Shared Function freePort() As Integer
-		Dim l As New TcpListener(IPAddress.Loopback, 0)
-		l.Start()
-		Dim p = CType(l.LocalEndpoint, IPEndPoint).Port
-		l.Stop()
-		Return p
-	End Function
-
 	' A Modbus TCP master in a few lines: sends one PDU, returns the response PDU.
-	Private Shared Function ask(ByVal s As NetworkStream, ByVal pdu As Byte()) As Byte()
+	Friend Shared Function ask(ByVal s As NetworkStream, ByVal pdu As Byte()) As Byte()
 		Dim frame As New List(Of Byte)({0, 7, 0, 0, 0, CByte(pdu.Length + 1), 1})
 		frame.AddRange(pdu)
 		s.Write(frame.ToArray(), 0, frame.Count)
@@ -41,7 +32,7 @@ Public Class ModbusTests
 	End Function
 
 	Private Shared Function newSlave(ByVal slaves As ModbusSlaves, ByVal area As MemoryArea) As ModbusSlave
-		Dim s As New ModbusSlave With {.Name = "S1", .Port = freePort()}
+		Dim s As New ModbusSlave With {.Name = "S1", .Port = TestHost.FreePort()}
 		s.MemoryAreas.Add(area)
 		slaves.Add(s)
 		Return s

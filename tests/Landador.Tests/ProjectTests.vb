@@ -25,11 +25,7 @@ Public Class ProjectTests
 	Private Shared Function OpenMain(ByVal app As Landador.LandadorApplication) As frmMain
 		app.Progetto = New Project()
 		app.Modificato = False
-		Dim form As New frmMain(app)
-		app.FormMain = form
-		form.Show()
-		Application.DoEvents()
-		Return form
+		Return TestHost.ShowMain(app)
 	End Function
 
 	Private Shared Sub CloseMain(ByVal app As Landador.LandadorApplication, ByVal form As frmMain)

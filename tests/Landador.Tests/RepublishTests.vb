@@ -58,26 +58,17 @@ Public Class RepublishTests
 		form.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form, {form, e})
 	End Sub
 
-	''' <summary>A request (PDU) of a Modbus TCP master to unit 1: the answer's PDU of the given length.</summary>
-	Private Shared Function master(ByVal port As Integer, ByVal pdu As Byte(), ByVal length As Integer) As Byte()
+	''' <summary>A request (PDU) of a Modbus TCP master to unit 1: the answer's PDU.</summary>
+	Private Shared Function master(ByVal port As Integer, ByVal pdu As Byte()) As Byte()
 		Using c As New TcpClient("127.0.0.1", port) With {.ReceiveTimeout = 5000}
-			Dim s = c.GetStream()
-			s.Write(New Byte() {0, 1, 0, 0, 0, CByte(pdu.Length + 1), 1}.Concat(pdu).ToArray(), 0, pdu.Length + 7)
-			Dim r(6 + length) As Byte
-			Dim n = 0
-			While n < r.Length
-				Dim k = s.Read(r, n, r.Length - n)
-				If k <= 0 Then Throw New IO.EndOfStreamException()
-				n += k
-			End While
-			Return r.Skip(7).ToArray()
+			Return ModbusTests.ask(c.GetStream(), pdu)
 		End Using
 	End Function
 
 	''' <summary>Function 3 from a Modbus TCP master: the registers read from address (base 1).</summary>
 	Private Shared Function readRegisters(ByVal port As Integer, ByVal address As Integer, ByVal count As Integer) As Integer()
 		Dim a = address - 1
-		Dim r = master(port, {3, CByte(a >> 8), CByte(a And &HFF), 0, CByte(count)}, 2 + count * 2)
+		Dim r = master(port, {3, CByte(a >> 8), CByte(a And &HFF), 0, CByte(count)})
 		Return Enumerable.Range(0, count).Select(Function(i) r(2 + i * 2) * 256 + r(3 + i * 2)).ToArray()
 	End Function
 
@@ -87,7 +78,7 @@ Public Class RepublishTests
 		Dim pdu As New List(Of Byte) From {CByte(If(values.Length = 1, 6, 16)), CByte(a >> 8), CByte(a And &HFF)}
 		If values.Length > 1 Then pdu.AddRange({0, CByte(values.Length), CByte(values.Length * 2)})
 		pdu.AddRange(values.SelectMany(Function(v) {CByte((v >> 8) And &HFF), CByte(v And &HFF)}))
-		Assert.Equal(pdu(0), master(port, pdu.ToArray(), 5)(0))
+		Assert.Equal(pdu(0), master(port, pdu.ToArray())(0))
 	End Sub
 
 	''' <summary>Add > Modbus slave (a new slave on port with a register area), then Mapping: vars(i) dropped on register 11 + 10 i.</summary>

@@ -11,9 +11,7 @@ Public Class TasksTests
 		app.Progetto = New Project()
 		' the settings file may hold Tools > Simulation from another run: tasks don't start in simulation
 		app.Setting.Simulation = False
-		Dim form As New Landador.Finestre.frmMain(app)
-		app.FormMain = form
-		form.Show()
+		Dim form = TestHost.ShowMain(app)
 		conn.Dispositivi.Add(disp)
 		form.AddConnessione(conn)
 		Dim tv = form.Controls.Find("TV", True).OfType(Of TreeView).First

@@ -26,6 +26,15 @@ Public Module TestHost
 	''' <summary>The MariaDB database of the tests (tests/setup-mariadb.sh: landador_test, user landador on 127.0.0.1).</summary>
 	Public Const MariaDb As String = "Server=127.0.0.1;Port=3306;Database=landador_test;User ID=landador;Password=landador;SslMode=None"
 
+	''' <summary>The main window on app, shown as the program's start shows it.</summary>
+	Friend Function ShowMain(ByVal app As Landador.LandadorApplication) As Landador.Finestre.frmMain
+		Dim form As New Landador.Finestre.frmMain(app)
+		app.FormMain = form
+		form.Show()
+		Windows.Forms.Application.DoEvents()
+		Return form
+	End Function
+
 	''' <summary>Waits (pumping the window's messages: the driver's timers run on it) until cond holds.</summary>
 	Public Function WaitFor(ByVal cond As Func(Of Boolean), Optional ByVal ms As Integer = 15000) As Boolean
 		Dim sw = Stopwatch.StartNew()

@@ -407,16 +407,7 @@ Partial Friend Class frmMain
                     End If
 
                     If IsNodoConnessione(ActNode) Then
-                        Dim nconn As NodoConnessione = CType(ActNode, NodoConnessione)
-                        ' Each pass removes Nodes(0) because eliminaDispositivo takes that node
-                        ' out of nconn.Nodes, so the list shrinks under the loop. The upper bound
-                        ' is read once, so every device node is removed.
-                        For i = 0 To nconn.Nodes.Count - 1
-                            eliminaDispositivo(CType(nconn.Nodes(0), NodoDispositivo))
-                        Next
-                        nconn.Connessione.RemoveTags()
-                        mLandadorApplication.Progetto.Connessioni.Remove(nconn.Connessione)
-                        TV.Nodes.Remove(nconn)
+                        eliminaConnessione(CType(ActNode, NodoConnessione))
                         ' The grids are refreshed only when the last connection is gone.
                         If TV.Nodes.Count = 0 Then
                             AggiornaGrids()
@@ -470,13 +461,7 @@ Partial Friend Class frmMain
                     sel = grdConnessioni.Selection
                     If sel.IsValid Then
                         For i = sel.BottomRow To sel.TopRow Step -1
-                            Dim nconn As NodoConnessione = GetNodoConnessione(getConnFromGrid(i))
-                            Do While nconn.Nodes.Count > 0
-                                eliminaDispositivo(CType(nconn.Nodes(0), NodoDispositivo))
-                            Loop
-                            nconn.Connessione.RemoveTags()
-                            mLandadorApplication.Progetto.Connessioni.Remove(nconn.Connessione)
-                            TV.Nodes.Remove(nconn)
+                            eliminaConnessione(GetNodoConnessione(getConnFromGrid(i)))
                         Next
                     End If
 
@@ -487,6 +472,18 @@ Partial Friend Class frmMain
         Catch ex As System.Exception
             mLandadorApplication.Logger.WriteException(ex.ToString, True)
         End Try
+    End Sub
+
+    Private Sub eliminaConnessione(ByVal nconn As NodoConnessione)
+        ' Each pass removes Nodes(0) because eliminaDispositivo takes that node
+        ' out of nconn.Nodes, so the list shrinks under the loop. The upper bound
+        ' is read once, so every device node is removed.
+        For i = 0 To nconn.Nodes.Count - 1
+            eliminaDispositivo(CType(nconn.Nodes(0), NodoDispositivo))
+        Next
+        nconn.Connessione.RemoveTags()
+        mLandadorApplication.Progetto.Connessioni.Remove(nconn.Connessione)
+        TV.Nodes.Remove(nconn)
     End Sub
 
     ''' <summary>
