@@ -358,6 +358,7 @@ namespace C1.Win.FlexGrid
                 }
 
                 Selection = PendingSelection;
+                RowEnd = rws[r];
                 //make selected new range selected again
                 for (int i = Selection.TopRow; i <= Selection.BottomRow; i++)
                 {
