@@ -166,6 +166,9 @@ public class FlexGridTests
         // Shrinking the Shift range gives row 5 its state from before the range.
         grid.ClickCell(4, 0, Keys.Shift);
         Assert.Equal(new[] { 1, 3, 4 }, SelectedRows(grid));
+        // A row added after the Shift range leaves the range's end where it was.
+        grid.Rows.Count++;
+        Assert.Equal(4, grid.RowSel);
 
         grid.Rows[6].Selected = true;
         Assert.Equal(new[] { 1, 3, 4, 6 }, SelectedRows(grid));
