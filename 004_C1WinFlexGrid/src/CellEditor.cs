@@ -106,7 +106,7 @@ namespace C1.Win.FlexGrid
         }
 
         /// <summary>The cursor moved to (r, c): an editor open on another cell is closed.</summary>
-        internal void m_i(int r, int c)
+        internal void CursorMoved(int r, int c)
         {
             if (active != null && (r != row || c != col)) { Finish(true); }
         }

@@ -35,7 +35,7 @@ namespace C1.Win.FlexGrid
             get
             {
                 if (g == null || TopRow < 0 || LeftCol < 0) { return false; }
-                return BottomRow < g.k.Count && RightCol < g.l.Count;
+                return BottomRow < g.Rows.Count && RightCol < g.Cols.Count;
             }
         }
 
@@ -44,14 +44,14 @@ namespace C1.Win.FlexGrid
         public bool ContainsCol(int col) { return col >= LeftCol && col <= RightCol; }
 
         /// <summary>The smallest range holding both ranges.</summary>
-        internal CellRange m_h(CellRange other)
+        internal CellRange Union(CellRange other)
         {
             return new CellRange(g, Math.Min(TopRow, other.TopRow), Math.Min(LeftCol, other.LeftCol),
                 Math.Max(BottomRow, other.BottomRow), Math.Max(RightCol, other.RightCol));
         }
 
         /// <summary>The part of this range inside <paramref name="area"/>; invalid when they don't meet.</summary>
-        internal CellRange m_g(CellRange area)
+        internal CellRange Intersect(CellRange area)
         {
             int top = Math.Max(TopRow, area.TopRow), bottom = Math.Min(BottomRow, area.BottomRow);
             int left = Math.Max(LeftCol, area.LeftCol), right = Math.Min(RightCol, area.RightCol);
@@ -60,14 +60,14 @@ namespace C1.Win.FlexGrid
         }
 
         /// <summary>Widens the range by the given rows and columns on every side, within the grid.</summary>
-        internal void m_j(int rows, int cols)
+        internal void Expand(int rows, int cols)
         {
             int top = Math.Max(0, TopRow - rows), left = Math.Max(0, LeftCol - cols);
             int bottom = BottomRow + rows, right = RightCol + cols;
             if (g != null)
             {
-                bottom = Math.Min(bottom, g.k.Count - 1);
-                right = Math.Min(right, g.l.Count - 1);
+                bottom = Math.Min(bottom, g.Rows.Count - 1);
+                right = Math.Min(right, g.Cols.Count - 1);
             }
             r1 = top; c1 = left; r2 = bottom; c2 = right;
         }

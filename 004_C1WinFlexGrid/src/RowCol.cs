@@ -32,7 +32,7 @@ namespace C1.Win.FlexGrid
         {
             get
             {
-                RowCollection rows = g.k;
+                RowCollection rows = g.Rows;
                 int h = height < 0 ? rows.DefaultSize : height;
                 if (rows.MinSize > 0 && h < rows.MinSize) { h = rows.MinSize; }
                 if (rows.MaxSize > 0 && h > rows.MaxSize) { h = rows.MaxSize; }
@@ -50,7 +50,7 @@ namespace C1.Win.FlexGrid
                 // OwnerDrawCell handlers set it while painting: only a change repaints.
                 if (style == value) { return; }
                 style = value;
-                g.m_bo(GridChangedTypeEnum.RowSelected, index, -1, index, -1);
+                g.NotifyChanged(GridChangedTypeEnum.RowSelected, index, -1, index, -1);
             }
         }
 
@@ -65,12 +65,12 @@ namespace C1.Win.FlexGrid
         internal bool IsNode { get { return Node != null; } }
 
         /// <summary>Sets the selected flag; true when it changed. <paramref name="repaint"/> repaints the row.</summary>
-        internal bool m_l(bool sel, bool repaint)
+        internal bool SetSelected(bool sel, bool repaint)
         {
             if (selected == sel) { return false; }
             selected = sel;
-            g.k.k = true;
-            if (repaint) { g.m_bo(GridChangedTypeEnum.RowSelected, index, -1, index, -1); }
+            g.Rows.SelectedChanged = true;
+            if (repaint) { g.NotifyChanged(GridChangedTypeEnum.RowSelected, index, -1, index, -1); }
             return true;
         }
     }
@@ -150,7 +150,7 @@ namespace C1.Win.FlexGrid
     public abstract class RowColCollection : IEnumerable
     {
         internal GridHost g;
-        internal List<RowCol> p_b = new List<RowCol>();
+        internal List<RowCol> items = new List<RowCol>();
         internal int fixedCount;
 
         internal RowColCollection(GridHost grid) { g = grid; }
@@ -159,11 +159,11 @@ namespace C1.Win.FlexGrid
 
         public int Count
         {
-            get { return p_b.Count; }
+            get { return items.Count; }
             set
             {
-                if (p_b.Count > value) { p_b.RemoveRange(value, p_b.Count - value); }
-                while (p_b.Count < value) { p_b.Add(NewItem()); }
+                if (items.Count > value) { items.RemoveRange(value, items.Count - value); }
+                while (items.Count < value) { items.Add(NewItem()); }
                 Renumber();
                 g.owner.OnStructureChanged();
             }
@@ -175,30 +175,30 @@ namespace C1.Win.FlexGrid
             set { fixedCount = value; g.owner.OnStructureChanged(); }
         }
 
-        internal RowCol this[int index] { get { return p_b[index]; } }
+        internal RowCol this[int index] { get { return items[index]; } }
 
         internal void Renumber()
         {
-            for (int i = 0; i < p_b.Count; i++) { p_b[i].index = i; }
+            for (int i = 0; i < items.Count; i++) { items[i].index = i; }
         }
 
-        public IEnumerator GetEnumerator() { return p_b.GetEnumerator(); }
+        public IEnumerator GetEnumerator() { return items.GetEnumerator(); }
     }
 
     public class RowCollection : RowColCollection
     {
         /// <summary>Set when a row's selected flag may have changed, so Selected is rebuilt.</summary>
-        internal bool k;
+        internal bool SelectedChanged;
         private RowCollection selectedRows;
 
         internal RowCollection(GridHost grid) : base(grid) { fixedCount = 1; }
 
         // A detached list of rows (Selected, and the rows marked when a ListBox Shift range starts).
-        private RowCollection(GridHost grid, List<RowCol> rows) : base(grid) { p_b = rows; }
+        private RowCollection(GridHost grid, List<RowCol> rows) : base(grid) { items = rows; }
 
         internal override RowCol NewItem() { return new Row(g); }
 
-        public new Row this[int index] { get { return (Row)p_b[index]; } }
+        public new Row this[int index] { get { return (Row)items[index]; } }
 
         public int DefaultSize { get; set; } = 18;
         public int MinSize { get; set; }
@@ -209,16 +209,16 @@ namespace C1.Win.FlexGrid
         {
             get
             {
-                if (k || selectedRows == null)
+                if (SelectedChanged || selectedRows == null)
                 {
-                    selectedRows = new RowCollection(g, p_b.FindAll(r => ((Row)r).selected));
-                    k = false;
+                    selectedRows = new RowCollection(g, items.FindAll(r => ((Row)r).selected));
+                    SelectedChanged = false;
                 }
                 return selectedRows;
             }
         }
 
-        internal bool Contains(Row row) { return p_b.Contains(row); }
+        internal bool Contains(Row row) { return items.Contains(row); }
     }
 
     public class ColumnCollection : RowColCollection
@@ -227,12 +227,12 @@ namespace C1.Win.FlexGrid
 
         internal override RowCol NewItem() { return new Column(g); }
 
-        public new Column this[int index] { get { return (Column)p_b[index]; } }
+        public new Column this[int index] { get { return (Column)items[index]; } }
 
         /// <summary>The column of that Name, or Nothing.</summary>
         public Column this[string name]
         {
-            get { return (Column)p_b.Find(c => ((Column)c).Name == name); }
+            get { return (Column)items.Find(c => ((Column)c).Name == name); }
         }
     }
 }

@@ -51,7 +51,7 @@ namespace C1.Win.FlexGrid
                     SelectRangeRows(Selection, false);
                 }
                 CurrentMode = value;
-                Grid.m_bo(GridChangedTypeEnum.RepaintGrid);
+                Grid.NotifyChanged(GridChangedTypeEnum.RepaintGrid);
             }
         }
 
@@ -94,7 +94,7 @@ namespace C1.Win.FlexGrid
             PreviousSelection = Selection;
             // Last() throws on an empty list, after the editing check has already run.
             PendingSelection = ranges.Last();
-            Grid.m_bo(GridChangedTypeEnum.BeforeSelChange);
+            Grid.NotifyChanged(GridChangedTypeEnum.BeforeSelChange);
             if (IsSuspended && !withAnimation)
             {
                 return;
@@ -107,7 +107,7 @@ namespace C1.Win.FlexGrid
             foreach (CellRange range in ranges.Take(ranges.Count - 1))
             {
                 SelectRangeRows(range, true);
-                Grid.m_bo(GridChangedTypeEnum.RepaintRange, range);
+                Grid.NotifyChanged(GridChangedTypeEnum.RepaintRange, range);
             }
             IsUpdating = true;
             CellRange last = ranges.Last();
@@ -146,7 +146,7 @@ namespace C1.Win.FlexGrid
             }
             if (CurrentMode == SelectionModeEnum.ListBox)
             {
-                Grid.k.k = true;
+                Grid.Rows.SelectedChanged = true;
             }
 
             PreviousSelection = Selection;
@@ -154,7 +154,7 @@ namespace C1.Win.FlexGrid
 
             if (!isMultiSelection)
             {
-                Grid.m_bo(GridChangedTypeEnum.BeforeSelChange);
+                Grid.NotifyChanged(GridChangedTypeEnum.BeforeSelChange);
                 if (IsSuspended && !withAnimation) { return; }
             }
 
@@ -163,17 +163,17 @@ namespace C1.Win.FlexGrid
                 int startSelRow = -1;
                 int lastSelRow = -1;
                 int n = 0;
-                var rows = Grid.k;
+                var rows = Grid.Rows;
                 for (int i = 0; i < rows.Count; i++)
                 {
                     bool newSelected = range.ContainsRow(i);
-                    // When Grid.p_b.p_p is bb.i, bb.j or bb.k, rows whose IsVisible is false are
+                    // When Grid.Options.p_p is bb.i, bb.j or bb.k, rows whose IsVisible is false are
                     // never selected.
-                    if (Grid.p_b.p_p == bb.i || Grid.p_b.p_p == bb.j || Grid.p_b.p_p == bb.k)
+                    if (Grid.Options.p_p == bb.i || Grid.Options.p_p == bb.j || Grid.Options.p_p == bb.k)
                     {
-                        newSelected = newSelected && Grid.k[i].IsVisible;
+                        newSelected = newSelected && Grid.Rows[i].IsVisible;
                     }
-                    if (rows[i].m_l(newSelected, false))
+                    if (rows[i].SetSelected(newSelected, false))
                     {
                         if (startSelRow < 0)
                         {
@@ -189,15 +189,15 @@ namespace C1.Win.FlexGrid
                 // changed, both ends stay -1 and the else branch reports -1..-1.
                 if (n > 0 && n <= 2)
                 {
-                    Grid.m_bo(GridChangedTypeEnum.RowSelected, startSelRow, -1, startSelRow, -1);
+                    Grid.NotifyChanged(GridChangedTypeEnum.RowSelected, startSelRow, -1, startSelRow, -1);
                     if (lastSelRow != startSelRow)
                     {
-                        Grid.m_bo(GridChangedTypeEnum.RowSelected, lastSelRow, -1, lastSelRow, -1);
+                        Grid.NotifyChanged(GridChangedTypeEnum.RowSelected, lastSelRow, -1, lastSelRow, -1);
                     }
                 }
                 else
                 {
-                    Grid.m_bo(GridChangedTypeEnum.RowSelected, startSelRow, -1, lastSelRow, -1);
+                    Grid.NotifyChanged(GridChangedTypeEnum.RowSelected, startSelRow, -1, lastSelRow, -1);
                 }
             }
 
@@ -236,20 +236,20 @@ namespace C1.Win.FlexGrid
                     break;
                 case SelectionModeEnum.Row:
                 case SelectionModeEnum.RowRange:
-                    int startColumn = Grid.l.Fixed;
-                    int endColumn = Grid.l.Count - 1;
+                    int startColumn = Grid.Cols.Fixed;
+                    int endColumn = Grid.Cols.Count - 1;
                     hCr = new CellRange(Grid, Selection.r1, startColumn, Selection.r2, endColumn);
                     iCr = new CellRange(Grid, range.r1, startColumn, range.r2, endColumn);
                     break;
                 case SelectionModeEnum.Column:
                 case SelectionModeEnum.ColumnRange:
-                    int startRow = Grid.k.Fixed;
-                    int endRow = Grid.k.Count - 1;
+                    int startRow = Grid.Rows.Fixed;
+                    int endRow = Grid.Rows.Count - 1;
                     hCr = new CellRange(Grid, startRow, Selection.c1, endRow, Selection.c2);
                     iCr = new CellRange(Grid, startRow, range.c1, endRow, range.c2);
                     break;
                 default:
-                    CellRange rg = Selection.m_h(range);
+                    CellRange rg = Selection.Union(range);
                     if (rg.IsValid)
                     {
                         hCr = iCr = rg;
@@ -260,76 +260,76 @@ namespace C1.Win.FlexGrid
             // are already in place.
             SetSelection(range);
 
-            Grid.v.m_i(iCr.r1, iCr.c1);
-            Grid.m_bo(GridChangedTypeEnum.AfterSelChange);
+            Grid.Editor.CursorMoved(iCr.r1, iCr.c1);
+            Grid.NotifyChanged(GridChangedTypeEnum.AfterSelChange);
 
-            if (Grid.p_b.MarqueeStyle.BorderMode == MarqueeBorderMode.CellRange)
+            if (Grid.Options.MarqueeStyle.BorderMode == MarqueeBorderMode.CellRange)
             {
-                hCr.m_j(5, 5);
+                hCr.Expand(5, 5);
             }
             Rectangle scrollRect = Rectangle.Empty;
             if (c1FlexGridBase != null)
             {
                 scrollRect = c1FlexGridBase.ScrollableRectangle;
             }
-            if (c1FlexGridBase != null && !c1FlexGridBase.m_ha(hCr.r1, hCr.c1) && !c1FlexGridBase.m_ha(hCr.r2, hCr.c2) &&
+            if (c1FlexGridBase != null && !c1FlexGridBase.IsFixedCell(hCr.r1, hCr.c1) && !c1FlexGridBase.IsFixedCell(hCr.r2, hCr.c2) &&
                 scrollRect.Width > 0 && scrollRect.Height > 0)
             {
-                CellRange notFrozenCr = hCr.m_g(c1FlexGridBase.p_q);
+                CellRange notFrozenCr = hCr.Intersect(c1FlexGridBase.ScrollableRange);
                 if (notFrozenCr.IsValid)
                 {
                     hCr = notFrozenCr;
                 }
             }
-            Grid.m_bo(GridChangedTypeEnum.RepaintRange, hCr); // previous marquee area repainting is needed, so pass it as a param
+            Grid.NotifyChanged(GridChangedTypeEnum.RepaintRange, hCr); // previous marquee area repainting is needed, so pass it as a param
 
             if (showCell && c1FlexGridBase != null)
             {
                 //Execute updating to show the selected cell properly
-                Grid.m_bo(GridChangedTypeEnum.Update);
+                Grid.NotifyChanged(GridChangedTypeEnum.Update);
                 // The far corner (r2, c2) is scrolled into view. Extending from (2,1) to (40,5)
                 // shows (40,5).
                 c1FlexGridBase.ShowCell(Selection.r2, Selection.c2);
             }
 
-            if (Grid.p_b.MarqueeStyle.BorderMode == MarqueeBorderMode.CellRange)
+            if (Grid.Options.MarqueeStyle.BorderMode == MarqueeBorderMode.CellRange)
             {
-                iCr.m_j(5, 5);
+                iCr.Expand(5, 5);
             }
 
-            if (c1FlexGridBase != null && !c1FlexGridBase.m_ha(iCr.r1, iCr.c1) && !c1FlexGridBase.m_ha(iCr.r2, iCr.c2) &&
+            if (c1FlexGridBase != null && !c1FlexGridBase.IsFixedCell(iCr.r1, iCr.c1) && !c1FlexGridBase.IsFixedCell(iCr.r2, iCr.c2) &&
                 scrollRect.Width > 0 && scrollRect.Height > 0)
             {
-                CellRange notFrozenCr = iCr.m_g(c1FlexGridBase.p_q);
+                CellRange notFrozenCr = iCr.Intersect(c1FlexGridBase.ScrollableRange);
                 if (notFrozenCr.IsValid)
                 {
                     iCr = notFrozenCr;
                 }
             }
-            Grid.m_bo(GridChangedTypeEnum.RepaintRange, iCr); // new marquee range
+            Grid.NotifyChanged(GridChangedTypeEnum.RepaintRange, iCr); // new marquee range
         }
 
         internal void SelectRowRange(C1FlexGridBase c1FlexGridBase, int r, int c, bool sel, RowCollection col)
         {
             GridHost gd = Grid;
-            RowCollection rws = gd.k;
+            RowCollection rws = gd.Rows;
             // c1FlexGridBase must not be null here.
             if (!c1FlexGridBase.FinishEditing()) { return; }
-            rws.k = true;
+            rws.SelectedChanged = true;
             if (col == null)
             {
                 PreviousSelection = PendingSelection = Selection;
                 PendingSelection.r1 = PendingSelection.r2 = r;
-                gd.m_bo(GridChangedTypeEnum.BeforeSelChange);
+                gd.NotifyChanged(GridChangedTypeEnum.BeforeSelChange);
                 // CancelIfSuspended resets the flag that was set to true just above.
                 if (CancelIfSuspended(rws)) { return; }
-                gd.m_bo(GridChangedTypeEnum.RepaintRange, Selection);
+                gd.NotifyChanged(GridChangedTypeEnum.RepaintRange, Selection);
                 Selection.r1 = Selection.r2 = r;
-                if (c >= gd.l.Fixed) { Selection.c1 = Selection.c2 = c; }
+                if (c >= gd.Cols.Fixed) { Selection.c1 = Selection.c2 = c; }
                 RowEnd = RowStart = rws[r];
-                rws[r].m_l(sel, false);
-                gd.m_bo(GridChangedTypeEnum.RowSelected, Selection);
-                gd.m_bo(GridChangedTypeEnum.AfterSelChange, r, -1);
+                rws[r].SetSelected(sel, false);
+                gd.NotifyChanged(GridChangedTypeEnum.RowSelected, Selection);
+                gd.NotifyChanged(GridChangedTypeEnum.AfterSelChange, r, -1);
             }
             else
             {
@@ -337,7 +337,7 @@ namespace C1.Win.FlexGrid
                 int endSelRow = -1;
                 PreviousSelection = PendingSelection = Selection;
                 PendingSelection.r2 = r;
-                gd.m_bo(GridChangedTypeEnum.BeforeSelChange);
+                gd.NotifyChanged(GridChangedTypeEnum.BeforeSelChange);
                 if (CancelIfSuspended(rws)) { return; }
                 // Rows leaving the range get back the state recorded in col. The second loop then
                 // applies sel to every row of the new range.
@@ -346,7 +346,7 @@ namespace C1.Win.FlexGrid
                     if (!PendingSelection.ContainsRow(i))
                     {
                         bool newSelected = col.Contains(rws[i]);
-                        if (rws[i].m_l(newSelected, false))
+                        if (rws[i].SetSelected(newSelected, false))
                         {
                             if (startSelRow < 0)
                             {
@@ -362,7 +362,7 @@ namespace C1.Win.FlexGrid
                 //make selected new range selected again
                 for (int i = Selection.TopRow; i <= Selection.BottomRow; i++)
                 {
-                    if (rws[i].m_l(sel, false))
+                    if (rws[i].SetSelected(sel, false))
                     {
                         if (startSelRow < 0)
                         {
@@ -372,9 +372,9 @@ namespace C1.Win.FlexGrid
                     }
                 }
                 
-                gd.m_bo(GridChangedTypeEnum.RowSelected, startSelRow, -1, endSelRow, -1);
-                gd.m_bo(GridChangedTypeEnum.AfterSelChange, startSelRow, -1, endSelRow, -1);
-                c1FlexGridBase.m_bd(r, c, true, false);
+                gd.NotifyChanged(GridChangedTypeEnum.RowSelected, startSelRow, -1, endSelRow, -1);
+                gd.NotifyChanged(GridChangedTypeEnum.AfterSelChange, startSelRow, -1, endSelRow, -1);
+                c1FlexGridBase.BringIntoView(r, c, true, false);
             }
         
         }
@@ -382,10 +382,10 @@ namespace C1.Win.FlexGrid
         internal void SetRowSelected(C1FlexGridBase c1FlexGridBase, int r, int c, bool sel)
         {
             if (!c1FlexGridBase.FinishEditing()) { return; }
-            Grid.k.k = true;
+            Grid.Rows.SelectedChanged = true;
             PreviousSelection = PendingSelection = Selection;
-            Grid.m_bo(GridChangedTypeEnum.BeforeSelChange);
-            if (CancelIfSuspended(Grid.k)) { return; }
+            Grid.NotifyChanged(GridChangedTypeEnum.BeforeSelChange);
+            if (CancelIfSuspended(Grid.Rows)) { return; }
             // A fixed row acts as the header checkbox and sets every row, fixed ones included.
             if (r < c1FlexGridBase.Rows.Fixed)
             {
@@ -443,18 +443,18 @@ namespace C1.Win.FlexGrid
                     }
                     // With 2 fixed rows and 12 rows in total, the fixed rows get flagged once the
                     // selected count reaches 10.
-                    if (sel && c1FlexGridBase.Rows.Selected.Count == Grid.k.Count - Grid.k.Fixed)
+                    if (sel && c1FlexGridBase.Rows.Selected.Count == Grid.Rows.Count - Grid.Rows.Fixed)
                     {
-                        for (int i = 0; i < Grid.k.Fixed; i++)
+                        for (int i = 0; i < Grid.Rows.Fixed; i++)
                         {
-                            Grid.k[i].Selected = true;
+                            Grid.Rows[i].Selected = true;
                         }
                     }
-                    else if (!sel && Grid.k.Fixed > 0)
+                    else if (!sel && Grid.Rows.Fixed > 0)
                     {
-                        for (int i = 0; i < Grid.k.Fixed; i++)
+                        for (int i = 0; i < Grid.Rows.Fixed; i++)
                         {
-                            Grid.k[i].Selected = false;
+                            Grid.Rows[i].Selected = false;
                         }
                     }
                 }
@@ -479,8 +479,8 @@ namespace C1.Win.FlexGrid
             PendingSelection.c2 = 0;
             Selection = PendingSelection;
 
-            Grid.m_bo(GridChangedTypeEnum.RowSelected, startSelRow, 0, endSelRow, 0);
-            Grid.m_bo(GridChangedTypeEnum.AfterSelChange, startSelRow, 0, endSelRow, 0);
+            Grid.NotifyChanged(GridChangedTypeEnum.RowSelected, startSelRow, 0, endSelRow, 0);
+            Grid.NotifyChanged(GridChangedTypeEnum.AfterSelChange, startSelRow, 0, endSelRow, 0);
             // Changed rows can be scattered, so the whole control is invalidated.
             c1FlexGridBase.Invalidate();
         }
@@ -489,7 +489,7 @@ namespace C1.Win.FlexGrid
         {
             if (IsSuspended)
             {
-                rows.k = false;
+                rows.SelectedChanged = false;
                 return true;
             }
             return false;
@@ -499,13 +499,13 @@ namespace C1.Win.FlexGrid
         {
             // The header checkbox is checked only when every row, fixed rows included, is
             // selected.
-            if (c == 0 && Grid.k.Fixed > r)
+            if (c == 0 && Grid.Rows.Fixed > r)
             {
-                return Grid.k.Selected.Count == Grid.k.Count;
+                return Grid.Rows.Selected.Count == Grid.Rows.Count;
             }
             // A node row counts as checked only when all its non-node descendants are selected. A
             // node with no leaf rows beneath it returns true.
-            if (c == 0 && Grid.k[r].IsNode)
+            if (c == 0 && Grid.Rows[r].IsNode)
             {
                 foreach (Row row in GetChildRows(r))
                 {
@@ -519,17 +519,17 @@ namespace C1.Win.FlexGrid
                 }
                 return true;
             }
-            return Grid.k[r].Selected;
+            return Grid.Rows[r].Selected;
         }
 
         // tree-node checkbox state derived from its child rows
         internal bool IsCellPartiallySelected(int r, int c)
         {
-            if (c == 0 && r < Grid.k.Fixed)
+            if (c == 0 && r < Grid.Rows.Fixed)
             {
-                return Grid.k.Selected.Count != 0 && !(Grid.k.Selected.Count == Grid.k.Count);
+                return Grid.Rows.Selected.Count != 0 && !(Grid.Rows.Selected.Count == Grid.Rows.Count);
             }
-            else if (c == 0 && Grid.k[r].IsNode)
+            else if (c == 0 && Grid.Rows[r].IsNode)
             {
                 int childRowsCount = 0;
                 int selctedChildsCount = 0;
@@ -557,7 +557,7 @@ namespace C1.Win.FlexGrid
 
         internal bool ContainsCell(int r, int c)
         {
-            if (Grid.m_i(r, c)) { return false; }
+            if (Grid.IsCellOutside(r, c)) { return false; }
             switch (CurrentMode)
             {
                 case SelectionModeEnum.Cell:
@@ -620,8 +620,8 @@ namespace C1.Win.FlexGrid
                 case SelectionModeEnum.ListBox:
                 case SelectionModeEnum.CheckBox:
                     // Bounds are checked before indexing, and a selected column also counts.
-                    return r < Grid.k.Count && c < Grid.l.Count && 
-                        (Grid.k[r].Selected || Grid.l[c].Selected);
+                    return r < Grid.Rows.Count && c < Grid.Cols.Count && 
+                        (Grid.Rows[r].Selected || Grid.Cols[c].Selected);
             }
             return false;
         }
@@ -646,7 +646,7 @@ namespace C1.Win.FlexGrid
         
         internal bool IsFocusCellVisible()
         {
-            return !Grid.m_f(Selection.r1, Selection.c1);
+            return !Grid.IsCellHidden(Selection.r1, Selection.c1);
         }
 
         internal CellRange GetSelection()
@@ -666,14 +666,14 @@ namespace C1.Win.FlexGrid
             {
                 case SelectionModeEnum.Column:
                 case SelectionModeEnum.ColumnRange:
-                    crg.r1 = Grid.k.Fixed;
-                    crg.r2 = Grid.k.Count - 1;
+                    crg.r1 = Grid.Rows.Fixed;
+                    crg.r2 = Grid.Rows.Count - 1;
                     break;
                 case SelectionModeEnum.Row:
                 case SelectionModeEnum.RowRange:
                 case SelectionModeEnum.ListBox:
-                    crg.c1 = Grid.l.Fixed;
-                    crg.c2 = Grid.l.Count - 1;
+                    crg.c1 = Grid.Cols.Fixed;
+                    crg.c2 = Grid.Cols.Count - 1;
                     break;
             }
             return crg;
@@ -692,9 +692,9 @@ namespace C1.Win.FlexGrid
         {
             if (range.r1 < -2 || range.c1 < -2 || range.r2 < -2 || range.c2 < -2) return true;
             GridHost gd = Grid;
-            int max = gd.k.Count - 1;
+            int max = gd.Rows.Count - 1;
             if (range.r1 > max || range.r2 > max) return true;
-            max = gd.l.Count - 1;
+            max = gd.Cols.Count - 1;
             if (range.c1 > max || range.c2 > max) return true;
             return false;
         }
@@ -707,16 +707,16 @@ namespace C1.Win.FlexGrid
             PendingSelection = PreviousSelection = Selection;
             GridHost gd = Grid;
             int r = PendingSelection.r1;
-            ClampIndex(gd.k, ref r, ref RowStart);
+            ClampIndex(gd.Rows, ref r, ref RowStart);
             PendingSelection.r1 = r;
             r = PendingSelection.r2;
-            ClampIndex(gd.k, ref r, ref RowEnd);
+            ClampIndex(gd.Rows, ref r, ref RowEnd);
             PendingSelection.r2 = r;
             r = PendingSelection.c1;
-            ClampIndex(gd.l, ref r, ref ColStart);
+            ClampIndex(gd.Cols, ref r, ref ColStart);
             PendingSelection.c1 = r;
             r = PendingSelection.c2;
-            ClampIndex(gd.l, ref r, ref ColEnd);
+            ClampIndex(gd.Cols, ref r, ref ColEnd);
             PendingSelection.c2 = r;
             if (!PendingSelection.Equals(PreviousSelection))
             {
@@ -753,7 +753,7 @@ namespace C1.Win.FlexGrid
             }
             if (rowcol != null && rc.Count >= rc.Fixed)
             {
-                int i = rc.p_b.IndexOf(rowcol);
+                int i = rc.items.IndexOf(rowcol);
                 if (i > -1 && i >= rc.Fixed)
                 {
                     index = i;
@@ -784,8 +784,8 @@ namespace C1.Win.FlexGrid
         {
             if (CurrentMode == SelectionModeEnum.ListBox && r2 != r1)
             {
-                Grid.k[r2].m_l(false, false);
-                Grid.k[r1].m_l(true, false);
+                Grid.Rows[r2].SetSelected(false, false);
+                Grid.Rows[r1].SetSelected(true, false);
             }
         }
 
@@ -793,12 +793,12 @@ namespace C1.Win.FlexGrid
         {
             GridHost gd = Grid;
             Selection = range;
-            // Indices for which Grid.m_d or m_e returns true store null instead of a row or column
+            // Indices for which Grid.IsRowOutside or IsColOutside returns true store null instead of a row or column
             // reference.
-            RowStart = gd.m_d(range.r1) ? null : gd.k[range.r1];
-            RowEnd = gd.m_d(range.r2) ? null : gd.k[range.r2];
-            ColStart = gd.m_e(range.c1) ? null : gd.l[range.c1];
-            ColEnd = gd.m_e(range.c2) ? null : gd.l[range.c2];
+            RowStart = gd.IsRowOutside(range.r1) ? null : gd.Rows[range.r1];
+            RowEnd = gd.IsRowOutside(range.r2) ? null : gd.Rows[range.r2];
+            ColStart = gd.IsColOutside(range.c1) ? null : gd.Cols[range.c1];
+            ColEnd = gd.IsColOutside(range.c2) ? null : gd.Cols[range.c2];
         }
 
         //Multiple selection
@@ -855,22 +855,22 @@ namespace C1.Win.FlexGrid
             foreach (CellRange range in MultiRanges)
             {
                 SelectRangeRows(range, false);
-                Grid.m_bo(GridChangedTypeEnum.RepaintRange, range);
+                Grid.NotifyChanged(GridChangedTypeEnum.RepaintRange, range);
             }
             MultiRanges.Clear();
         }
 
         private void SelectRangeRows(CellRange cr, bool sel)
         {
-            if (Grid.m_d(cr.TopRow))
+            if (Grid.IsRowOutside(cr.TopRow))
             {
                 return;
             }
             // The bottom is clamped to the current row count, so rows 8..20 with 12 rows touch
             // only 8..11.
-            for (int i = cr.TopRow; i <= Math.Min(cr.BottomRow, Grid.k.Count - 1); i++)
+            for (int i = cr.TopRow; i <= Math.Min(cr.BottomRow, Grid.Rows.Count - 1); i++)
             {
-                Grid.k[i].m_l(sel, false);
+                Grid.Rows[i].SetSelected(sel, false);
             }
         }
 
@@ -881,7 +881,7 @@ namespace C1.Win.FlexGrid
         /// </summary>
         private IEnumerable<Row> GetChildRows(int parentIndex)
         {
-            RowCollection rws = Grid.k;
+            RowCollection rws = Grid.Rows;
             if (rws.Count <= parentIndex) { yield break; }
             Row parentRow = rws[parentIndex];
             int level = parentRow.Node != null ? parentRow.Node.Level : 0;

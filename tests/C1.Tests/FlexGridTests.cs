@@ -255,13 +255,13 @@ public class FlexGridTests
         grid.BeforeDoubleClick += (s, e) => e.Cancel = cancel;
 
         grid.DoubleClickAt(10, 20);
-        Assert.False(grid.Grid.v.IsEditing);
+        Assert.False(grid.Grid.Editor.IsEditing);
         cancel = false;
         grid.Cols[0].AllowEditing = false;
         grid.DoubleClickAt(10, 20);
-        Assert.False(grid.Grid.v.IsEditing);
+        Assert.False(grid.Grid.Editor.IsEditing);
         grid.DoubleClickAt(100, 20);
-        Assert.True(grid.Grid.v.IsEditing);
+        Assert.True(grid.Grid.Editor.IsEditing);
     }
 
     [Fact]
