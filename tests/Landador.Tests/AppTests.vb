@@ -6,7 +6,7 @@ Imports Landador.Driver
 Imports Landador.Finestre
 
 ''' <summary>
-''' J1 (start), J19 (options), J22 (help, licence), J23 (simulation): the main window as My.MyApp
+''' The start, options, help and licence, and simulation: the main window as My.MyApp
 ''' builds it after Init, driven through its menus.
 ''' </summary>
 <Collection("App")>
@@ -68,7 +68,7 @@ Public Class AppTests
 		Return t
 	End Function
 
-	''' <summary>J19: start toggles and the language chosen in Tools are saved on close and applied at the next start.</summary>
+	''' <summary>Start toggles and the language chosen in Tools are saved on close and applied at the next start.</summary>
 	<Fact>
 	Public Sub OptionsAreSavedOnCloseAndAppliedAtTheNextStart()
 		FromAFirstStart(
@@ -127,7 +127,7 @@ Public Class AppTests
 	End Sub
 
 	''' <summary>
-	''' J22: the guide's pages lie beside the program; Help > Registration shows the installation
+	''' The guide's pages lie beside the program; Help > Registration shows the installation
 	''' code and asks the licence server (its stand-in), which refuses: the licence stays refused.
 	''' </summary>
 	<Fact>
@@ -233,7 +233,7 @@ Public Class AppTests
 	End Sub
 
 	''' <summary>
-	''' J23: Tools > Simulation, Start: everything shows Connesso and no channel is opened; a value
+	''' Tools > Simulation, Start: everything shows Connesso and no channel is opened; a value
 	''' typed in the grid shows at once.
 	''' </summary>
 	<Fact>

@@ -8,7 +8,7 @@ Imports Landador.Database.Finestre
 Imports Landador.Mapping
 Imports Landador.McLog
 
-' Database output (J16): tables written through 001's Connessione and Dispositivo as the program
+' Database output: tables written through 001's Connessione and Dispositivo as the program
 ' joins them (project -> connection -> table -> columns, columns mapped to meter variables).
 ' MariaDB comes from tests/setup-mariadb.sh (landador_test, user landador on 127.0.0.1).
 <Collection("Database")>

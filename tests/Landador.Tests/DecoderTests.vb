@@ -4,7 +4,7 @@ Imports Landador.Driver
 Imports Landador.Driver.DataLink
 
 ''' <summary>
-''' J18: the DLMS decoder window as the toolbar's Decode button opens it (shown after Ctrl+T three times
+''' The DLMS decoder window as the toolbar's Decode button opens it (shown after Ctrl+T three times
 ''' in the log pane), and the IEC window as the DLMS window's Decode IEC button opens it; input set,
 ''' Decode clicked, output read.
 ''' </summary>

@@ -2,7 +2,7 @@ Imports Landador.Driver
 Imports Landador.Driver.Cosem
 
 ''' <summary>
-''' J6 and J8 for DLMS: a project built as the dialogs build it (connection, DLMS device, variables by
+''' Reading and writing over DLMS: a project built as the dialogs build it (connection, DLMS device, variables by
 ''' class/OBIS/attribute), started as the main window's Start does, against the meter stand-in.
 ''' </summary>
 <Collection("App")>
@@ -112,19 +112,19 @@ Public Class DlmsTests
 		End Using
 	End Sub
 
-	''' <summary>J6: LN over the TCP wrapper, no security.</summary>
+	''' <summary>LN over the TCP wrapper, no security.</summary>
 	<Fact>
 	Public Sub PollLnWrapperNoSecurity()
 		PollAndCheck(TipiConnessione.WrapperTCP, "--wrapper", ReferencingType.LN, AuthenticationType.NO_SECURITY)
 	End Sub
 
-	''' <summary>J6: SN over HDLC in Consereth frames, low security (password).</summary>
+	''' <summary>SN over HDLC in Consereth frames, low security (password).</summary>
 	<Fact>
 	Public Sub PollSnConserethLowSecurity()
 		PollAndCheck(TipiConnessione.ConserethTCP, "--consereth", ReferencingType.SN, AuthenticationType.LOW_SECURITY)
 	End Sub
 
-	''' <summary>J6: LN over HDLC on raw TCP, high security (HLS) and a ciphered association.</summary>
+	''' <summary>LN over HDLC on raw TCP, high security (HLS) and a ciphered association.</summary>
 	<Fact>
 	Public Sub PollLnHdlcHighSecurityCiphered()
 		PollAndCheck(TipiConnessione.ConnComOnTcp, "--hdlc", ReferencingType.LN, AuthenticationType.HIGH_SECURITY,
@@ -137,7 +137,7 @@ Public Class DlmsTests
 	End Sub
 
 	''' <summary>
-	''' J6 on a COM line: a pseudo-terminal linked by socat to the stand-in's serial port stands for
+	''' Reading on a COM line: a pseudo-terminal linked by socat to the stand-in's serial port stands for
 	''' COM7 (the "COM7" appSettings key of this test assembly's App.config).
 	''' </summary>
 	<Fact>
@@ -163,7 +163,7 @@ Public Class DlmsTests
 	End Sub
 
 	''' <summary>
-	''' J8: values written from the grid while running (LN SET of the serial, ACTION on the disconnect
+	''' Values written from the grid while running (LN SET of the serial, ACTION on the disconnect
 	''' control, both ways) are read back; a clock written 30 s behind is then set again by
 	''' IsClockToUpdate, and polling goes on.
 	''' </summary>
@@ -200,7 +200,7 @@ Public Class DlmsTests
 		End Using
 	End Sub
 
-	''' <summary>J8 on an SN meter: a Write-Request, read back on the next cycle.</summary>
+	''' <summary>Writing to an SN meter: a Write-Request, read back on the next cycle.</summary>
 	<Fact>
 	Public Sub WriteSnVariable()
 		Dim port = TestHost.FreePort()

@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 Imports Landador.Driver
 
 ''' <summary>
-''' J7, J8 for IEC 62056-21, and J9: a connection with its IEC device and variables (OBIS codes) built
+''' Reading and writing over IEC 62056-21, and dialling a modem: a connection with its IEC device and variables (OBIS codes) built
 ''' as the dialogs build them, added to the main window and started by its Start item, against the
 ''' meter stand-in (stubs/meter).
 ''' </summary>
@@ -257,7 +257,7 @@ Public Class IecTests
 					 End Sub)
 	End Sub
 
-	''' <summary>Issue #24: after each hang-up polling goes on, so every device on the modem is dialled again.</summary>
+	''' <summary>After each hang-up polling goes on, so every device on the modem is dialled again.</summary>
 	<Fact>
 	Public Sub J9_RedialsEachModemDeviceEveryReadInterval()
 		ThroughModem(Sub(meter, c)

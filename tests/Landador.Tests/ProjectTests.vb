@@ -5,7 +5,7 @@ Imports Landador.Driver
 Imports Landador.Finestre
 
 ''' <summary>
-''' J2-J5, J17, J20: a project edited from the main window through its dialogs (frmConnessioni,
+''' A project edited from the main window through its dialogs (frmConnessioni,
 ''' frmDispositivi, frmVariabili), saved, reopened from the recent-files list; the Edit menu; the
 ''' values export; the log pane and its hidden toggles.
 ''' </summary>
@@ -87,7 +87,7 @@ Public Class ProjectTests
 		End Using
 	End Sub
 
-	''' <summary>J4: a device's DLMS options open only once it exists, with its values, and keep what is changed.</summary>
+	''' <summary>A device's DLMS options open only once it exists, with its values, and keep what is changed.</summary>
 	<Fact>
 	Public Sub DlmsOptionsOpenOnlyForACreatedDevice()
 		Dim app = TestHost.App()

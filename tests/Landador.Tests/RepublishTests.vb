@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 Imports Landador.Driver
 
 ''' <summary>
-''' J15 and J16: meter values republished to a Modbus slave and to a database, from the main
+''' Meter values republished to a Modbus slave and to a database, from the main
 ''' window's Start, with the mapping forms and the application objects the program joins.
 ''' Meter values come from the simulation mode (a written value applies at once).
 ''' </summary>

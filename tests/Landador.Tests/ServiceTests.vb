@@ -7,7 +7,7 @@ Imports Landador.Driver.Cosem
 Imports Landador.McLog
 
 ''' <summary>
-''' J21: the service as mono-service runs it (InitService, then LandadorService's OnStart and OnStop),
+''' The service as mono-service runs it (InitService, then LandadorService's OnStart and OnStop),
 ''' driven in-process; a WCF client on its control channel.
 ''' </summary>
 <Collection("App")>

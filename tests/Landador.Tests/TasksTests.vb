@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports Landador.Driver
 
-''' <summary>J10-J14: the device tasks as the main window starts them, against the meter stand-in.</summary>
+''' <summary>The device tasks as the main window starts them, against the meter stand-in.</summary>
 <Collection("App")>
 Public Class TasksTests
 
@@ -119,7 +119,7 @@ Public Class TasksTests
 		Return IO.File.ReadAllLines(file).Skip(2).Select(Function(l) l.Split(";"c)).ToList
 	End Function
 
-	''' <summary>J11 then frmGenericProfileDlms's update: the device's profile list holds the stand-in's profile.</summary>
+	''' <summary>The object list, then frmGenericProfileDlms's update: the device's profile list holds the stand-in's profile.</summary>
 	Private Shared Sub readProfiles(ByVal form As Landador.Finestre.frmMain)
 		runTask(form, "btnLeggiListaOggetti", Sub(dlg) dlg.Close())
 		runTask(form, "btnGenericProfileDLMS", Sub(dlg)
@@ -146,7 +146,7 @@ Public Class TasksTests
 		Return String.Join(vbLf, lv.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text & " " & i.SubItems(2).Text))
 	End Function
 
-	''' <summary>J10: the device dialog's Readout button; the readout lines become variables, and no error is logged.</summary>
+	''' <summary>The device dialog's Readout button; the readout lines become variables, and no error is logged.</summary>
 	<Fact>
 	Public Sub ReadoutAddsTheMeterValuesAsVariables()
 		Dim port = TestHost.FreePort()
@@ -167,7 +167,7 @@ Public Class TasksTests
 	End Sub
 
 	''' <summary>
-	''' J11: the object list read from the device equals the stand-in's objects; frmObjectListSN shows
+	''' The object list read from the device equals the stand-in's objects; frmObjectListSN shows
 	''' the managed ones, a selected object becomes a variable and its value is read again, after
 	''' which the driver is stopped while the list is still open.
 	''' </summary>
@@ -207,7 +207,7 @@ Public Class TasksTests
 		End Using
 	End Sub
 
-	''' <summary>J11 on an SN meter: the object list carries the base names; the SAP assignment is shown.</summary>
+	''' <summary>The object list of an SN meter: the object list carries the base names; the SAP assignment is shown.</summary>
 	<Fact>
 	Public Sub SnObjectListAndSapAssignment()
 		Dim port = TestHost.FreePort()
@@ -227,7 +227,7 @@ Public Class TasksTests
 	End Sub
 
 	''' <summary>
-	''' J12: frmGenericProfileDlms reads the profile on demand into a CSV file: by range (capped to 60
+	''' frmGenericProfileDlms reads the profile on demand into a CSV file: by range (capped to 60
 	''' minutes without a licence), by entry (capped to entries 1..11) and, with no selection, not at all.
 	''' </summary>
 	<Fact>
@@ -265,7 +265,7 @@ Public Class TasksTests
 		End Using
 	End Sub
 
-	''' <summary>J13: the IEC P.01 profile by the device dialog's button to CSV; rows after the sixth masked.</summary>
+	''' <summary>The IEC P.01 profile by the device dialog's button to CSV; rows after the sixth masked.</summary>
 	<Fact>
 	Public Sub IecLoadProfileToCsv()
 		Dim port = TestHost.FreePort()
@@ -291,7 +291,7 @@ Public Class TasksTests
 		End Using
 	End Sub
 
-	''' <summary>J13: the DLMS load profile by the device dialog's button to CSV; rows after the sixth masked.</summary>
+	''' <summary>The DLMS load profile by the device dialog's button to CSV; rows after the sixth masked.</summary>
 	<Fact>
 	Public Sub DlmsLoadProfileToCsv()
 		Dim port = TestHost.FreePort()
@@ -314,7 +314,7 @@ Public Class TasksTests
 		End Using
 	End Sub
 
-	''' <summary>J14: a schedule is due only at one of its times on one of its days.</summary>
+	''' <summary>A schedule is due only at one of its times on one of its days.</summary>
 	<Fact>
 	Public Sub ScheduleIsDueAtItsTimesAndDays()
 		TestHost.App()
@@ -355,7 +355,7 @@ Public Class TasksTests
 	End Function
 
 	''' <summary>
-	''' J13 to a database: the device dialog's Download puts the DLMS load profile and IEC P.01 in
+	''' Profiles to a database: the device dialog's Download puts the DLMS load profile and IEC P.01 in
 	''' MariaDB tables; without a licence DLMS keeps the first seven rows of each step and its last,
 	''' IEC stores no measure after the sixth row. The IEC profile variables the download adds are
 	''' saved with the project, with their types.
@@ -402,7 +402,7 @@ Public Class TasksTests
 	End Sub
 
 	''' <summary>
-	''' J14: Tools > Schedules adds a schedule (frmSchedule), edits its days and deletes it; while the
+	''' Tools > Schedules adds a schedule (frmSchedule), edits its days and deletes it; while the
 	''' driver runs, the scheduler at a due minute marks the device and its DLMS profile download runs
 	''' into the database table the project options name (SQLite).
 	''' </summary>
