@@ -8,7 +8,7 @@ Imports Landador.Database.Finestre
 Imports Landador.Mapping
 Imports Landador.McLog
 
-' Database output: tables written through 001's Connessione and Dispositivo as the program
+' Database output: tables written through Landador.Database's Connessione and Dispositivo as the program
 ' joins them (project -> connection -> table -> columns, columns mapped to meter variables).
 ' MariaDB comes from tests/setup-mariadb.sh (landador_test, user landador on 127.0.0.1).
 <Collection("Database")>
@@ -305,7 +305,7 @@ Public Class DatabaseTests
 	End Sub
 
 	''' <summary>
-	''' The project file keeps connections, tables and columns under names of their own (003 has
+	''' The project file keeps connections, tables and columns under names of their own (the program has
 	''' its Dispositivo and Variabile too); read back, each table and column knows its parent again.
 	''' </summary>
 	<Fact>
