@@ -15,10 +15,10 @@ Public Class ServiceSettings
         MyBase.New(file)
     End Sub
     Public Shared Shadows Function Restore(file As String) As ServiceSettings
-        Return DirectCast(UserSettingsBase.Restore(Of ServiceSettings)(file), ServiceSettings)
+        Return UserSettingsBase.Restore(Of ServiceSettings)(file)
     End Function
     Public Shared Shadows Function Restore() As ServiceSettings
-        Return DirectCast(UserSettingsBase.Restore(Of ServiceSettings)(), ServiceSettings)
+        Return UserSettingsBase.Restore(Of ServiceSettings)()
     End Function
     Public Shared Shadows Function RestoreOrEmpty(file As String) As ServiceSettings
         If IO.File.Exists(file) Then

@@ -107,7 +107,7 @@ Friend Class LandadorApplication
 	''' A project still named "__NO_NAME__" is never written, and Modificato keeps its value.
 	''' </summary>
 	Public Sub SaveProject()
-		If mProgetto.File <> "__NO_NAME__" Then
+		If mProgetto.File <> NO_NAME Then
 			mProgetto.Save()
 			Modificato = False
 		End If
@@ -154,7 +154,7 @@ Friend Class LandadorApplication
 		End Set
 	End Property
 
-	Private WithEvents mTimerScheduler As New SyncTimer With {.Interval = CType(60, SyncTimer.Intervals)}
+	Private WithEvents mTimerScheduler As New SyncTimer With {.Interval = SyncTimer.Intervals.Minute1}
 
 	Private mTestDebug As Boolean = False
 	Public Property TestDebug() As Boolean

@@ -232,7 +232,7 @@ Friend Class frmVariabili
 
             ' Combos are filled before cancella or toFrm so that setting SelectedValue finds
             ' matching items.
-            With CType(mLandadorApplication.Config, Risorse.Configuration)
+            With mLandadorApplication.Config
                   Utils.ControlUtils.SetDataSourceCombo(cmbClassID, .ManagedClassID)
                   Utils.ControlUtils.SetDataSourceCombo(cmbDlmsTipoDati, .DlmsDataType)
                   Utils.ControlUtils.SetDataSourceCombo(cmbTipoDati, .VarDataType)

@@ -57,7 +57,7 @@ Friend Class frmConnessioni
     End Sub
 
     Private Sub NavigationBar_ButtonHelpClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles NavigationBar.ButtonHelpClick
-        If CType(cmbTipoConnessione.SelectedValue, Integer) = 2 Then
+        If CType(cmbTipoConnessione.SelectedValue, Integer) = TipiConnessione.ConnCOM Then
             mLandadorApplication.HTMLHelp.VisualizzaTopic("ConnessioniR.htm", Nothing)
         Else
             mLandadorApplication.HTMLHelp.VisualizzaTopic("Connessioni.htm", Nothing)

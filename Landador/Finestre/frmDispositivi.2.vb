@@ -272,7 +272,7 @@ Partial Friend Class frmDispositivi
       mConformance.SetDefaultValue(Driver.Cosem.ReferencingType.SN)
       chkResponseOnSetMode.Checked = False
 
-      cmbProtocol.SelectedIndex = 0
+      cmbProtocol.SelectedIndex = Driver.ProtocolType.IEC
       chkStartWithIEC.Checked = True
       chkModeA.Checked = False
       chkWaitReadout.Checked = False

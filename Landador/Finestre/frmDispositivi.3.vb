@@ -393,16 +393,16 @@ Partial Friend Class frmDispositivi
 
     Private Sub cmbProtocol_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbProtocol.SelectedIndexChanged
         modifica(True)
-        ' True for any protocol other than index 0. In modifica, isIec1170 is true for index 0.
-        Dim iec1170 As Boolean = (cmbProtocol.SelectedIndex > 0)
-        chkStartWithIEC.Enabled = iec1170
-        ctlSerialParametersDLMS.Enabled = iec1170
+        ' True for any protocol other than index 0 (IEC).
+        Dim isDlms As Boolean = (cmbProtocol.SelectedIndex > 0)
+        chkStartWithIEC.Enabled = isDlms
+        ctlSerialParametersDLMS.Enabled = isDlms
 
-        chkReadout.Enabled = Not iec1170
-        chkModeA.Enabled = Not iec1170
-        chkWaitReadout.Enabled = Not iec1170
+        chkReadout.Enabled = Not isDlms
+        chkModeA.Enabled = Not isDlms
+        chkWaitReadout.Enabled = Not isDlms
         ' Mode A is cleared and locked whenever protocol index 0 is not selected.
-        If Not iec1170 Then
+        If Not isDlms Then
             chkModeA.Checked = False
         End If
 
@@ -450,7 +450,7 @@ Partial Friend Class frmDispositivi
     Private Sub checkIsMetcomIEC()
         ' Posso avere le letture se è IEC e se il protocollo è metcom
 
-        Dim isMetcomIEC As Boolean = (cmbProtocol.SelectedIndex = 0) _
+        Dim isMetcomIEC As Boolean = (cmbProtocol.SelectedIndex = ProtocolType.IEC) _
                                           AndAlso _
                                           (DirectCast(cmbMeterType.SelectedValue, MeterType) = MeterType.MetCom)
 
@@ -481,45 +481,45 @@ Partial Friend Class frmDispositivi
         End If
         mModificato = modificato
 
-        Dim id As Boolean = txtNome.IsValid
+        Dim isNameOK As Boolean = txtNome.IsValid
 
         ' A new device must not reuse an existing name. An existing device is checked only when
         ' its name changed, so keeping its own name is accepted.
         If mNuova Then
-            id = id AndAlso Not (mConnessione.IsPresent(txtNome.Text))
+            isNameOK = isNameOK AndAlso Not (mConnessione.IsPresent(txtNome.Text))
         ElseIf Not (mDispositivo Is Nothing) Then
 
             If (txtNome.Text <> mDispositivo.Name) Then
 
-                id = id AndAlso Not (mConnessione.IsPresent(txtNome.Text))
+                isNameOK = isNameOK AndAlso Not (mConnessione.IsPresent(txtNome.Text))
             End If
         End If
 
-        mIsOK = id
+        mIsOK = isNameOK
 
         If Not mDispositivo Is Nothing Then
-            NavigationBar.UpdateNavButtons(elementIndex, elementsCount, id, modificato)
+            NavigationBar.UpdateNavButtons(elementIndex, elementsCount, isNameOK, modificato)
         End If
 
-        Dim isIec1170 As Boolean = (cmbProtocol.SelectedIndex = 0)
+        Dim isIec1170 As Boolean = (cmbProtocol.SelectedIndex = ProtocolType.IEC)
 
         ' Readout needs a valid unique name, no unsaved changes, a stopped driver, no simulation,
         ' protocol index 0 and meter type index other than 1.
-        btnReadout.Enabled = id _
+        btnReadout.Enabled = isNameOK _
                              AndAlso Not modificato _
                              AndAlso Not mLandadorApplication.DriverAvviato _
                              AndAlso Not mConnessione.IsSimulation _
                              AndAlso isIec1170 _
                              AndAlso Not (cmbMeterType.SelectedIndex = 1)
 
-        btnLeggiListaOggetti.Enabled = id _
+        btnLeggiListaOggetti.Enabled = isNameOK _
                                        AndAlso Not modificato _
                                        AndAlso Not mLandadorApplication.DriverAvviato _
                                        AndAlso Not mConnessione.IsSimulation _
                                        AndAlso Not isIec1170
 
         ' Showing the stored object list needs no connection, so simulation does not block it.
-        btnShowListaOggetti.Enabled = id _
+        btnShowListaOggetti.Enabled = isNameOK _
                                        AndAlso Not modificato _
                                        AndAlso Not mLandadorApplication.DriverAvviato _
                                        AndAlso Not isIec1170
@@ -527,7 +527,7 @@ Partial Friend Class frmDispositivi
         btnLeggiSapAssignment.Enabled = btnLeggiListaOggetti.Enabled
 
         ' Unlike the other DLMS actions, the stopped-driver condition is not applied here.
-        btnGenericProfileDLMS.Enabled = id _
+        btnGenericProfileDLMS.Enabled = isNameOK _
                                         AndAlso Not modificato _
                                         AndAlso Not mConnessione.IsSimulation _
                                         AndAlso Not isIec1170

@@ -387,7 +387,7 @@ Friend Class frmGenericProfileDlms
         For Each element In mDispositivo.ObjectList
             ' Class ID 7 is the COSEM profile generic class. Objects already in the list are
             ' skipped, so refreshing adds no duplicates.
-            If element.ClassID = 7 AndAlso Not mDispositivo.GenericProfileList.Contains(element.LogicalName) Then
+            If element.ClassID = Driver.CosemIC.ClassID.ProfileGeneric AndAlso Not mDispositivo.GenericProfileList.Contains(element.LogicalName) Then
                 mDispositivo.GenericProfileList.Add(CType(element.ClassInstance, Driver.CosemIC.ProfGeneric))
             End If
         Next

@@ -137,7 +137,7 @@ Partial Friend Class frmMain
         f.Copyright = App.Copyright
         f.ByLandador = False
         f.FileInfo = mLandadorApplication.GetLicenseTermsFile
-        f.ShowAbout(CType(Me, System.Windows.Forms.IWin32Window))
+        f.ShowAbout(Me)
     End Sub
 
     Private Sub msAiutoRegistrazione_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles msAiutoRegistrazione.Click

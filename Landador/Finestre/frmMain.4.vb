@@ -68,7 +68,7 @@ Partial Friend Class frmMain
         BackColorNormal = Color.LemonChiffon
         ' Column 2 of grdVariabili is never recoloured here, so its colour is the reference
         ' "unused" colour for all three grids.
-        BackColorUnused = grdVariabili.Cols(2).Style.BackColor
+        BackColorUnused = grdVariabili.Cols(grdVariabiliCols.Name).Style.BackColor
         Try
 
             ' Resetto i dataSource
@@ -85,11 +85,11 @@ Partial Friend Class frmMain
                 grdDisp.Cols(2).Style.BackColor = BackColorUnused
                 grdDisp.Cols(6).Style.BackColor = BackColorUnused
                 ' GRID VARIABILE
-                grdVariabili.Cols(9).Style.BackColor = BackColorUnused
-                grdVariabili.Cols(9).AllowEditing = False
-                grdVariabili.Cols(11).Style.BackColor = BackColorUnused
-                grdVariabili.Cols(11).AllowEditing = False
-                grdVariabili.Cols(4).Style.BackColor = BackColorNormal
+                grdVariabili.Cols(grdVariabiliCols.Attivo).Style.BackColor = BackColorUnused
+                grdVariabili.Cols(grdVariabiliCols.Attivo).AllowEditing = False
+                grdVariabili.Cols(grdVariabiliCols.Description).Style.BackColor = BackColorUnused
+                grdVariabili.Cols(grdVariabiliCols.Description).AllowEditing = False
+                grdVariabili.Cols(grdVariabiliCols.NuovoValore).Style.BackColor = BackColorNormal
             Else
                 ' GRID CONNESSIONE
                 grdConnessioni.Cols(2).Style.BackColor = BackColorNormal
@@ -99,15 +99,15 @@ Partial Friend Class frmMain
                 grdDisp.Cols(6).Style.BackColor = BackColorNormal
                 ' GRID VARIABILE
 
-                grdVariabili.Cols(9).Style.BackColor = BackColorNormal
-                grdVariabili.Cols(9).AllowEditing = True
-                grdVariabili.Cols(11).Style.BackColor = BackColorNormal
-                grdVariabili.Cols(11).AllowEditing = True
-                grdVariabili.Cols(4).Style.BackColor = BackColorUnused
+                grdVariabili.Cols(grdVariabiliCols.Attivo).Style.BackColor = BackColorNormal
+                grdVariabili.Cols(grdVariabiliCols.Attivo).AllowEditing = True
+                grdVariabili.Cols(grdVariabiliCols.Description).Style.BackColor = BackColorNormal
+                grdVariabili.Cols(grdVariabiliCols.Description).AllowEditing = True
+                grdVariabili.Cols(grdVariabiliCols.NuovoValore).Style.BackColor = BackColorUnused
             End If
-            grdVariabili.Cols(10).Visible = False
+            grdVariabili.Cols(grdVariabiliCols.Sottoscritta).Visible = False
 
-            grdVariabili.Cols(4).Visible = mLandadorApplication.DriverAvviato
+            grdVariabili.Cols(grdVariabiliCols.NuovoValore).Visible = mLandadorApplication.DriverAvviato
 
             If IsNodoDispositivo(TV.SelectedNode) Then
                 ' Assumes a device node's parent is always a NodoConnessione.
@@ -115,14 +115,14 @@ Partial Friend Class frmMain
                 d = CType(TV.SelectedNode, NodoDispositivo).Dispositivo
                 ' Column 1 holds the device name. It is shown only in the connection view, where
                 ' variables from several devices are mixed.
-                grdVariabili.Cols(1).Visible = False
+                grdVariabili.Cols(grdVariabiliCols.Dispositivo).Visible = False
                 bsDispositivo.DataSource = c.Dispositivi
                 ' Clearing the source first makes the assignment a real change, so the grid is
                 ' rebound even when the list instance is the same.
                 If bsVariabile.DataSource Is d.Variabili Then bsVariabile.DataSource = Nothing
                 bsVariabile.DataSource = d.Variabili
             ElseIf IsNodoConnessione(TV.SelectedNode) Then
-                grdVariabili.Cols(1).Visible = True
+                grdVariabili.Cols(grdVariabiliCols.Dispositivo).Visible = True
                 bsVariabile.DataSource = Nothing
                 c = CType(TV.SelectedNode, NodoConnessione).Connessione
                 ' Same forced rebind as for the variables list.
@@ -331,8 +331,8 @@ Partial Friend Class frmMain
 
     Private Sub grdVariabili_GetUnboundValue(sender As Object, e As UnboundValueEventArgs) Handles grdVariabili.GetUnboundValue
         ' Only column 1 is unbound-read here, and only while it is visible.
-        If Not grdVariabili.Cols(1).Visible Then Exit Sub
-        If e.Col = 1 Then
+        If Not grdVariabili.Cols(grdVariabiliCols.Dispositivo).Visible Then Exit Sub
+        If e.Col = grdVariabiliCols.Dispositivo Then
             Dim v As Variabile
             v = getVarFromGrid(e.Row)
             If v.Dispositivo Is Nothing Then
@@ -388,7 +388,7 @@ Partial Friend Class frmMain
         Dim NodoDev As NodoDispositivo
         NodoDev = GetNodoDispositivo(v.Dispositivo)
         f = New frmVariabili(mLandadorApplication, NodoDev, v)
-        f.ShowDialog(CType(Me, System.Windows.Forms.IWin32Window))
+        f.ShowDialog(Me)
         bsVariabile.ResetBindings(False)
         ' Index is offset by one for the header row. An Index of -1 leaves the selection
         ' unchanged.
@@ -409,7 +409,7 @@ Partial Friend Class frmMain
         Dim c As Connessione
         c = getConnFromGrid(row)
         f = New frmConnessioni(mLandadorApplication, GetNodoConnessione(c))
-        f.ShowDialog(CType(Me, System.Windows.Forms.IWin32Window))
+        f.ShowDialog(Me)
         bsConnessione.ResetBindings(False)
     End Sub
 
@@ -608,7 +608,7 @@ Partial Friend Class frmMain
                 .Add(StatoEnum.LastKnowValue, Me.MyImageList1.ImageList.Images(StatoEnum.LastKnowValue.ToString))
             End With
             ' Imposto la mappa delle immagini e faccio in modo che non mi disegna il testo.
-            With .grdVariabili.Cols(0)
+            With .grdVariabili.Cols(grdVariabiliCols.Status)
                 .ImageMap = Me.mImgVariableMap
                 .ImageAndText = False
                 .ImageAlign = ImageAlignEnum.CenterCenter
@@ -635,7 +635,7 @@ Partial Friend Class frmMain
                 .DataMap = tipi
             End With
             ' Column 10 is always hidden, here and on every AggiornaGrids call.
-            .grdVariabili.Cols(10).Visible = False
+            .grdVariabili.Cols(grdVariabiliCols.Sottoscritta).Visible = False
             .TabControl.TabPages.Remove(.tpStato)
             .setLanguage(.mLandadorApplication.Setting.Language)
 

@@ -402,18 +402,18 @@ Partial Friend Class frmMain
         With grdVariabili
             ' Variable grid columns are addressed by position, so the caption order must match the
             ' column order 0 to 11.
-            .Cols(0).Caption = TestiCommon.Status
-            .Cols(1).Caption = TestiCommon.Dispositivo
-            .Cols(2).Caption = TestiComuni.Nome
-            .Cols(3).Caption = TestiComuni.Valore
-            .Cols(4).Caption = TestiCommon.NuovoValore
-            .Cols(5).Caption = TestiCommon.LastReadTime
-            .Cols(6).Caption = TestiComuni.Indirizzo
-            .Cols(7).Caption = TestiComuni.TipoDato
-            .Cols(8).Caption = TestiCommon.Scaled
-            .Cols(9).Caption = TestiComuni.Active
-            .Cols(10).Caption = TestiCommon.Sottoscritto
-            .Cols(11).Caption = TestiComuni.Descrizione
+            .Cols(grdVariabiliCols.Status).Caption = TestiCommon.Status
+            .Cols(grdVariabiliCols.Dispositivo).Caption = TestiCommon.Dispositivo
+            .Cols(grdVariabiliCols.Name).Caption = TestiComuni.Nome
+            .Cols(grdVariabiliCols.Valore).Caption = TestiComuni.Valore
+            .Cols(grdVariabiliCols.NuovoValore).Caption = TestiCommon.NuovoValore
+            .Cols(grdVariabiliCols.LastReadTime).Caption = TestiCommon.LastReadTime
+            .Cols(grdVariabiliCols.Indirizzo).Caption = TestiComuni.Indirizzo
+            .Cols(grdVariabiliCols.TipoDati).Caption = TestiComuni.TipoDato
+            .Cols(grdVariabiliCols.Scaled).Caption = TestiCommon.Scaled
+            .Cols(grdVariabiliCols.Attivo).Caption = TestiComuni.Active
+            .Cols(grdVariabiliCols.Sottoscritta).Caption = TestiCommon.Sottoscritto
+            .Cols(grdVariabiliCols.Description).Caption = TestiComuni.Descrizione
         End With
     End Sub
 #Region "Periferica"

@@ -222,7 +222,7 @@ Friend Class frmObjectListSN
 
             ' Shows the sort glyph on column 1, LogicalName, to match the sort just applied to the
             ' list.
-            grdObjList.ShowSortAt(C1.Win.FlexGrid.SortFlags.Ascending, 1)
+            grdObjList.ShowSortAt(C1.Win.FlexGrid.SortFlags.Ascending, ColonneOLE.LogicalName)
 
             vDispositivo = Nothing
 
@@ -338,7 +338,7 @@ Friend Class frmObjectListSN
                                 .TipoDati = Driver.ProtocolDataType.TypeInteger32
                             Else
                                 .TipoDati = .Element.DataType
-                                If .Element.ClassID = 8 Then .TipoDati = Driver.ProtocolDataType.TypeDateTime
+                                If .Element.ClassID = Driver.CosemIC.ClassID.Clock Then .TipoDati = Driver.ProtocolDataType.TypeDateTime
                             End If
                         End With
                         mDispositivo.Variabili.Add(Var)

@@ -43,7 +43,7 @@ Friend Class frmOpzioniIEC
             .Add("W5")
             .Add("W1")
         End With
-        With CType(mLandadorApplication.Config, Risorse.Configuration)
+        With mLandadorApplication.Config
             ControlUtils.LoadComboBox(Me.cmbData, .Constants.DateFormat, 0)
             ControlUtils.LoadComboBox(Me.cmbTime, .Constants.TimeFormat, 0)
             ControlUtils.LoadComboBox(Me.cmbTimeShort, .Constants.TimeFormatShort, 0)

@@ -6,18 +6,15 @@ Namespace Obis
 
 #Region "shared members"
         Public Shared Shadows Function Restore(ByVal file As String) As ObisCodes
-            Dim ret = Configurazione.UserSettingsBase.Restore(Of ObisCodes)(file)
-            Return ret
+            Return Configurazione.UserSettingsBase.Restore(Of ObisCodes)(file)
         End Function
 
         Public Shared Shadows Function Restore() As ObisCodes
-            Dim ret = Configurazione.UserSettingsBase.Restore(Of ObisCodes)()
-            Return ret
+            Return Configurazione.UserSettingsBase.Restore(Of ObisCodes)()
         End Function
 
         Public Shared Shadows Function Restore(ByVal stream As IO.Stream) As ObisCodes
-            Dim ret = Configurazione.UserSettingsBase.Restore(Of ObisCodes)(stream)
-            Return ret
+            Return Configurazione.UserSettingsBase.Restore(Of ObisCodes)(stream)
         End Function
 #End Region
 
