@@ -1,8 +1,7 @@
 Imports Landador.Driver
 
-' Tests of Risorse.Configuration, ConfigObis and MetersConfig: they compile once those files and the
-' driver classes they rest on are in the build.
-Public Class ResourcesPendingTests
+' Tests of Risorse.Configuration, ConfigObis and MetersConfig.
+Public Class ConfigurationTests
 
 	<Fact>
 	Public Sub ConfigurationLoadFillsTheTablesTheDialogsBind()

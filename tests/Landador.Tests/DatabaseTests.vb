@@ -248,7 +248,7 @@ Public Class DatabaseTests
 	End Sub
 
 	''' <summary>
-	''' #21 from the window against the meter stand-in: an UPDATE of the bidirectional row mapped to
+	''' From the window against the meter stand-in: an UPDATE of the bidirectional row mapped to
 	''' the meter's serial makes the program SET it on the meter, and the next read shows it.
 	''' </summary>
 	<Fact>

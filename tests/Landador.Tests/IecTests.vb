@@ -74,7 +74,7 @@ Public Class IecTests
 	End Function
 
 	<Fact>
-	Public Sub J7_PollingReadsIecValuesWithR1()
+	Public Sub PollingReadsIecValuesWithR1()
 		Dim port = TestHost.FreePort()
 		Using meter As New MeterStandIn("--iec", port.ToString)
 			Dim c = NewConnection(port, "Energy=1.8.0:24", "Voltage=32.7.0:23", "Serial=C.1.0:10")
@@ -88,7 +88,7 @@ Public Class IecTests
 	End Sub
 
 	<Fact>
-	Public Sub J7_ReadoutInPollingFillsTheVariables()
+	Public Sub ReadoutInPollingFillsTheVariables()
 		Dim port = TestHost.FreePort()
 		Using meter As New MeterStandIn("--iec", port.ToString)
 			Dim c = NewConnection(port, "Energy=1.8.0:24", "Serial=C.1.0:10")
@@ -103,7 +103,7 @@ Public Class IecTests
 	End Sub
 
 	<Fact>
-	Public Sub J7_ModeESwitchesFromIecToHdlc()
+	Public Sub ModeESwitchesFromIecToHdlc()
 		Dim port = TestHost.FreePort()
 		Using meter As New MeterStandIn("--iec", port.ToString)
 			Dim c = NewConnection(port)
@@ -128,7 +128,7 @@ Public Class IecTests
 	End Sub
 
 	<Fact>
-	Public Sub J8_IecWriteAfterP1PasswordIsReadBack()
+	Public Sub IecWriteAfterP1PasswordIsReadBack()
 		Dim port = TestHost.FreePort()
 		Using meter As New MeterStandIn("--iec", port.ToString, "--password", "12345678")
 			Dim c = NewConnection(port, "Serial=C.1.0:10")
@@ -239,7 +239,7 @@ Public Class IecTests
 	End Sub
 
 	<Fact>
-	Public Sub J9_DialsThroughTheModemReadsAndHangsUp()
+	Public Sub DialsThroughTheModemReadsAndHangsUp()
 		ThroughModem(Sub(meter, c)
 						 Dim d = c.Dispositivi(0)
 						 RunStarted(c, Sub()
@@ -259,7 +259,7 @@ Public Class IecTests
 
 	''' <summary>After each hang-up polling goes on, so every device on the modem is dialled again.</summary>
 	<Fact>
-	Public Sub J9_RedialsEachModemDeviceEveryReadInterval()
+	Public Sub RedialsEachModemDeviceEveryReadInterval()
 		ThroughModem(Sub(meter, c)
 						 Dim d = c.Dispositivi(0)
 						 Dim d2 = NewDevice("Meter2", "Time=0.9.1:27")

@@ -201,7 +201,7 @@ Public Class RepublishTests
 	End Sub
 
 	''' <summary>
-	''' #21: a master's FC16 on the registers of a meter register (active power) makes the program SET
+	''' A master's FC16 on the registers of a meter register (active power) makes the program SET
 	''' it on the stand-in, and the next read shows it; FC6 of 1 on the register of the device's
 	''' Property.ReadProfile starts the read of the profile Property.ProfileName names.
 	''' </summary>

@@ -4,7 +4,7 @@ Imports System.Net.Sockets
 Imports System.Text.RegularExpressions
 
 ''' <summary>
-''' What the job tests share: the application initialised once as My.MyApp does before it builds
+''' What the tests share: the application initialised once as My.MyApp does before it builds
 ''' the main window, and the meter stand-in (stubs/meter) started on free ports of 127.0.0.1.
 ''' </summary>
 Public Module TestHost
