@@ -401,10 +401,10 @@ namespace C1.Win.Command
 					pos = _panels.IndexOfID(id);
 					if (pos >= 0)
 					{
-						C1NavBarPanel button = _panels[pos];
-						button.PanelVisible = visible;
+						C1NavBarPanel panel = _panels[pos];
+						panel.PanelVisible = visible;
 						if (pos != index)
-							_panels.Move(button, index);
+							_panels.Move(panel, index);
 					}
 					// Advances even for an unknown id, so later panels keep their saved positions.
 					index++;

@@ -309,14 +309,14 @@ namespace C1.Win.FlexGrid
             Grid.NotifyChanged(GridChangedTypeEnum.RepaintRange, iCr); // new marquee range
         }
 
-        internal void SelectRowRange(C1FlexGridBase c1FlexGridBase, int r, int c, bool sel, RowCollection col)
+        internal void SelectRowRange(C1FlexGridBase c1FlexGridBase, int r, int c, bool sel, RowCollection listAnchor)
         {
             GridHost gd = Grid;
             RowCollection rws = gd.Rows;
             // c1FlexGridBase must not be null here.
             if (!c1FlexGridBase.FinishEditing()) { return; }
             rws.SelectedChanged = true;
-            if (col == null)
+            if (listAnchor == null)
             {
                 PreviousSelection = PendingSelection = Selection;
                 PendingSelection.r1 = PendingSelection.r2 = r;
@@ -339,13 +339,13 @@ namespace C1.Win.FlexGrid
                 PendingSelection.r2 = r;
                 gd.NotifyChanged(GridChangedTypeEnum.BeforeSelChange);
                 if (CancelIfSuspended(rws)) { return; }
-                // Rows leaving the range get back the state recorded in col. The second loop then
+                // Rows leaving the range get back the state recorded in listAnchor. The second loop then
                 // applies sel to every row of the new range.
                 for (int i = Selection.TopRow; i <= Selection.BottomRow; i++)
                 {
                     if (!PendingSelection.ContainsRow(i))
                     {
-                        bool newSelected = col.Contains(rws[i]);
+                        bool newSelected = listAnchor.Contains(rws[i]);
                         if (rws[i].SetSelected(newSelected, false))
                         {
                             if (startSelRow < 0)
