@@ -67,11 +67,11 @@ Namespace Driver
         ''' <summary>
         ''' Restituisce il messaggio di SOH/ControlloProtocollo/modeControl /Baudrate/EOT
         ''' </summary>
-        Public Function GetOptionSelectMessage(ByVal v As ProtocolControl, ByVal z As Baudrate, ByVal y As Integer) As String
+        Public Function GetOptionSelectMessage(ByVal protocolCtrl As ProtocolControl, ByVal rate As Baudrate, ByVal mode As Integer) As String
             ' The result is ACK, protocol control digit, baud character, mode digit and CRLF. With
             ' single-digit values this is six characters, which is the option-select shape the
             ' parsers recognise.
-            Return String.Empty & Chr(6) & CInt(v).ToString & GetBaudrateModeC(z) & y.ToString & vbCrLf
+            Return String.Empty & Chr(6) & CInt(protocolCtrl).ToString & GetBaudrateModeC(rate) & mode.ToString & vbCrLf
         End Function
 
         Public Function GetReadCommandMessage(ByVal address As String) As String

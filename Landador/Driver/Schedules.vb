@@ -39,13 +39,13 @@ Public Class Schedules : Inherits System.Collections.Generic.List(Of Schedule)
 		End If
 
 		'giorni settimana
-		If item.WeekDay.Count <> 7 Then
+		If item.WeekDay.Count <> Schedule.NumDaysOfWeek Then
 			' Any weekday list that is not exactly 7 long is replaced by seven True values, so the
 			' schedule runs every day.
 			item.WeekDay.Clear()
 			item.WeekDay.AddRange(New Boolean() {True, True, True, True, True, True, True})
 		End If
-		If item.MonthDay.Count <> 31 Then
+		If item.MonthDay.Count <> Schedule.NumDaysOfMonth Then
 			' Likewise, any month-day list that is not exactly 31 long becomes 31 False values.
 			item.MonthDay.Clear()
 			For i As Integer = 0 To 30

@@ -214,7 +214,7 @@ Public Class Variabile
 		Get
 			Select Case mTipoDati
 				Case ProtocolDataType.TypeBoolean, ProtocolDataType.BitString,
-				 ProtocolDataType.VisibleString, ProtocolDataType.TypeDateTime, 201
+				 ProtocolDataType.VisibleString, ProtocolDataType.TypeDateTime, ProtocolDataType.ArrayUnsigned16
 					Return False
 				Case Else
 					Return True

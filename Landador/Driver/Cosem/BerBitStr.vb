@@ -118,15 +118,15 @@ Namespace Driver.Cosem
         With bs
           ' This first holds the number of bits used in the last byte. Example: 10 bits give 2, so
           ' 6 is written, then two data bytes.
-          Dim unused As Integer = mBits.Count Mod 8
-          If unused = 0 Then
+          Dim usedBits As Integer = mBits.Count Mod 8
+          If usedBits = 0 Then
             .Add(CByte(&H0))
           Else
-            .Add(CByte(8 - unused))
+            .Add(CByte(8 - usedBits))
           End If
 
           Dim ind As Integer = mBits.Count \ 8
-          If unused > 0 Then ind += 1
+          If usedBits > 0 Then ind += 1
           Dim i As Integer
           For row As Integer = 0 To ind - 1
             Dim b As Byte = CByte(&H0)

@@ -58,16 +58,16 @@ Public Class Conformance
             mBits.Item(i) = False
         Next
         If referencing = ReferencingType.SN Then
-            mBits.Item(3) = True    ' Read
-            mBits.Item(4) = True    ' Write
-            mBits.Item(18) = True   ' Parametrized Access
+            mBits.Item(BitsEnum.Read) = True
+            mBits.Item(BitsEnum.Write) = True
+            mBits.Item(BitsEnum.ParametrizedAccess) = True
         Else
-            mBits.Item(11) = True   ' Block Transfer with GET
-            mBits.Item(12) = True   ' Block Transfer with SET
-            mBits.Item(19) = True   'Get
-            mBits.Item(20) = True   'Set 
-            mBits.Item(23) = True   'Action  
-            mBits.Item(21) = True   'Selective Access 
+            mBits.Item(BitsEnum.BlockTransferWithGetOrRead) = True
+            mBits.Item(BitsEnum.BlockTransferWithSetOrWrite) = True
+            mBits.Item(BitsEnum.[Get]) = True
+            mBits.Item(BitsEnum.[Set]) = True
+            mBits.Item(BitsEnum.Action) = True
+            mBits.Item(BitsEnum.SelectiveAccess) = True
         End If
     End Sub
 

@@ -974,11 +974,11 @@ Public Class MethodDescriptor
     ''' <summary>
     ''' The third argument is used as the ObjectMethodId.
     ''' </summary>
-    Public Sub New(ByVal instanceId As Landador.Driver.Cosem.OctetString, ByVal classId As Landador.Driver.CosemIC.ClassID, ByVal attributeId As SByte)
+    Public Sub New(ByVal instanceId As Landador.Driver.Cosem.OctetString, ByVal classId As Landador.Driver.CosemIC.ClassID, ByVal methodId As SByte)
         Me.New()
         mClassId = New Landador.Driver.Cosem.ClassId(classId)
         mInstanceId = New Landador.Driver.Cosem.InstanceId(instanceId)
-        mObjectMethodId = New Landador.Driver.Cosem.ObjectMethodId(attributeId)
+        mObjectMethodId = New Landador.Driver.Cosem.ObjectMethodId(methodId)
     End Sub
     ''' <summary>
     ''' Consumes the three identifiers from the front of bytes in wire order.

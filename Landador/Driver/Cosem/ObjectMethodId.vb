@@ -18,9 +18,9 @@ Namespace Driver.Cosem
             MyBase.New(SubPduType.ObjectMethodId)
         End Sub
 
-        Public Sub New(ByVal attributeID As SByte)
+        Public Sub New(ByVal methodId As SByte)
             Me.New()
-            mValue = attributeID
+            mValue = methodId
         End Sub
 
         Public Sub New(ByVal bytes As List(Of Byte))

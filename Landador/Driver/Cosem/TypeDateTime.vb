@@ -56,7 +56,7 @@ Namespace Driver.Cosem
       Dim hour As Integer = 0
       Dim min As Integer = 0
       Dim sec As Integer = 0
-      Dim hundredth As Integer
+      Dim millisecond As Integer
       Dim offfset As Short = Converter.Bytes_To_Short(bytes(10), bytes(9))
 
       ' These values are replaced by 2000 and 1 so that the Date constructor accepts them.
@@ -67,15 +67,15 @@ Namespace Driver.Cosem
       If bytes(5) >= 0 AndAlso bytes(5) <= 23 Then hour = bytes(5)
       If bytes(6) >= 0 AndAlso bytes(6) <= 59 Then min = bytes(6)
       If bytes(7) >= 0 AndAlso bytes(7) <= 59 Then sec = bytes(7)
-      If bytes(8) >= 0 AndAlso bytes(8) <= 99 Then hundredth = bytes(8) * 10
+      If bytes(8) >= 0 AndAlso bytes(8) <= 99 Then millisecond = bytes(8) * 10
 
       ' An offset of 0x8000 gives a Local value. Any other offset builds the fields as UTC and
       ' subtracts the offset in minutes: 12:00 with offset 60 gives 11:00 UTC.
       If offfset <> &H8000S Then
-        mValue = New Date(year, month, day, hour, min, sec, hundredth, DateTimeKind.Utc)
+        mValue = New Date(year, month, day, hour, min, sec, millisecond, DateTimeKind.Utc)
         mValue = mValue.AddMinutes(-offfset)
       Else
-        mValue = New Date(year, month, day, hour, min, sec, hundredth, DateTimeKind.Local)
+        mValue = New Date(year, month, day, hour, min, sec, millisecond, DateTimeKind.Local)
       End If
 
       bytes.RemoveRange(0, 12)

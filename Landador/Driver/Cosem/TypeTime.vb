@@ -44,15 +44,15 @@ Namespace Driver.Cosem
       Dim h As Integer = 0
       Dim m As Integer = 0
       Dim s As Integer = 0
-      Dim hundredth As Integer
+      Dim millisecond As Integer
 
       If bytes(0) >= 0 AndAlso bytes(0) <= 23 Then h = bytes(0)
       If bytes(1) >= 0 AndAlso bytes(1) <= 59 Then m = bytes(1)
       If bytes(2) >= 0 AndAlso bytes(2) <= 59 Then s = bytes(2)
       ' Hundredths are stored as milliseconds, so 37 becomes 370 ms.
-      If bytes(3) >= 0 AndAlso bytes(3) <= 99 Then hundredth = bytes(3) * 10
+      If bytes(3) >= 0 AndAlso bytes(3) <= 99 Then millisecond = bytes(3) * 10
 
-      mValue = New Date(2000, 1, 1, h, m, s, hundredth)
+      mValue = New Date(2000, 1, 1, h, m, s, millisecond)
 
       bytes.RemoveRange(0, 4)
     End Sub

@@ -129,7 +129,7 @@ Partial Public Class Dispositivo
     ' -------------------------------------------------
     Friend Function decodificaValoriP01P02(ByVal msg As DlmsMessage) As Boolean
         Dim dsIntestazione As DlmsDataSet = msg.DataSets(0)
-        Dim IDDispositivo As String = dsIntestazione.Address ' identificativo del payload che individua l'inzio della misura
+        Dim profileAddress As String = dsIntestazione.Address ' identificativo del payload che individua l'inzio della misura
         ' Lista dei payload relativi alla misura
         ' P.01(0101030001)(0103110212080000)(08)(06)(21.00*m3*00)(21.01*m3*00)(21.02*m3*00)(21.03*m3*00)(21.04*m3*00)(21.05*m3*00)
         ' P.01(010302308971)(0103110212081000)(08)(06)(21.00*m3*00)(21.01*m3*00)(21.02*m3*00)(21.03*m3*00)(21.04*m3*00)(21.05*m3*00)
@@ -158,7 +158,7 @@ Partial Public Class Dispositivo
             dc = msg.DataSets(0)
 
             ' se non è vuoto e l'indirizzo non è relativo a un ERT o del Massimetro
-            If dc.Address.IsNotEmptyOrWhiteSpace AndAlso dc.Address <> IDDispositivo Then
+            If dc.Address.IsNotEmptyOrWhiteSpace AndAlso dc.Address <> profileAddress Then
                 ' esco se incontro un nuovo identificativo di una misura
                 Exit For
             End If
@@ -169,7 +169,7 @@ Partial Public Class Dispositivo
             valori.Clear()
             valori.AddRange(dc.ValoriPx)
 
-            If dc.Address = IDDispositivo Then
+            If dc.Address = profileAddress Then
                 strValore = valori(0)
                 If Not IEC62056_21.TryParseDateTime(strValore, Me.DateTimeFormat, Me.DateTimeFormatShort, dtInizioMisura) Then
                     Me.Logger.WriteError(Me.testoLog(TestiApp.DataOraNonRiconosciuta.FormatWith(strValore)), True)
@@ -240,13 +240,13 @@ Partial Public Class Dispositivo
 
         ' Dots are removed so the names match those built by addPvars, e.g. "P.01" gives
         ' "P01_date_0".
-        IDDispositivo = IDDispositivo.Replace(".", String.Empty)
+        profileAddress = profileAddress.Replace(".", String.Empty)
         ' Identificazione della variabile relativa allo status e impostazione del suo valore
         For i = 0 To RowNumProfileVariables - 1
             Dim variabile As Variabile
 
             ' DATE
-            variabile = Me.GetVariabile(IDDispositivo & "_date_" & CStr(i))
+            variabile = Me.GetVariabile(profileAddress & "_date_" & CStr(i))
             If Not variabile Is Nothing Then
                 If i < profileMeasures.Count Then
                     variabile.Value = profileMeasures(i).DataToInteger
@@ -259,7 +259,7 @@ Partial Public Class Dispositivo
             End If
 
             ' TIME
-            variabile = Me.GetVariabile(IDDispositivo & "_time_" & CStr(i))
+            variabile = Me.GetVariabile(profileAddress & "_time_" & CStr(i))
             If Not variabile Is Nothing Then
                 If i < profileMeasures.Count Then
                     variabile.Value = profileMeasures(i).OraToInteger
@@ -270,7 +270,7 @@ Partial Public Class Dispositivo
             End If
 
             ' STATUS
-            variabile = Me.GetVariabile(IDDispositivo & "_status_" & CStr(i))
+            variabile = Me.GetVariabile(profileAddress & "_status_" & CStr(i))
             If Not variabile Is Nothing Then
                 If i < profileMeasures.Count Then
                     variabile.Value = profileMeasures(i).ErrorStatus
@@ -284,7 +284,7 @@ Partial Public Class Dispositivo
                 ' dsIntestazione was captured before removal and still holds the header. Measure
                 ' codes sit at positions 4, 6, 8, ... and the code "21.00" for slot 2 gives
                 ' "P01_2100_2".
-                variabile = Me.GetVariabile((IDDispositivo & "_" & dsIntestazione.ValoriPx(4 + j * 2) & "_" & CStr(i)).Replace(".", ""))
+                variabile = Me.GetVariabile((profileAddress & "_" & dsIntestazione.ValoriPx(4 + j * 2) & "_" & CStr(i)).Replace(".", ""))
                 If Not variabile Is Nothing Then
                     If i < profileMeasures.Count Then
                         variabile.Value = profileMeasures(i).Valori(j)
