@@ -400,8 +400,8 @@ Partial Friend Class frmMain
             .Cols("Description").Caption = TestiComuni.Descrizione
         End With
         With grdVariabili
-            ' Variable grid columns are addressed by position, so the caption order must match the
-            ' column order 0 to 11.
+            ' Variable grid columns are addressed by position: grdVariabiliCols follows the column
+            ' order 0 to 11 of the grid's ColumnInfo.
             .Cols(grdVariabiliCols.Status).Caption = TestiCommon.Status
             .Cols(grdVariabiliCols.Dispositivo).Caption = TestiCommon.Dispositivo
             .Cols(grdVariabiliCols.Name).Caption = TestiComuni.Nome
