@@ -8,8 +8,9 @@ Friend Class ConfigObis
 	''' The codes are restored first, and then the ObisTables XML is read into their ObisDS.
 	''' </summary>
 	Public Sub New()
-		Dim stream = getResourceStream("ObisCodes.xml")
-		mObisCodes = Obis.ObisCodes.Restore(stream)
+		Using stream = getResourceStream("ObisCodes.xml")
+			mObisCodes = Obis.ObisCodes.Restore(stream)
+		End Using
 		Dim r As New IO.StringReader(Landador.Config.Res.ObisTables)
 		mObisCodes.ObisDS.ReadXml(r)
 	End Sub
