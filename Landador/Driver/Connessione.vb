@@ -792,6 +792,13 @@ Public Class Connessione
                 Select Case .Task
 
                     Case MeterTask.ReadVariables
+                        If mVariabili.Count = 0 Then
+                            faseSuccessivaIEC(disp)
+                            If .Fase = Fase.StopCom Then
+                                Return IEC62056_21.GetBreakMessage()
+                            End If
+                            Return getDataExchangeCommand(disp)
+                        End If
                         Return IEC62056_21.GetReadCommandMessage(mVariabili(0).Indirizzo)
 
                     Case MeterTask.ReadLoadProfile1, MeterTask.ReadLoadProfile2
@@ -2963,6 +2970,8 @@ Public Class Connessione
                 End If
             Else
                 errorStopCom(msg.ErrorStr)
+                pollingOrDelay()
+                Exit Sub
             End If
         Else
             Select Case msg.Type
@@ -3000,7 +3009,6 @@ Public Class Connessione
 
                             If isLetturaSingola() AndAlso disp.Fase = Fase.StopCom Then
                                 Disconnetti()
-                                OnPerformAction(disp, TaskType.ReadIecLoadProfile1)
                             End If
                     End Select
 
@@ -3026,6 +3034,7 @@ Public Class Connessione
                         ' without another request, so the channel just receives again.
                         disp.Fase = Fase.Readout
                         mChannelPh.Receive()
+                        Exit Sub
                     Else
                         disp.Fase = Fase.DataExchange
                     End If
@@ -3130,7 +3139,6 @@ Public Class Connessione
 
                         If disp.Fase = Fase.StopCom Then
                             Disconnetti()
-                            OnPerformAction(disp, TaskType.ReadIecLoadProfile1)
                         End If
                     ElseIf disp.Fase = Fase.Readout Then
                         DecodificaValoriReadout(disp, msg)
@@ -3179,8 +3187,9 @@ Public Class Connessione
                         ' caller is told, and the device goes back to Fase.Start.
                         Case Fase.DlmsProtocol
                             Logger.WriteError(testoLog(dispositivoCorrente, "Break response."), True)
-                            dispositivoCorrente.Fase = Fase.Start
-                            OnPerformAction(dispositivoCorrente, mTaskConn)
+                            If stopCommunication() AndAlso Not isLetturaSingola() Then
+                                pollingOrDelay()
+                            End If
                             Exit Sub
 
                         Case Fase.SendPasswordW5, Fase.W5
@@ -3661,6 +3670,7 @@ Public Class Connessione
         If mModemConnected AndAlso mModem.Command <> Modem.ModemCommands.HangUp AndAlso response.Contains("NO CARRIER") Then
             mModemConnected = False
             modemBadResponse(Modem.ModemStatus.NoCarrier)
+            Exit Sub
         End If
 
         If mModem.Command <> Modem.ModemCommands.None Then
