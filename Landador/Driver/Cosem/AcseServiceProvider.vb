@@ -8,6 +8,7 @@ Namespace Driver.Cosem
 		End Enum
 
 		Private mValue As AcseServiceProviderValues
+		Private mRawCode As Byte
 		Public Property Value As AcseServiceProviderValues
 			Get
 				Return mValue
@@ -34,11 +35,13 @@ Namespace Driver.Cosem
 				mValue = CType(value, AcseServiceProviderValues)
 			Else
 				mValue = AcseServiceProviderValues.AcseServiceProviderNotKnowValue
+				mRawCode = CByte(value)
 			End If
 			bytes.RemoveRange(0, 2)
 		End Sub
 		Public ReadOnly Property Bytes As List(Of Byte)
 			Get
+				If mValue = AcseServiceProviderValues.AcseServiceProviderNotKnowValue Then Return New List(Of Byte) From {1, mRawCode}
 				Return New List(Of Byte) From {1, CByte(mValue)}
 			End Get
 		End Property
