@@ -20,6 +20,7 @@ Namespace Driver.Cosem
 		End Enum
 
 		Private mValue As AcseServiceUserValues
+		Private mRawCode As Byte
 		Public Property Value As AcseServiceUserValues
 			Get
 				Return mValue
@@ -47,6 +48,7 @@ Namespace Driver.Cosem
 				mValue = CType(value, AcseServiceUserValues)
 			Else
 				mValue = AcseServiceUserValues.AcseServiceUserNotKnowValue
+				mRawCode = CByte(value)
 			End If
 			bytes.RemoveRange(0, 2)
 		End Sub
@@ -54,6 +56,7 @@ Namespace Driver.Cosem
 			Get
 				' The output uses the same layout the constructor reads: a length of 1, then the
 				' code.
+				If mValue = AcseServiceUserValues.AcseServiceUserNotKnowValue Then Return New List(Of Byte) From {1, mRawCode}
 				Return New List(Of Byte) From {1, CByte(mValue)}
 			End Get
 		End Property
