@@ -46,7 +46,7 @@ Namespace Driver.Cosem
 
         Public Sub New()
 
-            MyBase.New(SubPduType.ActionRequestWithList)
+            MyBase.New(SubPduType.ActionRequestWithFirstBlock)
 
         End Sub
 
