@@ -276,6 +276,7 @@ Namespace Driver.Cosem
                         mCallingAPTitle = New APTitle(bytes)
 
                     Case ARType.CalledAEQualifier
+                        bytes.RemoveRange(0, bytes(0) + 1) ' Skip length byte and value bytes
 
                     Case ARType.ACSERequirement
                         mSenderACSERequirements = New AcseRequirement(bytes)
@@ -425,7 +426,7 @@ Namespace Driver.Cosem
                 End If
 
                 sb.AppendLine(Misc.AddTrattino("GloIniziateRequest:"))
-                sb.AppendLine(Misc.Indent(mGloPdu.ToString))
+                sb.AppendLine(Misc.Indent(Misc.MemberToString(mGloPdu)))
 
             End If
             sb.AppendLine(Misc.AddTrattino("IniziateRequest"))
