@@ -44,7 +44,7 @@ Namespace Driver.Cosem
         Public Overrides ReadOnly Property Bytes As System.Collections.Generic.List(Of Byte)
             Get
                 Dim l As New List(Of Byte) From {
-                    CByte(mValue)
+                    CByte(CInt(mValue) And &HFF)
                 }
                 Return l
             End Get
