@@ -198,6 +198,14 @@ Namespace Driver.Cosem
               .Add(&H2)
               .Add(&H5)
               Exit Select
+            Case ObjectIdentifierValue.HIGH_SECURITY_SHA256
+              .Add(&H2)
+              .Add(&H6)
+              Exit Select
+            Case ObjectIdentifierValue.HIGH_SECURITY_ECDSA
+              .Add(&H2)
+              .Add(&H7)
+              Exit Select
 
           End Select
         End With
