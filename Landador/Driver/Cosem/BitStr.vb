@@ -106,9 +106,9 @@ Namespace Driver.Cosem
                         Next i
                         .Add(value)
                     Next b
-                    ' Inserted at position 0 after the data bytes exist, so the prefix is computed
-                    ' from the finished byte count.
-                    .InsertRange(0, Misc.EncodeVarLengthUnsignedInteger(.Count))
+                    ' Inserted at position 0 after the data bytes exist. The prefix holds the bit
+                    ' count plus one, as the bytes constructor expects.
+                    .InsertRange(0, Misc.EncodeVarLengthUnsignedInteger(mBits.Count + 1))
                 End With
 
                 Return ret
