@@ -34,7 +34,7 @@ Namespace Driver.Cosem
 
         Public Overrides ReadOnly Property Bytes() As List(Of Byte)
             Get
-                Return New List(Of Byte) From {CByte(mValue)}
+                Return New List(Of Byte) From {CByte(CInt(mValue) And &HFF)}
             End Get
         End Property
 
