@@ -13,11 +13,12 @@ Class ReleaseRequest
         mType = PduType.ReleaseRequest
     End Sub
     ''' <summary>
-    ''' Consumes the whole list. The first byte is dropped as the PDU type, then tagged fields are
+    ''' Consumes the whole list. The first two bytes are dropped as the PDU type and length, then tagged fields are
     ''' read until nothing is left.
     ''' </summary>
     Public Sub New(ByVal bytes As List(Of Byte))
         ' Il Pdu è bytes(0)
+        bytes.RemoveAt(0)
         bytes.RemoveAt(0)
 
         While bytes.Count > 0
@@ -61,6 +62,7 @@ Class ReleaseRequest
                 If Not (UserInformation Is Nothing) Then
                     .Add(&HBE)
                     .Add(UserInformation.Bytes.Count + 1)
+                    .Add(&H4)
                     .AddRange(UserInformation.Bytes)
                 End If
 
