@@ -18,6 +18,8 @@ Class ReleaseResponse
 
         ' Il Pdu è bytes(0)
         bytes.RemoveAt(0)
+        ' bytes(1) is the one-byte total length
+        bytes.RemoveAt(0)
 
         ' Each pass consumes one tag byte plus its field. The loop ends only when the list is
         ' empty, so every leftover byte must start a known tag.
@@ -61,6 +63,7 @@ Class ReleaseResponse
                     .Add(&HBE)
                     ' The wrapper length is one more than the octet-string encoding that follows.
                     .Add(UserInformation.Bytes.Count + 1)
+                    .Add(&H4)
                     .AddRange(UserInformation.Bytes)
                 End If
                 ' The length is patched in last and covers every byte after the first two. For
