@@ -92,7 +92,7 @@ Friend Class SetResponse
     Public Overrides Function ToString() As String
         Dim sb As New StringBuilder()
         With sb
-            .AppendLine("GetResponse: type " & mSubType.ToString)
+            .AppendLine("SetResponse: type " & mSubType.ToString)
             ' Each cast must name the same class the constructor builds for that subtype, or CType
             ' throws InvalidCastException.
             Select Case mSubType
