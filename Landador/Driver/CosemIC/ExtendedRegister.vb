@@ -10,11 +10,14 @@ Public Class ExtendedRegister
         mClassID = ClassID.ExtendedRegister
     End Sub
 
-    ReadOnly mStatus As Object
-    Public ReadOnly Property Status() As Object
+    Private mStatus As Object
+    Public Property Status() As Object
         Get
             Return mStatus
         End Get
+        Set(value As Object)
+            mStatus = value
+        End Set
     End Property
 
     Private mCaptureTime As DateTime

@@ -970,8 +970,9 @@ Public Class ObjectListElement
                         End If
                     End If
                     elements.RemoveAt(0)
-                    'CaptureTime
+                    'Status
                     If elements.Count > 0 Then
+                        If elements(0).DataAccessResult Is Nothing Then CType(mClassInstance, CosemIC.ExtendedRegister).Status = elements(0).Data.Value
                         elements.RemoveAt(0)
                     End If
                 Else
