@@ -1165,9 +1165,9 @@ Public Class ObjectListElement
                             Case 2
                                 .OutputState = CType(elements(0).Data.Value, Cosem.TypeBoolean).Value
                             Case 3
-                                .ControlState = CType(CType(elements(0).Data.Value, Cosem.TypeInteger32).Value, ControlState)
+                                .ControlState = CType(CType(elements(0).Data.Value, Cosem.TypeEnum).Value, ControlState)
                             Case 4
-                                .ControlMode = CType(CType(elements(0).Data.Value, Cosem.TypeInteger32).Value, ControlMode)
+                                .ControlMode = CType(CType(elements(0).Data.Value, Cosem.TypeEnum).Value, ControlMode)
                         End Select
                     End If
                     elements.RemoveAt(0)
