@@ -69,7 +69,8 @@ Friend Class HdlcProtocol
 
     ''' <summary>
     ''' A deferred disconnect takes precedence: the received bytes are dropped and DISC is sent.
-    ''' Every exception in the handler puts the state back to NRM and is reported through OnError.
+    ''' Every exception in the handler after link setup puts the state back to NRM and is reported
+    ''' through OnError.
     ''' </summary>
     Protected Overrides Sub DataReceived(ByVal sender As Object, ByVal e As DriverIO.DataEventArgs)
         If mDisconnectRequest = True Then
@@ -193,9 +194,9 @@ Friend Class HdlcProtocol
 
                 End With
             Catch ex As Exception
-                ' A protocol error leaves the link in NRM, so no new SNRM is sent for the next
-                ' request.
-                mState = DataLinkState.NRM
+                ' A protocol error after link setup leaves the link in NRM, so no new SNRM is sent
+                ' for the next request.
+                If mState <> DataLinkState.NDM Then mState = DataLinkState.NRM
                 OnError(ex.Message)
             End Try
             If frame IsNot Nothing Then frame.Dispose() : frame = Nothing
