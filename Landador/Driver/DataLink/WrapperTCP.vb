@@ -61,8 +61,8 @@ Friend Class WrapperTCP
                 Array.Copy(e.Bytes, 8, data, 0, len)
                 OnDataInd(data)
             Catch ex As Exception
-                ' An error leaves the link in NRM.
-                mState = DataLinkState.NRM
+                ' An error leaves the link in NDM.
+                mState = DataLinkState.NDM
                 OnError(ex.Message)
             End Try
         End If
