@@ -366,7 +366,7 @@ Namespace Driver
                         var.Value = varCurr.Value
                         var.Status = varCurr.Status
 
-                        For iVar = 1 To genericProfile.CaptureObjects.Count - 1
+                        For iVar = If(IsItron, 4, 1) To genericProfile.CaptureObjects.Count - 1
 
                             suffixVar = "{0}_{1}_{2}_".FormatWith(prefixProfile, genericProfile.CaptureObjects(iVar).LogicalName.ToInvariantString, genericProfile.CaptureObjects(iVar).AttributeIndex)
                             var = GetVariabile(suffixVar & iRow)
@@ -635,7 +635,7 @@ Namespace Driver
                 'crea la variabile del timestamp con la proprietà ObjectListElement se la variabile è presente sul profilo
                 textCol = "{0}_timestamp_{1}".FormatWith(prefix, iRow)
                 var = New Variabile With {.Name = textCol, .TipoDati = ProtocolDataType.TypeDateTime, .Attivo = True}
-                var.Description = var.Description
+                var.Description = cap0.Description
 
                 If Me.ObjectList.Contains(cap0.LogicalName) Then
                     var.Element = cap0.ObjectListElement.Clone
@@ -663,7 +663,7 @@ Namespace Driver
                     capObj = profile.CaptureObjects(iVar)
                     textCol = "{0}_{1}_{2}_{3}".FormatWith(prefix, capObj.LogicalName.ToInvariantString, capObj.AttributeIndex, iRow)
                     var = New Variabile With {.Name = textCol, .Attivo = True}
-                    var.Description = var.Description
+                    var.Description = capObj.Description
 
                     ' Float32 by default. An enum becomes Unsigned8, type 0 becomes Integer32, a
                     ' scaler ≤ 0 keeps the object's own type, and a positive scaler stays Float32.
