@@ -418,6 +418,7 @@ update_datastr:
                                 End If
                             Next
                             dataValueString = dataValueString.RemoveRight(1)
+                            If j = 0 Then dataValuesStr = db.DataLayer.DateTimeMsToString(dateTimeTmp)
                         Else
 
                             If j = 0 Then
