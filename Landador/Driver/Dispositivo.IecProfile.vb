@@ -337,7 +337,7 @@ Partial Public Class Dispositivo
 						colName = GetMeasureName(.Misura)
 					End If
 				End With
-				dataType = DatabaseDataType.Int32
+				dataType = DatabaseDataType.Float
 				dataSql = db.DataLayer.GetSqlDatatype(dataType, 1)
 				columns &= ", [{0}] {1} NULL".FormatWith(colName, dataSql)
 			Next
