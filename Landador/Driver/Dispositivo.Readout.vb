@@ -18,6 +18,7 @@ Partial Public Class Dispositivo
 #Region " Private dichiarations "
 
     ' variabili interne per la scrittura della tabella DatiStorici
+    Private mLastQueryOk As Boolean
 
 
 #End Region
@@ -61,7 +62,6 @@ Partial Public Class Dispositivo
             ' Strictly greater, so a row whose timestamp equals the last written one is never
             ' inserted twice.
             If row.DataOra > mHistoricalDataIECFrom Then
-                mHistoricalDataIECFrom = row.DataOra
                 ' No column list is given, so the values must match the table's column order:
                 ' timestamp first, then one value per header column.
                 strSql = "INSERT INTO [{0}] VALUES ({1})"
@@ -74,6 +74,8 @@ Partial Public Class Dispositivo
 
                 Dim query As String = strSql.FormatWith(escapeIdentifier(nomeTabella), strFields)
                 Me.executeQuery(db, nomeTabella, query)
+                If Not mLastQueryOk Then Exit For
+                mHistoricalDataIECFrom = row.DataOra
             End If
         Next
         ' Logged and saved even when no row was newer or a query failed, because executeQuery
@@ -106,10 +108,13 @@ Partial Public Class Dispositivo
             .CommandType = CommandType.Text
 
             Try
+                mLastQueryOk = False
                 .ExecuteNonQuery()
                 If .IsError Then
                     Status = StatoEnum.Errore
                     Logger.WriteError(Me.testoLog(.LastError), True)
+                Else
+                    mLastQueryOk = True
                 End If
             Catch ex As Exception
                 Status = StatoEnum.Errore
