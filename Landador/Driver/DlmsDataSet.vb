@@ -190,6 +190,8 @@ Namespace Driver
 
 		Private Sub getSubParts()
 			Dim str As String = mAddress
+			mA = String.Empty : mB = String.Empty : mC = String.Empty
+			mD = String.Empty : [mE] = String.Empty : mF = String.Empty
 
 
 			' The part before ':' is "A-B" or just "B"; "1-0:1.8.0*255" gives A=1, B=0, C=1, D=8,
