@@ -282,7 +282,7 @@ Namespace Driver
                 If str = Chr(6) OrElse str = Chr(21) Then
                     result = CheckIncomingDataResult.Completed
                 End If
-            ElseIf str.Length = 6 Then
+            ElseIf str.Length = 6 AndAlso str.StartsWith(Chr(6)) Then
                 If str.StartsWith(Chr(6)) Then
                     If str.EndsWith(vbCrLf) Then
                         result = CheckIncomingDataResult.Completed
