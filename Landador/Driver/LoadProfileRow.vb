@@ -222,6 +222,7 @@ Namespace Driver
                 ' locale, and exponents are accepted. Valore is stored unscaled.
                 If Double.TryParse(currentValue, NumberStyles.Float, CultureInfo.InvariantCulture, valore) Then
                     nuovaMisura.Valore = valore
+                    mValori.Add(valore)
                 Else
                     Throw New Exception(currentValue & TestiApp.ValoreMisuraNonRiconosciuto)
                 End If
