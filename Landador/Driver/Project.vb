@@ -180,7 +180,8 @@ Public Class Project
 
 	''' <summary>
 	''' Rebuilds the slave lookup from scratch. A mapping is dropped when either side fails to
-	''' resolve. Each slave variable may be mapped only once, because Add throws on a duplicate key.
+	''' resolve. Each slave variable may be mapped only once; a later mapping of the same variable
+	''' is dropped.
 	''' </summary>
 	Private Sub checkMBSlaveMappings()
 		Dim l As New List(Of Mapping.Mapping)
@@ -196,6 +197,10 @@ Public Class Project
 			Dim vSlave = getModbusSlaveVar(m.ParametersMap2)
 			If vSlave Is Nothing Then
 				'errore, parametri non validi
+				l.Add(m)
+				Continue For
+			End If
+			If mMBSlaveDictionaryVars.ContainsKey(vSlave) Then
 				l.Add(m)
 				Continue For
 			End If
