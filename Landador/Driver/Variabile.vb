@@ -724,7 +724,7 @@ tryScalingLable:
 				' In simulation, the converted value is applied at once through Me.Value (plain
 				' Value is the parameter), which scales it again. It is marked connected, and no
 				' write is queued.
-				If mParent.Connessione.IsSimulation Then
+				If error_msg.IsEmptyOrWhiteSpace AndAlso mParent.Connessione.IsSimulation Then
 					Me.Value = mValueToWrite
 					Status = StatoEnum.Connesso
 					Return True
@@ -738,7 +738,7 @@ tryScalingLable:
 
 
 		'CONTROLLI STRINGA RSE
-		If mIndirizzo = "_RSE" Then
+		If mIndirizzo = "_RSE" AndAlso error_msg.IsEmptyOrWhiteSpace Then
 			Dim sVal = mValueToWrite.ToString.ToUpper
 			If sVal.Length <> 6 Then
 				error_msg = "Bad Write Value"
