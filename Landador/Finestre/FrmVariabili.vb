@@ -491,7 +491,7 @@ Friend Class frmVariabili
                     chkHasTimestamp.Checked = False
                     chkHasTimestamp.Enabled = False
                 Else
-                    chkHasTimestamp.Enabled = True
+                    chkHasTimestamp.Enabled = Not mLandadorApplication.DriverAvviato
                 End If
 
                 modifica(True)
