@@ -96,7 +96,7 @@ Class NodoProperty
 #End Region
 
 #Region " Event "
-    Private Sub mDisp_Changed(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mDisp_Changed(ByVal sender As Object, ByVal e As System.EventArgs) Handles mDisp.Changed
         Dim StatusKey As String = mDisp.Status.ToString
         ImageKey = StatusKey
         SelectedImageKey = StatusKey
