@@ -152,7 +152,7 @@ Partial Friend Class frmConnessioni
         'txtRemotePort
         '
         resources.ApplyResources(Me.txtRemotePort, "txtRemotePort")
-        Me.txtRemotePort.Maximum = New Decimal(New Integer() {65565, 0, 0, 0})
+        Me.txtRemotePort.Maximum = New Decimal(New Integer() {65535, 0, 0, 0})
         Me.txtRemotePort.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
         Me.txtRemotePort.Name = "txtRemotePort"
         Me.TT.SetToolTip(Me.txtRemotePort, resources.GetString("txtRemotePort.ToolTip"))
