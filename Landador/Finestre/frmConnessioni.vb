@@ -218,7 +218,7 @@ Friend Class frmConnessioni
         Me.chkAttivo.Checked = True
         Me.txtDescrizione.Text = String.Empty
         Me.txtWatchTime.Value = 30
-        Me.cmbTipoConnessione.SelectedIndex = 1
+        Me.cmbTipoConnessione.SelectedIndex = Math.Min(1, Me.cmbTipoConnessione.Items.Count - 1)
         Me.txtRemoteHost.Text = "xxx.xxx.xxx.xxx"
         Me.txtRemotePort.Text = "8000"
     End Sub
@@ -242,7 +242,8 @@ Friend Class frmConnessioni
         connessione.TipoConnessione = CType(Me.cmbTipoConnessione.SelectedValue, Landador.Driver.TipiConnessione)
         connessione.WatchTime = Decimal.ToInt32(Me.txtWatchTime.Value)
         connessione.DelayBetweenDevices = Decimal.ToInt32(Me.txtDelayBetweenDevices.Value)
-        connessione.PortaCOM = Int32.Parse(cmbPortaCOM.Text)
+        Dim portaCOM As Integer
+        If Int32.TryParse(cmbPortaCOM.Text, portaCOM) Then connessione.PortaCOM = portaCOM
         connessione.HostRemoto = Me.txtRemoteHost.Text
         connessione.PortaRemota = Decimal.ToInt32(Me.txtRemotePort.Value)
         connessione.Description = txtDescrizione.Text
