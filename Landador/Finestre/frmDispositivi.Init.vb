@@ -76,6 +76,7 @@ Partial Friend Class frmDispositivi
       ' While the driver runs, only the fields in applicaDriverAvviato are written. No device is
       ' created or refilled from the form.
       If mLandadorApplication.DriverAvviato Then
+         If mDispositivo Is Nothing Then Return
          applicaDriverAvviato()
       Else
          If mNuova Then
