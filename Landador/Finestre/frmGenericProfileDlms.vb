@@ -140,6 +140,7 @@ Friend Class frmGenericProfileDlms
 
         ' chkTutto is not stored. When neither flag is set, controllaQualcosaSelezionato checks it
         ' again on reopen.
+        If mDispositivo Is Nothing Then Exit Sub
         With mDispositivo
             .FormGenericProfileIndex = Me.grdGenericProfile.Selection.TopRow
             .SelectByEntry = chkEntry.Checked
@@ -165,7 +166,7 @@ Friend Class frmGenericProfileDlms
             controllaQualcosaSelezionato()
 
             Dim d As Date
-            Dim i As Integer
+            Dim i As Decimal
             ' Each stored value is loaded on its own. A value that fails to convert, or that falls
             ' outside the control's range, leaves the current default in place.
             Try
@@ -181,13 +182,13 @@ Friend Class frmGenericProfileDlms
             End Try
 
             Try
-                i = CInt(.VariableProfileEntryFrom.Value)
+                i = CDec(.VariableProfileEntryFrom.Value)
                 txtProfileEntryFrom.Value = i
             Catch ex As Exception
             End Try
 
             Try
-                i = CInt(.VariableProfileEntryTo.Value)
+                i = CDec(.VariableProfileEntryTo.Value)
                 txtProfileEntryTo.Value = i
             Catch ex As Exception
             End Try
@@ -417,8 +418,9 @@ Friend Class frmGenericProfileDlms
 
     Private Sub chkValoriEsadecimali_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkValoriEsadecimali.CheckedChanged
         mValoriEsadecimali = chkValoriEsadecimali.Checked
-        ' toFrm rebinds the grid so the unbound name column is recomputed in the new format.
-        toFrm()
+        ' The bindings are reset so the unbound name columns are recomputed in the new format.
+        bsProfileGeneric.ResetBindings(False)
+        bsCaptureObject.ResetBindings(False)
     End Sub
 
     Private Sub grdCaptureObject_GetUnboundValue(ByVal sender As Object, ByVal e As C1.Win.FlexGrid.UnboundValueEventArgs) Handles grdCaptureObject.GetUnboundValue
