@@ -108,6 +108,7 @@ Partial Friend Class frmMain
           End If
         Next
     End Select
+    frm.Dispose()
   End Sub
 
 #End Region
