@@ -442,7 +442,7 @@ Partial Friend Class frmMain
                 Case "grdDisp"
                     sel = Me.grdDisp.Selection
                     If sel.IsValid Then
-                        Dim nodoconn As NodoConnessione = CType(TV.SelectedNode.Parent, NodoConnessione)
+                        Dim nodoconn As NodoConnessione = If(IsNodoConnessione(TV.SelectedNode), CType(TV.SelectedNode, NodoConnessione), CType(TV.SelectedNode.Parent, NodoConnessione))
                         Dim conn As Connessione = nodoconn.Connessione
                         ' Rows go from bottom to top, as in the variables grid, so removing one
                         ' device leaves the rows above it in place.
@@ -562,7 +562,6 @@ Partial Friend Class frmMain
                     AddConnessione(conn)
 
                 Case "Dispositivo"
-                    disp = TryCast(mAppunti(0), Dispositivo).DeepClone
                     If IsNodoConnessione(TV.SelectedNode) Then
                         conn = CType(TV.SelectedNode, NodoConnessione).Connessione
                     Else
@@ -570,8 +569,11 @@ Partial Friend Class frmMain
                     End If
                     ' The name is made unique within the target connection. That connection is the
                     ' selected one, or the parent of the selected device.
-                    disp.Name = conn.GetUniqueDispName(disp.Name)
-                    AddDispositivo(conn, disp)
+                    For Each item As Object In mAppunti
+                        disp = TryCast(item, Dispositivo).DeepClone
+                        disp.Name = conn.GetUniqueDispName(disp.Name)
+                        AddDispositivo(conn, disp)
+                    Next
 
                 Case "Variabile"
                     Dim v As Variabile = Nothing
