@@ -159,12 +159,12 @@ Partial Friend Class frmMain
                 enableAction = (grdConnessioni.Selection.IsValid)
             ElseIf ActiveControl Is grdVariabili Then
                 enableAction = grdVariabili.Selection.IsValid
-                ' The device is taken from the grid's top row, and it decides whether the object
+                ' The device is taken from the grid's current row, and it decides whether the object
                 ' list and load profile entries are offered.
-                If enableAction Then disp = getVarFromGrid(grdVariabili.TopRow).Dispositivo
+                If enableAction Then disp = getVarFromGrid(grdVariabili.Row).Dispositivo
             ElseIf ActiveControl Is grdDisp Then
                 enableAction = grdDisp.Selection.IsValid
-                If enableAction Then disp = getDispFromGrid(grdDisp.TopRow)
+                If enableAction Then disp = getDispFromGrid(grdDisp.Row)
             Else
                 enableAction = False
             End If
@@ -342,7 +342,8 @@ Partial Friend Class frmMain
             grdDisp.EndInit()
         End If
 
-        msAiutoAbout.Text += Landador.Configurazione.App.Descrizione & " ..."
+        Dim aboutSuffix As String = Landador.Configurazione.App.Descrizione & " ..."
+        If Not msAiutoAbout.Text.EndsWith(aboutSuffix, StringComparison.Ordinal) Then msAiutoAbout.Text += aboutSuffix
         MyImageList1.SetImageKeyTSI(msAiutoAbout, "AppIcon")
 
         SetText()
