@@ -218,8 +218,8 @@ Namespace Finestre
                 For Each dev In conn.Dispositivi
                     For Each var In dev.Variabili
                         ' The field order must match IMP_EXP_INTESTAZIONE. Fields are joined with
-                        ' ";" and are not quoted.
-                        sb.AppendLine(conn.Name & ";" & dev.Name & ";" & var.Name & ";" & var.ValoreToString & ";" & var.LastReadTime & ";" & var.Indirizzo & ";" & var.Description)
+                        ' ";" and are quoted only when they contain ";", quotes or line breaks.
+                        sb.AppendLine(csvField(conn.Name) & ";" & csvField(dev.Name) & ";" & csvField(var.Name) & ";" & csvField(var.ValoreToString) & ";" & var.LastReadTime & ";" & var.Indirizzo & ";" & csvField(var.Description))
                         r += 1
                         ' Without a valid license the export stops after 10 data rows, plus the
                         ' header line.
@@ -232,6 +232,12 @@ Namespace Finestre
             Next
             ret = sb.ToString
             Return ret
+        End Function
+
+        Private Shared Function csvField(ByVal value As String) As String
+            If value Is Nothing Then Return value
+            If value.IndexOfAny(New Char() {";"c, """"c, ControlChars.Cr, ControlChars.Lf}) < 0 Then Return value
+            Return """" & value.Replace("""", """""") & """"
         End Function
 
 #End Region
