@@ -139,6 +139,7 @@ Friend Class frmModbusMapping
                 allBoolean = False
                 totElementsInByte += var.Length
                 If numBit > 0 Then totElementsInByte += 1
+                numBit = 0
             End If
         Next
 
@@ -154,6 +155,7 @@ Friend Class frmModbusMapping
             If multiBit AndAlso var.Datatype <> ProtocolDataType.TypeBoolean Then
                 bit = 0
                 address += 1US
+                multiBit = False
             End If
 
             dest = New Modbus.Variable() 'Destinazione
@@ -162,7 +164,7 @@ Friend Class frmModbusMapping
                 .Name = mapUtilsModbusSlave.GetVarName(ctlModbusSlave.MemoryArea)
                 .AddressBase1 = address
                 .DataType = mapUtilsModbusSlave.ConvertDataType(var.Datatype)
-                .Length = totElementsInByte
+                .Length = var.Length
 
                 If ctlModbusSlave.MemoryArea.IsRegisterArea AndAlso var.Datatype = ProtocolDataType.TypeBoolean Then
                     'Elenco di bit
@@ -172,6 +174,7 @@ Friend Class frmModbusMapping
                     If bit = 16 Then
                         bit = 0
                         address += 1US
+                        multiBit = False
                     Else
                         multiBit = True
                     End If
