@@ -47,9 +47,9 @@ Friend Class frmMsgCopia
     End Sub
 
     ''' <summary>
-    ''' Holds Rename, the enum's zero value, until a button is clicked.
+    ''' Holds Cancel until a button is clicked.
     ''' </summary>
-    Private mReturnValue As FormCopiaReturn
+    Private mReturnValue As FormCopiaReturn = FormCopiaReturn.Cancel
     Public ReadOnly Property ReturnValue() As FormCopiaReturn
         Get
             Return mReturnValue
@@ -63,10 +63,11 @@ Friend Class frmMsgCopia
         Return ShowFormCopia(var, True)
     End Function
     Public Shared Function ShowFormCopia(var As Driver.Variabile, compatible As Boolean) As FormCopiaReturn
-        Dim msgcopiaForm As New frmMsgCopia
-        msgcopiaForm.Init(var, compatible)
-        msgcopiaForm.ShowDialog()
-        Return msgcopiaForm.ReturnValue
+        Using msgcopiaForm As New frmMsgCopia
+            msgcopiaForm.Init(var, compatible)
+            msgcopiaForm.ShowDialog()
+            Return msgcopiaForm.ReturnValue
+        End Using
     End Function
 #End Region
 
