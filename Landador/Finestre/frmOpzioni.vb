@@ -144,6 +144,7 @@ Friend Class frmOpzioni
     If fbd.ShowDialog() = DialogResult.OK Then
       txtProfileFolder.Text = fbd.SelectedPath
     End If
+    fbd.Dispose()
     fbd = Nothing
   End Sub
 
