@@ -115,10 +115,12 @@ Friend Class frmSchedules
     End Sub
     Private Sub frm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
 
-        mLeft = Me.Left
-        mTop = Me.Top
-        mWidth = Me.Width
-        mHeight = Me.Height
+        Dim b As Rectangle = Me.Bounds
+        If Me.WindowState <> FormWindowState.Normal Then b = Me.RestoreBounds
+        mLeft = b.Left
+        mTop = b.Top
+        mWidth = b.Width
+        mHeight = b.Height
 
     End Sub
 
