@@ -95,7 +95,7 @@ Public Class DlmsMap
     Public Overrides Function GetQuality() As Communication.Quality
         If isVarInternal() Then Return Communication.Quality.Valid
         Dim reg = DirectCast(mItem, Variabile)
-        If reg.Dispositivo.Status = StatoEnum.Errore OrElse reg.Status = StatoEnum.Errore Then
+        If (reg.Dispositivo IsNot Nothing AndAlso reg.Dispositivo.Status = StatoEnum.Errore) OrElse reg.Status = StatoEnum.Errore Then
             Return Communication.Quality.NotValid
         End If
         Return Communication.Quality.Valid
