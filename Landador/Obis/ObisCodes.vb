@@ -96,7 +96,9 @@ Namespace Obis
                             End Select
                             ' The lookup key is group A, the table number and the byte from the
                             ' group the table belongs to.
-                            desc = desc.Replace("$" & i, mObisDS.Tabelle.FindByGroupATableNumberNumber(a, i, value).Description)
+                            Dim tr = mObisDS.Tabelle.FindByGroupATableNumberNumber(a, i, value)
+                            If tr Is Nothing Then Return "Obis description not found!!"
+                            desc = desc.Replace("$" & i, tr.Description)
                         End If
                     Next
 
