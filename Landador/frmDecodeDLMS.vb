@@ -130,6 +130,7 @@ Friend Class frmDecodeDLMS
       ElseIf chkOnlyCosem.Checked Then
         Dim l As New List(Of Byte)
         l.AddRange(bytes)
+        mPDU = Nothing
         mPDU = PDU.GetFromBytes(l, mDisp)
         Dim output As String = "COSEM PDU" & vbNewLine & "================================" & vbNewLine
         If mPDU Is Nothing Then
@@ -150,8 +151,8 @@ Friend Class frmDecodeDLMS
           txtOutput.Text = output
           Exit Sub
         End If
-        output &= "Destination Port: " & Utils.Converter.Bytes_To_UShort(bytes(3), bytes(2)) & vbNewLine
-        output &= "Source Port: " & Utils.Converter.Bytes_To_UShort(bytes(5), bytes(4)) & vbNewLine
+        output &= "Source Port: " & Utils.Converter.Bytes_To_UShort(bytes(3), bytes(2)) & vbNewLine
+        output &= "Destination Port: " & Utils.Converter.Bytes_To_UShort(bytes(5), bytes(4)) & vbNewLine
         Dim l As UShort = Utils.Converter.Bytes_To_UShort(bytes(7), bytes(6))
         ' The length field must equal the bytes after the 8-byte header. For example, 31 input
         ' bytes need a length of 23.
@@ -386,6 +387,7 @@ Friend Class frmDecodeDLMS
             End With
             .Value = grn
           End With
+          chkOnlyCosem.Checked = True
           txtInput.Text = BytesToHexString(gr.Bytes.ToArray, "-")
           decode()
 
@@ -408,6 +410,7 @@ Friend Class frmDecodeDLMS
             .Value = srn
             .SubType = SetTypeEnum.Normal
           End With
+          chkOnlyCosem.Checked = True
           txtInput.Text = BytesToHexString(sr.Bytes.ToArray, "-")
           decode()
 
