@@ -38,17 +38,17 @@ Friend Class frmDecodeIEC
             Dim input As String = txtInput.Text.Trim
 
             ' The double-space replacement is a single pass, so runs of three or more spaces still
-            ' leave empty tokens.
-            input = input.Replace(vbCrLf, " ").Replace(vbTab, "").Replace("  ", " ")
+            ' leave empty tokens, which the split discards.
+            input = input.Replace(vbCrLf, " ").Replace(vbTab, " ").Replace("  ", " ")
 
-            Dim a As String() = input.Split(New Char() {CChar(" "), CChar("-")})
+            Dim a As String() = input.Split(New Char() {CChar(" "), CChar("-")}, StringSplitOptions.RemoveEmptyEntries)
 
             Dim buffer(0 To a.Length - 1) As Byte
             Dim i As Integer
             For i = 0 To a.Length - 1
 
                 Try
-                    ' Empty tokens keep their slot in buffer and decode as a zero byte.
+                    ' Empty tokens are dropped by the split, so none take a slot in buffer.
                     If Not String.IsNullOrEmpty(a(i)) Then
                         ' Each token is read as hex ("B1" gives 177). A non-hex token or one above
                         ' FF throws, and the outer handler writes the exception into txtOutput.
