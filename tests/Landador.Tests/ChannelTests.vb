@@ -73,6 +73,10 @@ Public Class ChannelTests
 		Assert.Equal(-3, check(consereth.Take(3).ToArray()))
 		Assert.Equal(-1, check(consereth.Take(6).ToArray()))
 		Assert.Equal(-2, check(consereth))
+
+		' An IEC data block of six characters: STX (5) ETX and its BCC.
+		Dim iec = Landador.Driver.IEC62056_21.CheckIncomingData(ChrW(2) & "(5)" & ChrW(3) & "7", New Landador.Driver.Dispositivo)
+		Assert.Equal(-2, iec)
 	End Sub
 
 	<Fact>

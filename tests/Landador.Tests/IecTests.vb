@@ -213,6 +213,19 @@ Public Class IecTests
 		End Using
 	End Sub
 
+	<Fact>
+	Public Sub InactiveVariablesEndTheSessionWithABreak()
+		Dim port = TestHost.FreePort()
+		Using meter As New MeterStandIn("--iec", port.ToString)
+			Dim c = NewConnection(port, "Energy=1.8.0:24")
+			Dim d = c.Dispositivi(0)
+			d.Variabili(0).Attivo = False
+			RunStarted(c, Sub() Assert.True(WaitFor(Function() meter.Text().Contains("IEC <- <SOH>B0")), meter.Text()))
+			Assert.DoesNotContain("<SOH>R1", meter.Text())
+			Assert.NotEqual(StatoEnum.Errore, d.Status)
+		End Using
+	End Sub
+
 	''' <summary>
 	''' Runs body with the stand-in's modem port behind the COM8 pty (socat) and a COM8 connection whose
 	''' device dials 0123456 through the modem.

@@ -253,6 +253,22 @@ Public Class ProjectTests
 			Assert.Equal(2, form.GetNodoConnessione(app.Progetto.GetConnessione("Wrapper1")).Nodes.Count)
 			Assert.Equal("Energy", app.Progetto.GetConnessione("Wrapper1").GetDispositivo("Meter2").Variabili(0).Name)
 
+			' Both meters copied from the devices grid of the selected connection, pasted, then deleted there.
+			form.TV.SelectedNode = form.GetNodoConnessione(app.Progetto.GetConnessione("Wrapper1"))
+			form.TabControl.SelectedTab = form.tpDispositivi
+			form.grdDisp.Focus()
+			form.grdDisp.Select(1, 0)
+			form.grdDisp.RowSel = 2
+			form.msEditCopia.PerformClick()
+			form.msEditIncolla.PerformClick()
+			Assert.Equal({"Meter1", "Meter2", "Meter3", "Meter4"}, app.Progetto.GetConnessione("Wrapper1").Dispositivi.Select(Function(d) d.Name).ToArray())
+			form.TabControl.SelectedTab = form.tpDispositivi
+			form.grdDisp.Focus()
+			form.grdDisp.Select(3, 0)
+			form.grdDisp.RowSel = 4
+			form.msEditElimina.PerformClick()
+			Assert.Equal({"Meter1", "Meter2"}, app.Progetto.GetConnessione("Wrapper1").Dispositivi.Select(Function(d) d.Name).ToArray())
+
 			' Delete the last two rows of the connections grid.
 			form.ActiveControl = form.grdConnessioni
 			form.grdConnessioni.Select(3, 2)

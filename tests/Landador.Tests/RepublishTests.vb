@@ -197,6 +197,11 @@ Public Class RepublishTests
 			Dim gone = Project.RestoreFromString(xml.Replace("<Name>Energy</Name>", "<Name>Other</Name>"))
 			Assert.Equal(0, gone.Mappings.Count)
 			Assert.Equal(0, gone.Slaves.First().MemoryAreas.First().Variables.Count)
+			' The same slave variable mapped twice: the project still opens, on the first mapping.
+			Dim one = xml.Substring(xml.IndexOf("<Mapping>"), xml.IndexOf("</Mapping>") + "</Mapping>".Length - xml.IndexOf("<Mapping>"))
+			Dim twice = Project.RestoreFromString(xml.Replace(one, one & one))
+			Assert.Equal(1, twice.Mappings.Count)
+			Assert.Same(twice.Mappings(0).Map2, twice.Slaves.First().MemoryAreas.First().Variables(0).Map)
 		End Sub)
 	End Sub
 
