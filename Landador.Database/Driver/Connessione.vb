@@ -608,7 +608,7 @@ Namespace Driver
             ' The timestamp is the first column and keeps milliseconds. The values after it follow
             ' the device's variables from index 1. This matches the sample table built by
             ' CreateTable, which has Timestamp followed by variables 1 to n-1.
-            value &= DataLayer.DateTimeMsToString(timestamp) & "" & Landador.Data.Layer.DataLayer.FieldsSeparator
+            value &= DataLayer.DateTimeMsToString(timestamp) & Landador.Data.Layer.DataLayer.FieldsSeparator
 
             ' Iteriamo su tutte le variabili tranne la prima: la prima variabile e' sempre il counter
             Try
@@ -633,7 +633,7 @@ Namespace Driver
                     Else
                         value &= "NULL"
                     End If
-                    value &= "" & Landador.Data.Layer.DataLayer.FieldsSeparator
+                    value &= Landador.Data.Layer.DataLayer.FieldsSeparator
                 Next
 
                 ' Drops the separator left after the last value. With only the counter variable,
@@ -785,7 +785,7 @@ Namespace Driver
                         value &= "NULL"
                     End If
 
-                    value &= "" & Landador.Data.Layer.DataLayer.FieldsSeparator
+                    value &= Landador.Data.Layer.DataLayer.FieldsSeparator
 
                 Next
 

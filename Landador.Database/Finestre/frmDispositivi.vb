@@ -19,8 +19,8 @@ Public Class frmDispositivi
     ''' Shared so the last closing position carries over to the next instance; -1 means no position
     ''' has been saved yet.
     ''' </summary>
-    Private Shared mLeft As Integer = -1S
-    Private Shared mTop As Integer = -1S
+    Private Shared mLeft As Integer = -1
+    Private Shared mTop As Integer = -1
 
     Private ReadOnly Property LandadorApplication As IDatabaseApplication
         Get
@@ -65,7 +65,7 @@ Public Class frmDispositivi
     Private Sub posizionaFinestra()
         ' If either coordinate is not -1, the form opens where the last instance closed. A window
         ' closed at exactly (-1, -1) counts as unplaced.
-        If mLeft <> -1S OrElse mTop <> -1S Then
+        If mLeft <> -1 OrElse mTop <> -1 Then
             Me.StartPosition = FormStartPosition.Manual
             Me.Left = mLeft
             Me.Top = mTop
@@ -132,15 +132,15 @@ Public Class frmDispositivi
                         End If
                     End If
                     ' Index 0 of the trigger list is stored as no trigger (empty string).
-                    If cmbCampSuTrigger.SelectedIndex = 0I Then
+                    If cmbCampSuTrigger.SelectedIndex = 0 Then
                         .TriggerVar = String.Empty
                     Else
                         .TriggerVar = cmbCampSuTrigger.Text
                     End If
                     ' Mode index 0 sets neither flag, 1 sets FallingEdge and 2 sets OnChange. This
                     ' must match the order in which form_Load adds the items.
-                    .FallingEdge = cmbTriggerMode.SelectedIndex = 1I
-                    .OnChange = cmbTriggerMode.SelectedIndex = 2I
+                    .FallingEdge = cmbTriggerMode.SelectedIndex = 1
+                    .OnChange = cmbTriggerMode.SelectedIndex = 2
                 End With
                 DatabaseForm.AggiornaGrids(False)
             End If
@@ -289,9 +289,9 @@ Public Class frmDispositivi
         ' These are the defaults for a new device: 30 s sampling and a 1 s bidirectional interval.
         cmbSamplingTime.SelectedValue = SyncTimer.Intervals.Second30
         cmbBidirectionalUpdate.SelectedValue = SyncTimer.Intervals.Second1
-        cmbCampSuTrigger.SelectedIndex = 0I
+        cmbCampSuTrigger.SelectedIndex = 0
         txtDescrizione.Text = String.Empty
-        cmbTriggerMode.SelectedIndex = 0I
+        cmbTriggerMode.SelectedIndex = 0
     End Sub
 
     Private Sub applicaDriverAvviato()
@@ -310,13 +310,13 @@ Public Class frmDispositivi
             .BidirectionalUpdate = chkBidirectionalUpdate.Checked
             .BidirectionalUpdateInterval = CType(cmbBidirectionalUpdate.SelectedValue, SyncTimer.Intervals)
             .Description = txtDescrizione.Text
-            If cmbCampSuTrigger.SelectedIndex = 0I Then
+            If cmbCampSuTrigger.SelectedIndex = 0 Then
                 .TriggerVar = String.Empty
             Else
                 .TriggerVar = cmbCampSuTrigger.Text
             End If
-            .FallingEdge = cmbTriggerMode.SelectedIndex = 1I
-            .OnChange = cmbTriggerMode.SelectedIndex = 2I
+            .FallingEdge = cmbTriggerMode.SelectedIndex = 1
+            .OnChange = cmbTriggerMode.SelectedIndex = 2
         End With
         ' A new device without bidirectional update always starts with a Datetime Timestamp
         ' variable.
@@ -338,16 +338,16 @@ Public Class frmDispositivi
             ' With bidirectional update on, the trigger is shown as none whatever TriggerVar
             ' holds.
             If .BidirectionalUpdate OrElse .TriggerVar.IsEmptyOrWhiteSpace() Then
-                cmbCampSuTrigger.SelectedIndex = 0I
+                cmbCampSuTrigger.SelectedIndex = 0
             Else
                 cmbCampSuTrigger.Text = .TriggerVar
             End If
             If .FallingEdge Then
-                cmbTriggerMode.SelectedIndex = 1I
+                cmbTriggerMode.SelectedIndex = 1
             ElseIf .OnChange Then
-                cmbTriggerMode.SelectedIndex = 2I
+                cmbTriggerMode.SelectedIndex = 2
             Else
-                cmbTriggerMode.SelectedIndex = 0I
+                cmbTriggerMode.SelectedIndex = 0
             End If
         End With
         ' Filling the controls fires the change handlers, which mark the form modified. This
@@ -368,7 +368,7 @@ Public Class frmDispositivi
         ' index 0, so the next save stores an empty TriggerVar.
         cmbCampSuTrigger.Enabled = Not chkBidirectionalUpdate.Checked AndAlso Not LandadorApplication.DriverAvviato
         cmbTriggerMode.Enabled = cmbCampSuTrigger.Enabled
-        If Not cmbCampSuTrigger.Enabled Then cmbCampSuTrigger.SelectedIndex = 0I
+        If Not cmbCampSuTrigger.Enabled Then cmbCampSuTrigger.SelectedIndex = 0
         modifica(True)
     End Sub
 
@@ -440,15 +440,15 @@ Public Class frmDispositivi
     Private Sub performScroll(ByVal type As Landador.Controlli.NavigationBar.PerformScrollType)
         Select Case type
             Case Landador.Controlli.NavigationBar.PerformScrollType.First
-                doScroll(0I)
+                doScroll(0)
             Case Landador.Controlli.NavigationBar.PerformScrollType.Next
                 ' From an unsaved new device, elementIndex is -1, so Next goes to index 0 and Prev
                 ' to -1.
-                doScroll(elementIndex + 1I)
+                doScroll(elementIndex + 1)
             Case Landador.Controlli.NavigationBar.PerformScrollType.Previous
-                doScroll(elementIndex - 1I)
+                doScroll(elementIndex - 1)
             Case Landador.Controlli.NavigationBar.PerformScrollType.Last
-                doScroll(elementsCount - 1I)
+                doScroll(elementsCount - 1)
         End Select
     End Sub
 End Class
