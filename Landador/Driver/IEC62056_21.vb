@@ -283,10 +283,8 @@ Namespace Driver
                     result = CheckIncomingDataResult.Completed
                 End If
             ElseIf str.Length = 6 AndAlso str.StartsWith(Chr(6)) Then
-                If str.StartsWith(Chr(6)) Then
-                    If str.EndsWith(vbCrLf) Then
-                        result = CheckIncomingDataResult.Completed
-                    End If
+                If str.EndsWith(vbCrLf) Then
+                    result = CheckIncomingDataResult.Completed
                 End If
             ElseIf str.StartsWith("/") Then  'Identificazione
                 If disp.ModeA Then
