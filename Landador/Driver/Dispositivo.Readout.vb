@@ -18,7 +18,6 @@ Partial Public Class Dispositivo
 #Region " Private dichiarations "
 
     ' variabili interne per la scrittura della tabella DatiStorici
-    Private mLastQueryOk As Boolean
 
 
 #End Region
@@ -73,8 +72,7 @@ Partial Public Class Dispositivo
                 Next
 
                 Dim query As String = strSql.FormatWith(escapeIdentifier(nomeTabella), strFields)
-                Me.executeQuery(db, nomeTabella, query)
-                If Not mLastQueryOk Then Exit For
+                If Not Me.executeQuery(db, nomeTabella, query) Then Exit For
                 mHistoricalDataIECFrom = row.DataOra
             End If
         Next
@@ -95,9 +93,9 @@ Partial Public Class Dispositivo
 
     ''' <summary>
     ''' Errors are never rethrown. Both a data-layer error flag and an exception set Status to
-    ''' Errore and are logged, and the caller carries on.
+    ''' Errore and are logged, and the caller carries on; False tells it the query failed.
     ''' </summary>
-    Private Sub executeQuery(ByVal db As Database.Driver.Connessione, ByVal nomeTabella As String, ByVal qry As String)
+    Private Function executeQuery(ByVal db As Database.Driver.Connessione, ByVal nomeTabella As String, ByVal qry As String) As Boolean
         With db.DataLayer
             ' se il db non è connesso provvedo a connetterlo
             If Not .Connected Then .Open()
@@ -108,20 +106,20 @@ Partial Public Class Dispositivo
             .CommandType = CommandType.Text
 
             Try
-                mLastQueryOk = False
                 .ExecuteNonQuery()
                 If .IsError Then
                     Status = StatoEnum.Errore
                     Logger.WriteError(Me.testoLog(.LastError), True)
                 Else
-                    mLastQueryOk = True
+                    Return True
                 End If
             Catch ex As Exception
                 Status = StatoEnum.Errore
                 Logger.WriteError(Me.testoLog(ex.Message), True)
             End Try
         End With
-    End Sub
+        Return False
+    End Function
 
 
 #Region " Protocollo P.01 & C.02 "
