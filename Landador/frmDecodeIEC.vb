@@ -48,12 +48,10 @@ Friend Class frmDecodeIEC
             For i = 0 To a.Length - 1
 
                 Try
-                    ' Empty tokens are dropped by the split, so none take a slot in buffer.
-                    If Not String.IsNullOrEmpty(a(i)) Then
-                        ' Each token is read as hex ("B1" gives 177). A non-hex token or one above
-                        ' FF throws, and the outer handler writes the exception into txtOutput.
-                        buffer(i) = CByte("&H" & a(i))
-                    End If
+                    ' Empty tokens are dropped by the split, so none take a slot in buffer. Each token
+                    ' is read as hex ("B1" gives 177). A non-hex token or one above FF throws, and the
+                    ' outer handler writes the exception into txtOutput.
+                    buffer(i) = CByte("&H" & a(i))
                 Catch ex As Exception
                     Throw ex
                 End Try
