@@ -442,8 +442,6 @@ Partial Friend Class frmMain
                 Case "grdDisp"
                     sel = Me.grdDisp.Selection
                     If sel.IsValid Then
-                        Dim nodoconn As NodoConnessione = If(IsNodoConnessione(TV.SelectedNode), CType(TV.SelectedNode, NodoConnessione), CType(TV.SelectedNode.Parent, NodoConnessione))
-                        Dim conn As Connessione = nodoconn.Connessione
                         ' Rows go from bottom to top, as in the variables grid, so removing one
                         ' device leaves the rows above it in place.
                         For i = sel.BottomRow To sel.TopRow Step -1
