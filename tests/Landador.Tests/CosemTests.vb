@@ -60,6 +60,14 @@ Public Class CosemTests
 		Assert.Equal(CObj(12345UI), result.Data.Value.GetValue)
 		Assert.Equal(Hex(GetResponseBytes), res.Bytes.ToArray)
 
+		' The same result in a read response (SN) starts with its type, and a release response parses back.
+		Dim read As New ReadResponse(disp)
+		read.Elements.Add(result)
+		Assert.Equal(Hex("0C 01 00 06 00 00 30 39"), read.Bytes.ToArray)
+		Assert.Equal(CObj(12345UI), Assert.IsType(Of ReadResponse)(PDU.GetFromBytes(read.Bytes, disp)).Elements(0).Data.Value.GetValue)
+		Dim release = Assert.IsType(Of ReleaseResponse)(PDU.GetFromBytes(HexList("63 03 80 01 00"), disp))
+		Assert.Equal(Hex("63 03 80 01 00"), release.Bytes.ToArray)
+
 		Assert.Null(PDU.GetFromBytes(HexList("FF 00"), disp))
 	End Sub
 
@@ -97,9 +105,9 @@ Public Class CosemTests
 		Dim disp = NewCipheredDevice()
 		disp.InvocationCounter = 9
 		Dim aarq = New AssociationRequest(disp).Bytes
-		' The counter restarts at 0; user information holds glo-initiate-request, SC 30, counter 0.
-		Assert.Equal(0UI, disp.InvocationCounter)
-		Assert.Contains("BE-34-04-32-21-30-30-00-00-00-00-", BitConverter.ToString(aarq.ToArray))
+		' The counter goes on from the last association; user information holds glo-initiate-request, SC 30, counter 9.
+		Assert.Equal(9UI, disp.InvocationCounter)
+		Assert.Contains("BE-34-04-32-21-30-30-00-00-00-09-", BitConverter.ToString(aarq.ToArray))
 
 		Dim back = Assert.IsType(Of AssociationRequest)(PDU.GetFromBytes(New List(Of Byte)(aarq), disp))
 		' Without a dedicated key the block cipher key travels in the dedicated-key field.

@@ -136,12 +136,11 @@ Namespace Driver.Cosem
 
 
         ''' <summary>
-        ''' Builds an outgoing request from the device settings. This resets the device's invocation
-        ''' counter to zero even if the request is never sent.
+        ''' Builds an outgoing request from the device settings. The device's invocation counter
+        ''' goes on from the previous association, so no nonce repeats under the same key.
         ''' </summary>
         Public Sub New(ByVal disp As Dispositivo)
             MyBase.New(disp)
-            disp.InvocationCounter = 0
             mType = PduType.AssociationRequest
             mInitiateRequest = New InitiateRequest()
             mApplicationContextName = New ApplicationContextName()

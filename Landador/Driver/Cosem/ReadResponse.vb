@@ -41,12 +41,13 @@ Namespace Driver.Cosem
             Get
                 Bytes = New List(Of Byte)
                 With Bytes
+                    .Add(mType)
                     .AddRange(Misc.EncodeVarLengthUnsignedInteger(mElements.Count))
                     For i = 0 To mElements.Count - 1
                         .AddRange(mElements(i).Bytes)
                     Next
                 End With
-                ' The count and all elements are assembled first, then passed through
+                ' The type, the count and all elements are assembled first, then passed through
                 ' GetBytesCrypted as one block.
                 GetBytesCrypted(Bytes)
             End Get

@@ -13,12 +13,11 @@ Class ReleaseRequest
         mType = PduType.ReleaseRequest
     End Sub
     ''' <summary>
-    ''' Consumes the whole list. The first two bytes are dropped as the PDU type and length, then tagged fields are
-    ''' read until nothing is left.
+    ''' Consumes the whole list. GetFromBytes has taken the PDU type, so the first byte is dropped as the length, then
+    ''' tagged fields are read until nothing is left.
     ''' </summary>
     Public Sub New(ByVal bytes As List(Of Byte))
-        ' Il Pdu è bytes(0)
-        bytes.RemoveAt(0)
+        ' bytes(0) is the one-byte total length
         bytes.RemoveAt(0)
 
         While bytes.Count > 0

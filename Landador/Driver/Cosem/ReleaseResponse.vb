@@ -16,9 +16,7 @@ Class ReleaseResponse
 
         Me.New()
 
-        ' Il Pdu è bytes(0)
-        bytes.RemoveAt(0)
-        ' bytes(1) is the one-byte total length
+        ' GetFromBytes has taken the PDU type: bytes(0) is the one-byte total length
         bytes.RemoveAt(0)
 
         ' Each pass consumes one tag byte plus its field. The loop ends only when the list is
