@@ -314,9 +314,8 @@ Friend Class CosemAP
     End Sub
 
     Public Sub GetReq(ByVal listOfAT As List(Of AttributeDescriptor))
-        ' The caller's list is kept by reference, not copied. Changing it before all replies
-        ' arrive changes which descriptors the follow-up requests use.
-        mAttributeDescriptorList = listOfAT
+        ' The caller's list is copied, so the single GetReq and SetReq below do not clear it.
+        mAttributeDescriptorList = New List(Of AttributeDescriptor)(listOfAT)
         If mState = CosemState.Associated Then
             mLastCommand = Commands.GetReq
             mData.Clear()
@@ -355,8 +354,7 @@ Friend Class CosemAP
     Public Sub SetReq(ByVal attributeDescriptor As AttributeDescriptor, ByVal data As Data) 'sets also "Value"
         If mState = CosemState.Associated Then
             mLastCommand = Commands.SetReq
-            ' Shares the list with the get services. If GetReq with a list stored the caller's
-            ' list here, this Clear empties the caller's list.
+            ' Shares the list with the get services.
             mAttributeDescriptorList.Clear()
             mAttributeDescriptorList.Add(attributeDescriptor)
             Dim setRequest As New SetRequest(mDisp)
