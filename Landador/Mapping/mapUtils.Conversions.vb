@@ -106,8 +106,8 @@ Namespace Mapping
 	Friend Module mapUtilsDatabase
 
 		''' <summary>
-		''' Unsigned16 goes to Integer32 because Integer16 cannot hold values above 32767. Unlisted
-		''' types give -1.
+		''' Unsigned16 goes to Integer32 because Integer16 cannot hold values above 32767, and
+		''' Unsigned64 to Integer128 because Integer64 stops at 2^63 - 1. Unlisted types give -1.
 		''' </summary>
 		Public Function ConvertDataType(ByVal t As ProtocolDataType) As Landador.Data.DatabaseDataType
 			Select Case t
@@ -123,8 +123,12 @@ Namespace Mapping
 					Return Landador.Data.DatabaseDataType.TypeUnsigned8
 				Case ProtocolDataType.TypeInteger32, ProtocolDataType.TypeUnsigned16
 					Return Landador.Data.DatabaseDataType.TypeInteger32
-				Case ProtocolDataType.TypeUnsigned32, ProtocolDataType.TypeInteger64, ProtocolDataType.TypeUnsigned64
+				Case ProtocolDataType.TypeUnsigned32
 					Return Landador.Data.DatabaseDataType.TypeUnsigned32
+				Case ProtocolDataType.TypeInteger64
+					Return Landador.Data.DatabaseDataType.TypeInteger64
+				Case ProtocolDataType.TypeUnsigned64
+					Return Landador.Data.DatabaseDataType.TypeInteger128
 				Case ProtocolDataType.TypeDateTime
 					Return Landador.Data.DatabaseDataType.TypeDateTime
 				Case ProtocolDataType.TypeDate, ProtocolDataType.TypeTime

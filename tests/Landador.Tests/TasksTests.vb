@@ -221,6 +221,7 @@ Public Class TasksTests
 				Assert.Equal(&HFA00US, disp.ObjectList.First(Function(o) o.ClassID = 12).BaseName)
 				Assert.Equal(1, msgs.Count)
 				Assert.Contains("1" & vbTab & "STANDIN-METER001", msgs(0))
+				Assert.Equal("STANDIN-METER001", disp.SapAssignmentList(0).Clone().LogicalDeviceName)
 				closeMain(form)
 			End Using
 		End Using
@@ -377,6 +378,8 @@ Public Class TasksTests
 				Assert.Equal(450.0, CDbl(rows(5)(1)) - CDbl(rows(4)(1)))
 				closeMain(form)
 			End Using
+			' A 64-bit capture object gets a column that holds it.
+			Assert.Equal(Landador.Data.DatabaseDataType.TypeInteger64, Mapping.mapUtilsDatabase.ConvertDataType(ProtocolDataType.TypeInteger64))
 			Dim conn As New Connessione With {.Name = "C2", .TipoConnessione = TipiConnessione.ConnComOnTcp, .HostRemoto = "127.0.0.1", .PortaRemota = iecPort}
 			Dim iec As New Dispositivo With {.Name = name, .Attivo = True, .ProtocolType = ProtocolType.IEC, .MeterType = MeterType.EMH,
 				.EnableDownloadProfile1 = True, .DownloadProfile1From = Today.AddDays(-1), .RowNumProfileVariables = 5,
