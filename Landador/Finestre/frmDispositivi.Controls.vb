@@ -76,9 +76,8 @@ Partial Friend Class frmDispositivi
             ctlSerialParametersIEC.ControlToClass(.IecSerialParameters)
             ctlSerialParametersDLMS.ControlToClass(.DlmsSerialParameters)
 
-            ' Index -1 means no list item is selected, and that is stored as an empty clock
-            ' variable name.
-            If cmbClockVar.SelectedIndex = -1 Then
+            ' Index -1 (no item) and index 0 ("none") are stored as an empty clock variable name.
+            If cmbClockVar.SelectedIndex <= 0 Then
                 .ClockVariableName = String.Empty
             Else
                 .ClockVariableName = cmbClockVar.Text
@@ -402,7 +401,7 @@ Partial Friend Class frmDispositivi
         chkModeA.Enabled = Not isDlms
         chkWaitReadout.Enabled = Not isDlms
         ' Mode A is cleared and locked whenever protocol index 0 is not selected.
-        If Not isDlms Then
+        If isDlms Then
             chkModeA.Checked = False
         End If
 

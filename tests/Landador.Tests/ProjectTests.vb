@@ -153,6 +153,16 @@ Public Class ProjectTests
 			End Using
 			Assert.Equal({"Energy", "Energy_1"}, meter.Dispositivo.Variabili.Select(Function(x) x.Name).ToArray())
 			Assert.True(app.Modificato)
+			' Mode A checked on the IEC meter stays when its dialog is opened again and another field changed.
+			Dim com1 = form.GetNodoConnessione(app.Progetto.GetConnessione("Com1"))
+			For Each first In {True, False}
+				Using f As New frmDispositivi(app, com1, form.GetNodoDispositivo(com1.Connessione.GetDispositivo("Iec1")))
+					f.Show(form)
+					Application.DoEvents()
+					If first Then f.chkModeA.Checked = True Else f.txtDescrizione.Text = "Iec meter"
+					Nav(f).btnOK.PerformClick()
+				End Using
+			Next
 
 			' Save As (the path the dialog returns), then New, then the first recent file.
 			Assert.True(CBool(CallMain(form, "fileSalva", file)))
@@ -183,6 +193,7 @@ Public Class ProjectTests
 			Dim i = c.GetDispositivo("Iec1")
 			Assert.Equal(ProtocolType.IEC, i.ProtocolType)
 			Assert.True(i.ModemEnabled)
+			Assert.True(i.ModeA)
 			Assert.Equal("0123456", i.ModemTelephon)
 			Assert.Equal("1.8.0", i.GetVariabile("E1").Indirizzo)
 			' The log pane tells of the load.
